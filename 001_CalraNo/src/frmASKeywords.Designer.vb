@@ -1,0 +1,367 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmASKeywords
+#Region "Windows Form Designer generated code "
+	Public Sub New()
+		MyBase.New()
+		InitializeComponent()
+	End Sub
+	Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing AndAlso components IsNot Nothing Then
+			components.Dispose()
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	Private components As System.ComponentModel.IContainer
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+		Me.components = New System.ComponentModel.Container
+		Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmASKeywords))
+		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+		Me.CancelButton_Renamed = New System.Windows.Forms.Button
+		Me.OKButton = New System.Windows.Forms.Button
+		Me.OptionFail4 = New System.Windows.Forms.RadioButton
+		Me.OptionFail3 = New System.Windows.Forms.RadioButton
+		Me.OptionFail2 = New System.Windows.Forms.RadioButton
+		Me.OptionFail1 = New System.Windows.Forms.RadioButton
+		Me.OptionFail0 = New System.Windows.Forms.RadioButton
+		Me.lblCount = New System.Windows.Forms.Label
+		Me.Label2 = New System.Windows.Forms.Label
+		Me._Line1_0 = New System.Windows.Forms.Label
+		Me.Label1 = New System.Windows.Forms.Label
+		Me.cmdChange = New System.Windows.Forms.Button
+		Me.chkKeywordEnabled = New System.Windows.Forms.CheckBox
+		Me.cmdRemove = New System.Windows.Forms.Button
+		Me.cmdAdd = New System.Windows.Forms.Button
+		Me.lstDomains = New System.Windows.Forms.ListBox
+		Me.txtNewItem = New System.Windows.Forms.TextBox
+		Me.Image1 = New System.Windows.Forms.PictureBox
+		Me._Line1_1 = New System.Windows.Forms.Label
+		Me._Line1_2 = New System.Windows.Forms.Label
+		Me.HelpProvider = New System.Windows.Forms.HelpProvider
+		Me.SuspendLayout()
+		'
+		'CancelButton_Renamed
+		'
+		Me.CancelButton_Renamed.BackColor = System.Drawing.SystemColors.Control
+		Me.CancelButton_Renamed.Cursor = System.Windows.Forms.Cursors.Default
+		Me.CancelButton_Renamed.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.CancelButton_Renamed.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.CancelButton_Renamed.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.CancelButton_Renamed.Location = New System.Drawing.Point(424, 40)
+		Me.CancelButton_Renamed.Name = "CancelButton_Renamed"
+		Me.CancelButton_Renamed.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.CancelButton_Renamed.Size = New System.Drawing.Size(72, 25)
+		Me.CancelButton_Renamed.TabIndex = 15
+		Me.CancelButton_Renamed.Text = "&Cancel"
+		'
+		'OKButton
+		'
+		Me.OKButton.BackColor = System.Drawing.SystemColors.Control
+		Me.OKButton.Cursor = System.Windows.Forms.Cursors.Default
+		Me.OKButton.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.OKButton.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.OKButton.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.OKButton.Location = New System.Drawing.Point(424, 8)
+		Me.OKButton.Name = "OKButton"
+		Me.OKButton.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.OKButton.Size = New System.Drawing.Size(72, 25)
+		Me.OKButton.TabIndex = 0
+		Me.OKButton.Text = "&OK"
+		'
+		'OptionFail4
+		'
+		Me.OptionFail4.BackColor = System.Drawing.SystemColors.Control
+		Me.OptionFail4.Cursor = System.Windows.Forms.Cursors.Default
+		Me.OptionFail4.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.OptionFail4.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.OptionFail4.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.OptionFail4.Location = New System.Drawing.Point(280, 288)
+		Me.OptionFail4.Name = "OptionFail4"
+		Me.OptionFail4.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.OptionFail4.Size = New System.Drawing.Size(193, 16)
+		Me.OptionFail4.TabIndex = 25
+		Me.OptionFail4.TabStop = True
+		Me.OptionFail4.Text = "Add ""[SPAM]"" to subject line"
+		'
+		'OptionFail3
+		'
+		Me.OptionFail3.BackColor = System.Drawing.SystemColors.Control
+		Me.OptionFail3.Cursor = System.Windows.Forms.Cursors.Default
+		Me.OptionFail3.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.OptionFail3.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.OptionFail3.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.OptionFail3.Location = New System.Drawing.Point(280, 224)
+		Me.OptionFail3.Name = "OptionFail3"
+		Me.OptionFail3.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.OptionFail3.Size = New System.Drawing.Size(193, 56)
+		Me.OptionFail3.TabIndex = 24
+		Me.OptionFail3.TabStop = True
+		Me.OptionFail3.Text = "Accept message, send to designated Filter account and send an undeliverable messa" & _
+		"ge to sender"
+		'
+		'OptionFail2
+		'
+		Me.OptionFail2.BackColor = System.Drawing.SystemColors.Control
+		Me.OptionFail2.Cursor = System.Windows.Forms.Cursors.Default
+		Me.OptionFail2.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.OptionFail2.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.OptionFail2.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.OptionFail2.Location = New System.Drawing.Point(280, 192)
+		Me.OptionFail2.Name = "OptionFail2"
+		Me.OptionFail2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.OptionFail2.Size = New System.Drawing.Size(193, 33)
+		Me.OptionFail2.TabIndex = 23
+		Me.OptionFail2.TabStop = True
+		Me.OptionFail2.Text = "Delete Message"
+		'
+		'OptionFail1
+		'
+		Me.OptionFail1.BackColor = System.Drawing.SystemColors.Control
+		Me.OptionFail1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.OptionFail1.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.OptionFail1.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.OptionFail1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.OptionFail1.Location = New System.Drawing.Point(280, 160)
+		Me.OptionFail1.Name = "OptionFail1"
+		Me.OptionFail1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.OptionFail1.Size = New System.Drawing.Size(193, 33)
+		Me.OptionFail1.TabIndex = 22
+		Me.OptionFail1.TabStop = True
+		Me.OptionFail1.Text = "Accept message and send to designated Filter account"
+		'
+		'OptionFail0
+		'
+		Me.OptionFail0.BackColor = System.Drawing.SystemColors.Control
+		Me.OptionFail0.Cursor = System.Windows.Forms.Cursors.Default
+		Me.OptionFail0.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.OptionFail0.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.OptionFail0.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.OptionFail0.Location = New System.Drawing.Point(280, 128)
+		Me.OptionFail0.Name = "OptionFail0"
+		Me.OptionFail0.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.OptionFail0.Size = New System.Drawing.Size(193, 33)
+		Me.OptionFail0.TabIndex = 21
+		Me.OptionFail0.TabStop = True
+		Me.OptionFail0.Text = "Send an undeliverable message to sender"
+		'
+		'lblCount
+		'
+		Me.lblCount.AutoSize = True
+		Me.lblCount.Location = New System.Drawing.Point(128, 88)
+		Me.lblCount.Name = "lblCount"
+		Me.lblCount.Size = New System.Drawing.Size(85, 16)
+		Me.lblCount.TabIndex = 20
+		Me.lblCount.Text = "Keyword Count: "
+		'
+		'Label2
+		'
+		Me.Label2.AutoSize = True
+		Me.Label2.BackColor = System.Drawing.Color.Transparent
+		Me.Label2.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label2.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.Label2.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Label2.Location = New System.Drawing.Point(272, 112)
+		Me.Label2.Name = "Label2"
+		Me.Label2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label2.Size = New System.Drawing.Size(135, 16)
+		Me.Label2.TabIndex = 12
+		Me.Label2.Text = "If a keyword is found, then:"
+		'
+		'_Line1_0
+		'
+		Me._Line1_0.BackColor = System.Drawing.SystemColors.WindowText
+		Me._Line1_0.Location = New System.Drawing.Point(264, 96)
+		Me._Line1_0.Name = "_Line1_0"
+		Me._Line1_0.Size = New System.Drawing.Size(1, 232)
+		Me._Line1_0.TabIndex = 13
+		'
+		'Label1
+		'
+		Me.Label1.AutoSize = True
+		Me.Label1.BackColor = System.Drawing.Color.Transparent
+		Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label1.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.Label1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Label1.Location = New System.Drawing.Point(16, 112)
+		Me.Label1.Name = "Label1"
+		Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label1.Size = New System.Drawing.Size(194, 16)
+		Me.Label1.TabIndex = 13
+		Me.Label1.Text = "Keyword/Email Address/Domain Name"
+		'
+		'cmdChange
+		'
+		Me.cmdChange.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdChange.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdChange.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.cmdChange.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.cmdChange.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdChange.Location = New System.Drawing.Point(176, 288)
+		Me.cmdChange.Name = "cmdChange"
+		Me.cmdChange.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdChange.Size = New System.Drawing.Size(72, 25)
+		Me.cmdChange.TabIndex = 7
+		Me.cmdChange.Text = "&Change"
+		'
+		'chkKeywordEnabled
+		'
+		Me.chkKeywordEnabled.BackColor = System.Drawing.SystemColors.Control
+		Me.chkKeywordEnabled.Cursor = System.Windows.Forms.Cursors.Default
+		Me.chkKeywordEnabled.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.chkKeywordEnabled.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.chkKeywordEnabled.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.chkKeywordEnabled.Location = New System.Drawing.Point(16, 88)
+		Me.chkKeywordEnabled.Name = "chkKeywordEnabled"
+		Me.chkKeywordEnabled.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.chkKeywordEnabled.Size = New System.Drawing.Size(88, 17)
+		Me.chkKeywordEnabled.TabIndex = 2
+		Me.chkKeywordEnabled.Text = "Enable Filter"
+		'
+		'cmdRemove
+		'
+		Me.cmdRemove.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdRemove.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdRemove.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.cmdRemove.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.cmdRemove.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdRemove.Location = New System.Drawing.Point(96, 288)
+		Me.cmdRemove.Name = "cmdRemove"
+		Me.cmdRemove.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdRemove.Size = New System.Drawing.Size(72, 25)
+		Me.cmdRemove.TabIndex = 6
+		Me.cmdRemove.Text = "&Remove"
+		'
+		'cmdAdd
+		'
+		Me.cmdAdd.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdAdd.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdAdd.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.cmdAdd.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.cmdAdd.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdAdd.Location = New System.Drawing.Point(16, 288)
+		Me.cmdAdd.Name = "cmdAdd"
+		Me.cmdAdd.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdAdd.Size = New System.Drawing.Size(72, 25)
+		Me.cmdAdd.TabIndex = 5
+		Me.cmdAdd.Text = "&Add"
+		'
+		'lstDomains
+		'
+		Me.lstDomains.BackColor = System.Drawing.SystemColors.Window
+		Me.lstDomains.Cursor = System.Windows.Forms.Cursors.Default
+		Me.lstDomains.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.lstDomains.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.lstDomains.ItemHeight = 14
+		Me.lstDomains.Location = New System.Drawing.Point(16, 160)
+		Me.lstDomains.Name = "lstDomains"
+		Me.lstDomains.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.lstDomains.Size = New System.Drawing.Size(232, 130)
+		Me.lstDomains.Sorted = True
+		Me.lstDomains.TabIndex = 4
+		'
+		'txtNewItem
+		'
+		Me.txtNewItem.AcceptsReturn = True
+		Me.txtNewItem.AutoSize = False
+		Me.txtNewItem.BackColor = System.Drawing.SystemColors.Window
+		Me.txtNewItem.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.txtNewItem.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.txtNewItem.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.txtNewItem.Location = New System.Drawing.Point(16, 136)
+		Me.txtNewItem.MaxLength = 0
+		Me.txtNewItem.Name = "txtNewItem"
+		Me.txtNewItem.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.txtNewItem.Size = New System.Drawing.Size(232, 19)
+		Me.txtNewItem.TabIndex = 3
+		Me.txtNewItem.Text = ""
+		'
+		'Image1
+		'
+		Me.Image1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Image1.Image = CType(resources.GetObject("Image1.Image"), System.Drawing.Image)
+		Me.Image1.Location = New System.Drawing.Point(8, 16)
+		Me.Image1.Name = "Image1"
+		Me.Image1.Size = New System.Drawing.Size(32, 32)
+		Me.Image1.TabIndex = 16
+		Me.Image1.TabStop = False
+		'
+		'_Line1_1
+		'
+		Me._Line1_1.BackColor = System.Drawing.Color.White
+		Me._Line1_1.Location = New System.Drawing.Point(48, 40)
+		Me._Line1_1.Name = "_Line1_1"
+		Me._Line1_1.Size = New System.Drawing.Size(350, 1)
+		Me._Line1_1.TabIndex = 17
+		'
+		'_Line1_2
+		'
+		Me._Line1_2.BackColor = System.Drawing.Color.FromArgb(CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(192, Byte), Integer))
+		Me._Line1_2.Location = New System.Drawing.Point(48, 40)
+		Me._Line1_2.Name = "_Line1_2"
+		Me._Line1_2.Size = New System.Drawing.Size(350, 1)
+		Me._Line1_2.TabIndex = 18
+		'
+		'frmASKeywords
+		'
+		Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+		Me.BackColor = System.Drawing.SystemColors.Control
+		Me.ClientSize = New System.Drawing.Size(506, 352)
+		Me.Controls.Add(Me.CancelButton_Renamed)
+		Me.Controls.Add(Me.OKButton)
+		Me.Controls.Add(Me.Image1)
+		Me.Controls.Add(Me._Line1_2)
+		Me.Controls.Add(Me._Line1_1)
+		Me.Controls.Add(Me.Label2)
+		Me.Controls.Add(Me._Line1_0)
+		Me.Controls.Add(Me.Label1)
+		Me.Controls.Add(Me.OptionFail4)
+		Me.Controls.Add(Me.OptionFail3)
+		Me.Controls.Add(Me.chkKeywordEnabled)
+		Me.Controls.Add(Me.cmdChange)
+		Me.Controls.Add(Me.txtNewItem)
+		Me.Controls.Add(Me.OptionFail2)
+		Me.Controls.Add(Me.cmdAdd)
+		Me.Controls.Add(Me.OptionFail1)
+		Me.Controls.Add(Me.OptionFail0)
+		Me.Controls.Add(Me.cmdRemove)
+		Me.Controls.Add(Me.lstDomains)
+		Me.Controls.Add(Me.lblCount)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+		Me.HelpButton = True
+		Me.HelpProvider.SetHelpNavigator(Me, System.Windows.Forms.HelpNavigator.KeywordIndex)
+		Me.Location = New System.Drawing.Point(202, 351)
+		Me.MaximizeBox = False
+		Me.MinimizeBox = False
+		Me.Name = "frmASKeywords"
+		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.HelpProvider.SetShowHelp(Me, True)
+		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+		Me.Text = "Filtering - Keywords"
+		Me.ResumeLayout(False)
+
+	End Sub
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents CancelButton_Renamed As System.Windows.Forms.Button
+	Public WithEvents OKButton As System.Windows.Forms.Button
+	Public WithEvents Label2 As System.Windows.Forms.Label
+	Public WithEvents _Line1_0 As System.Windows.Forms.Label
+	Public WithEvents Label1 As System.Windows.Forms.Label
+	Public WithEvents cmdChange As System.Windows.Forms.Button
+	Public WithEvents chkKeywordEnabled As System.Windows.Forms.CheckBox
+	Public WithEvents cmdRemove As System.Windows.Forms.Button
+	Public WithEvents cmdAdd As System.Windows.Forms.Button
+	Public WithEvents lstDomains As System.Windows.Forms.ListBox
+	Public WithEvents txtNewItem As System.Windows.Forms.TextBox
+	Public WithEvents Image1 As System.Windows.Forms.PictureBox
+	Public WithEvents _Line1_1 As System.Windows.Forms.Label
+	Public WithEvents _Line1_2 As System.Windows.Forms.Label
+	Friend WithEvents lblCount As System.Windows.Forms.Label
+	Public WithEvents OptionFail4 As System.Windows.Forms.RadioButton
+	Public WithEvents OptionFail3 As System.Windows.Forms.RadioButton
+	Public WithEvents OptionFail2 As System.Windows.Forms.RadioButton
+	Public WithEvents OptionFail1 As System.Windows.Forms.RadioButton
+	Public WithEvents OptionFail0 As System.Windows.Forms.RadioButton
+	Public WithEvents HelpProvider As System.Windows.Forms.HelpProvider
+#End Region
+End Class

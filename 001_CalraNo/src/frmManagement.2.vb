@@ -1,0 +1,7 @@
+Partial Friend Class frmManagement
+    Inherits System.Windows.Forms.Form
+
+#Region " Windows Form Designer generated code "
+
+#End Region
+End Class

@@ -1,0 +1,39 @@
+Option Explicit On 
+
+Imports System.Security.Cryptography
+
+Namespace Priritia
+Public Class EncryptionRSASigning
+    Private strAppName As String = "GALROZA RSA Signing"
+    Public strClassPassword As String = ""
+    Private strRealPassword As String = "--GALROZA--"
+
+    Private Function VerifyPassword() As Boolean
+        If (strClassPassword = strRealPassword) Then
+            VerifyPassword = True
+        Else
+            Err.Raise(9999, strAppName, "Invalid License Code")
+            VerifyPassword = False
+        End If
+    End Function
+
+    Public Function Sign(ByVal strData As String) As String
+        Dim objRSA As RSACryptoServiceProvider
+
+        If VerifyPassword() Then
+            objRSA = New RSACryptoServiceProvider()
+            Sign = System.Text.Encoding.Default.GetString(objRSA.SignData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider()))
+        End If
+    End Function
+
+    Public Function Verify(ByVal strData As String, ByVal strDataSigned As String) As Boolean
+        Dim objRSA As RSACryptoServiceProvider
+
+        If VerifyPassword() Then
+            objRSA = New RSACryptoServiceProvider()
+            Verify = objRSA.VerifyData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider(), System.Text.Encoding.Default.GetBytes(strDataSigned))
+        End If
+    End Function
+
+End Class
+End Namespace
