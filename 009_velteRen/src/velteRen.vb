@@ -52,14 +52,14 @@ Public Class velteRen
         If Dir(strLocation, FileAttribute.Directory) = "" Then
             MkDir(strLocation)
         End If
-        Randomize(Timer)
+        Randomize(DateAndTime.Timer)
         ' Str puts a leading space before a positive number, which Trim removes. Rnd() = 0.25
         ' gives Round(250000) + 1, so the name is "250001"; names run from 1 to 1000001.
         strFilename = strFilename & Trim(Str(Math.Round(Rnd() * 1000000) + 1))
         ' On a clash a further random number is appended rather than replacing the name, so a
         ' clashing name only gets longer.
         Do Until Dir(strLocation & "\" & strFilename & ".msg") = ""
-            Randomize(Timer)
+            Randomize(DateAndTime.Timer)
             strFilename = strFilename & Trim(Str(Math.Round(Rnd() * 1000000) + 1))
         Loop
         ' File number 9 is used by both the write and the read, so neither may run while the other
@@ -78,7 +78,7 @@ Public Class velteRen
         If Dir(strLocation, FileAttribute.Directory) = "" Then
             MkDir(strLocation)
         End If
-        Dim FileOutput As New galrozaFile.FileAccess1D
+        Dim FileOutput As New Priritia.IO.FileAccess1D
         boolResult = FileOutput.Write(strLocation & "\", "", strFilename & ".ami", strSettings)
         WriteMailStoreInfo = boolResult
     End Function
@@ -105,8 +105,8 @@ Public Class velteRen
         If Dir(strLocation, FileAttribute.Directory) = "" Then
             MkDir(strLocation)
         End If
-        Dim FileInput As New galrozaFile.FileAccess1D
-        ReadMailStoreInfo = galrozaFile.FileAccess1D.Read(strLocation & "\", "", strFilename & ".ami", strSettings)
+        Dim FileInput As New Priritia.IO.FileAccess1D
+        ReadMailStoreInfo = Priritia.IO.FileAccess1D.Read(strLocation & "\", "", strFilename & ".ami", strSettings)
     End Function
     ''' <summary>
     ''' strLocation must already end with a backslash, since the file name is appended directly.

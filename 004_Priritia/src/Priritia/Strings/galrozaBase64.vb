@@ -29,12 +29,12 @@ Public Class galrozaBase64
             Dim h1, h2, h3, h4 As Integer
             Dim result As String
             Dim i As Integer
-            ' Mid$ past the end returns an empty string, so appending Chr$(0) makes Asc read 0 for
+            ' Mid$ past the end returns an empty string, so appending Chr(0) makes Asc read 0 for
             ' missing bytes instead of failing.
             For i = 1 To Len(strIn) Step 3
                 b1 = Asc(Mid$(strIn, i, 1))
-                b2 = Asc(Mid$(strIn, i + 1, 1) + Chr$(0))
-                b3 = Asc(Mid$(strIn, i + 2, 1) + Chr$(0))
+                b2 = Asc(Mid$(strIn, i + 1, 1) + Chr(0))
+                b3 = Asc(Mid$(strIn, i + 2, 1) + Chr(0))
                 ' This splits 24 bits into four 6-bit indexes: "Man" (77, 97, 110) gives 19, 22,
                 ' 5, 46, which is "TWFu".
                 h1 = Int(b1 / 4)
@@ -80,15 +80,15 @@ Public Class galrozaBase64
                 h3 = MimeDecode(Mid$(strIn, i + 2, 1))
                 h4 = MimeDecode(Mid$(strIn, i + 3, 1))
                 If h2 >= 0 Then
-                    result = result + Chr$(((h1 * 4 + Int(h2 / 16)) And 255))
+                    result = result + Chr(((h1 * 4 + Int(h2 / 16)) And 255))
                 End If
                 If h3 >= 0 Then
                     ' And 255 drops the bits already used by the previous byte: 22*16+1=353
                     ' becomes 97.
-                    result = result + Chr$(((h2 * 16 + Int(h3 / 4)) And 255))
+                    result = result + Chr(((h2 * 16 + Int(h3 / 4)) And 255))
                 End If
                 If h4 >= 0 Then
-                    result = result + Chr$(((h3 * 64 + h4) And 255))
+                    result = result + Chr(((h3 * 64 + h4) And 255))
                 End If
             Next
             Decode = result

@@ -258,7 +258,7 @@ Public Function GenerateUniqueMessageID(Optional ByVal strRequestedID As String 
     If Not VerifyPassword() Then Exit Function
 
     Dim strTime As String
-    Randomize(Timer) 'One way to generate a unique ID is to use the current time; however,
+    Randomize(DateAndTime.Timer) 'One way to generate a unique ID is to use the current time; however,
     'because we don't want to be stalled while waiting for a new Timer, first we'll apply
     'a new generator seed
     If strRequestedID = "" Then
@@ -270,7 +270,7 @@ Public Function GenerateUniqueMessageID(Optional ByVal strRequestedID As String 
     End If
     'generated seed
     Do While Dir(strMessageStoreLocation & strTime & ".eml") <> ""
-        Randomize(Timer) 'Then if the file already exists we'll need to try again
+        Randomize(DateAndTime.Timer) 'Then if the file already exists we'll need to try again
         strTime = Trim(Str(Now.Ticks())) 'Then we'll generate a number based on the previously
         'generated seed
     Loop

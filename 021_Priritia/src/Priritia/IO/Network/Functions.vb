@@ -18,7 +18,7 @@ Namespace Priritia.IO.Network
     Private Function HostToIP(ByVal HostStr As String) As String
         Try
             Dim hostIPA As New IPHostEntry
-            hostIPA = Dns.GetHostByName(HostStr)
+            hostIPA = System.Net.Dns.GetHostByName(HostStr)
             Dim IPAddr As IPAddress
             IPAddr = hostIPA.AddressList.GetValue(0)
 
@@ -34,7 +34,7 @@ Namespace Priritia.IO.Network
         Try
             Dim hostIPA As New IPHostEntry
 
-            hostIPA = Dns.GetHostByAddress(IPstr)
+            hostIPA = System.Net.Dns.GetHostByAddress(IPstr)
 
             Return hostIPA.HostName
         Catch
