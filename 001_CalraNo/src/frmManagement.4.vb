@@ -55,7 +55,7 @@ Partial Friend Class frmManagement
         Me.mnuListViewSep2 = New System.Windows.Forms.MenuItem()
         Me.mnuListViewHelp = New System.Windows.Forms.MenuItem()
         Me.imgListSmall = New System.Windows.Forms.ImageList(Me.components)
-        Me.svcLormeRel = New System.ServiceProcess.ServiceController()
+        Me.svcControlGALROZA = New System.ServiceProcess.ServiceController()
         Me.SaveFileDialog = New System.Windows.Forms.SaveFileDialog()
         Me.OpenFileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.SmartMenuBar1 = New Xceed.SmartUI.Controls.MenuBar.SmartMenuBar(Me.components)
@@ -271,9 +271,9 @@ Partial Friend Class frmManagement
         Me.imgListSmall.ImageStream = CType(resources.GetObject("imgListSmall.ImageStream"), System.Windows.Forms.ImageListStreamer)
         Me.imgListSmall.TransparentColor = System.Drawing.Color.Transparent
         '
-        'svcLormeRel
+        'svcControlGALROZA
         '
-        Me.svcLormeRel.ServiceName = "PELRINEX"
+        Me.svcControlGALROZA.ServiceName = "PELRINEX"
         '
         'SaveFileDialog
         '

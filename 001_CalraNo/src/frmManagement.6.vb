@@ -243,7 +243,7 @@ ErrorHandler:
     End Function
     Private Function OpenRulesFormRcpt(ByVal boolAdd As Boolean) As Boolean
         Dim intLoc As Short
-        Dim frmAddAccount As New frmRoutingRcpt
+        Dim frmAddAccount As New frmRules
 
         intLoc = -1
         If boolAdd = False Then

@@ -54,7 +54,7 @@ Module modDisplay
             .Clear()
             strTag = Right(strChildNum, 1)
             If strTag = "A" Then 'pop accounts
-                mylistview.Columns.Clear() : mylistview.Columns.Add("POP Account", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Redirected to", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("POP Account", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Redirected to", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 For intCount = 0 To FileMain.POPaccounts.GetLength(0) - 1
                     If FileMain.POPaccounts(intCount).AccountName = "" Then Exit For
                     mylistviewitem = mylistview.Items.Add(FileMain.POPaccounts(intCount).AccountName) : mylistviewitem.Tag = "X" + Trim(Str(intCount))
@@ -69,21 +69,21 @@ Module modDisplay
                 'SMTP
                 '---------------------------------------------------------------------------------------------------------------
             ElseIf strTag = "B" Then ' SMTP settings
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 mylistviewitem = .Add("Alert SMTP Properties") : mylistviewitem.Tag = "B2" : mylistviewitem.SubItems.Add("Configure SMTP settings for alerts") : mylistviewitem.ImageIndex = 19
                 mylistviewitem = .Add("Routing SMTP Properties") : mylistviewitem.Tag = "B1" : mylistviewitem.SubItems.Add("Configure SMTP settings for mail routing") : mylistviewitem.ImageIndex = 2
                 'SERVICE CONTROL
                 '---------------------------------------------------------------------------------------------------------------
             ElseIf strTag = "C" Then ' Service
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 mylistviewitem = .Add("Start") : mylistviewitem.Tag = "C1" : mylistviewitem.SubItems.Add("Start the service") : mylistviewitem.ImageIndex = 3
                 mylistviewitem = .Add("Stop") : mylistviewitem.Tag = "C2" : mylistviewitem.SubItems.Add("Stop the service") : mylistviewitem.ImageIndex = 4
                 'OPTIONS
                 '----------------------------------------------------------------------------------------------------------------
             ElseIf strTag = "D" Then ' options
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 mylistviewitem = .Add("Internet Connectivity") : mylistviewitem.Tag = "D4" : mylistviewitem.SubItems.Add("Before routing mail, determine if an Internet connection is verified") : mylistviewitem.ImageIndex = 8
                 mylistviewitem = .Add("Retrieve Mail") : mylistviewitem.Tag = "D2" : mylistviewitem.SubItems.Add("Force mail retrieval") : mylistviewitem.ImageIndex = 6
@@ -93,7 +93,7 @@ Module modDisplay
                 'SEND REDIRECT 
                 '----------------------------------------------------------------------------------------------------------------
             ElseIf strTag = "E" Then ' from send
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Sender", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Redirect to", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Sender", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Redirect to", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 With FileRulesSend
                     For intCount = 0 To .strRules.GetLength(0) - 1
@@ -106,7 +106,7 @@ Module modDisplay
                 'RECIPIENT REDIRECT SECTION
                 '-----------------------------------------------------------------------------------
             ElseIf strTag = "F" Then '
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Original Recipient", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Redirect to", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Original Recipient", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Redirect to", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 With FileRulesRcpt
                     For intCount = 0 To .strRules.GetLength(0) - 1
@@ -119,7 +119,7 @@ Module modDisplay
                 'ACTIVATION
                 '--------------------------------------------------------------------------------------------
             ElseIf strTag = "G" Then ' activation
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 mylistviewitem = .Add("Information") : mylistviewitem.Tag = "G1" : mylistviewitem.SubItems.Add("View current license status") : mylistviewitem.ImageIndex = 11
                 mylistviewitem = .Add("Purchase") : mylistviewitem.Tag = "G2" : mylistviewitem.SubItems.Add("Purchase a activation key") : mylistviewitem.ImageIndex = 12
@@ -127,7 +127,7 @@ Module modDisplay
                 'FILTERS
                 '-----------------------------------------------------------------------------------------------------------
             ElseIf strTag = "H" Then ' filters
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 mylistviewitem = .Add("Filter Properties") : mylistviewitem.Tag = "H2" : mylistviewitem.SubItems.Add("Configure the global filter properties") : mylistviewitem.ImageIndex = 18
                 mylistviewitem = .Add("Auto Keywords") : mylistviewitem.Tag = "H8" : mylistviewitem.SubItems.Add("Filter message with a provided keyword list") : mylistviewitem.ImageIndex = 26
@@ -142,7 +142,7 @@ Module modDisplay
                 'SERVICE MONITORING AND STATUS
                 '-------------------------------------------------------------------------------------------------------
             ElseIf strTag = "I" Then ' status
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 mylistviewitem = .Add("Alert Properties") : mylistviewitem.Tag = "I1" : mylistviewitem.SubItems.Add("Alert configuration and settings") : mylistviewitem.ImageIndex = 20
                 mylistviewitem = .Add("Logging Mode") : mylistviewitem.Tag = "I2" : mylistviewitem.SubItems.Add("Modify logging detail in the event log") : mylistviewitem.ImageIndex = 9
@@ -150,7 +150,7 @@ Module modDisplay
                 '-------------------------------------------------------------------------------------------------------
             ElseIf strTag = "J" Then ' field
             ElseIf strTag = "K" Then ' Message Store
-                mylistview.Columns.Clear() : mylistview.Columns.Add("Message", frmManage.localListView.Width / 2.5, HorizontalAlignment.Left) : mylistview.Columns.Add("Size", frmManage.localListView.Width / 2.5 * 2, HorizontalAlignment.Left)
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Message", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Size", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistview.Items.Clear()
                 Dim strArray() As String
                 mymessagestore = New MessageStore()
