@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 Public Class InternetUpdates
     Function CheckForUpdates(ByVal strServiceName As String, ByVal strAppName As String) As Boolean
         Dim myReg As CurrentUser = New CurrentUser
-        myReg.strPassword = "--GALROZA--"
+        myReg.strPassword = "--ARX--"
         Dim intMonthDifference As Short
         Dim strValue As String
 
@@ -25,7 +25,7 @@ Public Class InternetUpdates
 
     Function RunUpdater(ByVal strServiceName As String, ByVal strAppName As String) As Boolean
         Dim myReg As CurrentUser = New CurrentUser
-        myReg.strPassword = "--GALROZA--"
+        myReg.strPassword = "--ARX--"
         Dim strValue As String
 
         Try 'stop the service if running
@@ -52,7 +52,7 @@ Public Class InternetUpdates
 
     Function CheckForHelpUpdate() As Boolean
         Dim myReg As CurrentUser = New CurrentUser
-        myReg.strPassword = "--GALROZA--"
+        myReg.strPassword = "--ARX--"
         Dim intMonthDifference As Short
         Dim strValue As String
 

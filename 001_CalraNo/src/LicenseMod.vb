@@ -6,9 +6,9 @@ Module LicenseMod
     ''' and how long the user has left to evaluate the product</summary>
     Function VerifyEvaluation(Optional ByRef boolActivated As Boolean = False) As String
         Dim myChkBitKey As ChkBitKey = New ChkBitKey
-        myChkBitKey.strPassword = "--GALROZA--"
+        myChkBitKey.strPassword = "--ARX--"
         Dim dtimedate As TimePeriod = New TimePeriod
-        dtimedate.strPassword = "--GALROZA--"
+        dtimedate.strPassword = "--ARX--"
         'Check to see if the first key is valid
         If Trim(FileMain.Licensing.LicenseKey).Length <> 25 Then
             FileMain.Licensing.LicenseKey = ""

@@ -19,7 +19,7 @@ Partial Friend Class frmActivation
         Dim intI As Integer
         Dim strPIDinput
         Dim intCounter As Integer
-        creTest.strPassword = "LICENSE_PASSWORD"
+        creTest.strPassword = "--ARX--"
         intCounter = 0
 
         strPIDinput = "Standard Activated Version"
@@ -96,8 +96,8 @@ Partial Friend Class frmActivation
         Dim intI As Integer
         Dim strPIDinput
         Dim ARXActivate As New Tools
-        creTest.strPassword = "LICENSE_PASSWORD"
-        ARXActivate.strPassword = "LICENSE_PASSWORD"
+        creTest.strPassword = "--ARX--"
+        ARXActivate.strPassword = "--GALROZA--"
 
         strPIDinput = "Standard Activated Version"
 
@@ -185,7 +185,7 @@ Partial Friend Class frmActivation
             VerLbl1.Text = "Activated"
 
             Dim ARXActivate As New Tools
-            ARXActivate.strPassword = "LICENSE_PASSWORD"
+            ARXActivate.strPassword = "--GALROZA--"
             Dim strPaused As String = ""
             ' A hardware mismatch only changes the label. The buttons stay disabled, so this form
             ' cannot reactivate.

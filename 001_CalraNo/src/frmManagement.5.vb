@@ -240,7 +240,7 @@ Partial Friend Class frmManagement
 		localListView.Columns.Add("Comment", 600, HorizontalAlignment.Left)
 		
         GalrozaReg = New Priritia.IO.Registry.CurrentUser
-        GalrozaReg.strPassword = "<registry-password>"
+        GalrozaReg.strPassword = "--ARX--"
         ' The default "1" turns auto save on when no value has been stored yet.
         If Val(GalrozaReg.Read("Software\\Priritia & Associates\\GALROZA POP3 Connector\\Interface\\", "AutoSave", "1")) = 1 Then
             xmnuToolsAutoSave.Checked = True

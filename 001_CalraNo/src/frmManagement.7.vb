@@ -76,7 +76,7 @@ Partial Friend Class frmManagement
                         Dim tActivation As New Priritia.Activation.Client.Tools
                         Dim strProd As String = "Pop_Connector_V4"
 
-                        tActivation.strPassword = "<activation-password>"
+                        tActivation.strPassword = "--GALROZA--"
 
                         ' Or does not short-circuit, so SameHardwareFile is called even when the
                         ' key length is already wrong. Any key that is not exactly 25 characters,
@@ -93,7 +93,7 @@ Partial Friend Class frmManagement
                         Dim tActivation As New Priritia.Activation.Client.Tools
                         Dim strProd As String = "Pop_Connector_V4"
 
-                        tActivation.strPassword = "<activation-password>"
+                        tActivation.strPassword = "--GALROZA--"
 
                         ' Same test as the mode "P" entry above; only the purchase mode letter set
                         ' before the dialog differs.
@@ -405,7 +405,7 @@ Partial Friend Class frmManagement
         ' The legal dialog is only offered when boolActivated is True.
         If boolActivated = True Then
             Dim frmAbout As New Priritia.Activation.Client.Tools
-            frmAbout.strPassword = "<activation-password>"
+            frmAbout.strPassword = "--GALROZA--"
 
             ' intActPort(0): only the first port in the array is passed.
             frmAbout.ShowLegalSoftwareDlg(FileMain.Licensing.LicenseKey, strProductID, strActServer, intActPort(0), strSupport, strActID)
