@@ -5,7 +5,7 @@ Imports System.Text
 Namespace Priritia.IO.Network
 Public Class Dns
     'API used to get the network parameters
-    Private Declare Function GetNetworkParams Lib "IPHlpApi.dll" (ByRef FixedInfo As Byte, ByRef pOutBufLen As Integer) As Integer
+    'GetNetworkParams: the IPHlpApi module (stubs/IPHlpApi) stands in for IPHlpApi.dll
 
     Private strAppName As String = "Network Communcation - DNS"
     Public strClassPassword As String = ""
@@ -153,7 +153,7 @@ Public Class Dns
             GetNetworkParams(Nothing, intArraySize)
             ReDim arrNetworkParams(intArraySize - 1)
             GetNetworkParams(arrNetworkParams(0), intArraySize)
-            strNetworkInfo = System.Text.ASCIIEncoding.ASCII.GetString(arrNetworkParams, 272, 16)
+            strNetworkInfo = System.Text.ASCIIEncoding.ASCII.GetString(arrNetworkParams, 272, 16).TrimEnd(Chr(0))
             GetDefaultNS = strNetworkInfo
         Catch
         End Try
