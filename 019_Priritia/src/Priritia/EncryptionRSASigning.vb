@@ -7,6 +7,7 @@ Public Class EncryptionRSASigning
     Private strAppName As String = "GALROZA RSA Signing"
     Public strClassPassword As String = ""
     Private strRealPassword As String = "--GALROZA--"
+    Private objKey As New RSACryptoServiceProvider()
 
     Private Function VerifyPassword() As Boolean
         If (strClassPassword = strRealPassword) Then
@@ -21,7 +22,7 @@ Public Class EncryptionRSASigning
         Dim objRSA As RSACryptoServiceProvider
 
         If VerifyPassword() Then
-            objRSA = New RSACryptoServiceProvider()
+            objRSA = objKey
             Sign = System.Text.Encoding.Default.GetString(objRSA.SignData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider()))
         End If
     End Function
@@ -30,7 +31,7 @@ Public Class EncryptionRSASigning
         Dim objRSA As RSACryptoServiceProvider
 
         If VerifyPassword() Then
-            objRSA = New RSACryptoServiceProvider()
+            objRSA = objKey
             Verify = objRSA.VerifyData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider(), System.Text.Encoding.Default.GetBytes(strDataSigned))
         End If
     End Function

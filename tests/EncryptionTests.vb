@@ -1,0 +1,71 @@
+' 019: settings-cell and file encryption (Twofish), RSA encryption with a public key, RSA signing.
+Public Class EncryptionTests
+    Private Shared Function NewFolder() As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "enc-" & Guid.NewGuid.ToString("N")) & "/"
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    <Fact>
+    Public Sub CellsNeedTheSamePassPhrase()
+        Dim cells As New Priritia.Strings.Encryption With {.strClassPassword = "--GALROZA--", .strEncryptionPassPhrase = "first"}
+        Dim ok As Boolean
+        Dim sealed = cells.Encrypt("pop.example.com", ok)
+        Assert.True(ok)
+        Assert.NotEqual("pop.example.com", sealed)
+        Assert.Equal("pop.example.com", cells.Decrypt(sealed))
+        cells.strEncryptionPassPhrase = "second"
+        Assert.NotEqual("pop.example.com", cells.Decrypt(sealed, ok))
+        Assert.False(ok)
+        cells.strEncryptionPassPhrase = ""
+        Assert.Null(cells.Encrypt("x", ok))
+        Assert.False(ok)
+    End Sub
+
+    <Fact>
+    Public Sub EncryptFileThenDecryptFile()
+        Dim folder = NewFolder()
+        Dim files As New Priritia.IO.Encryption With {.strClassPassword = "--GALROZA--"}
+        IO.File.WriteAllText(folder & "plain.txt", "settings to keep")
+        Assert.True(files.EncryptFile("licence", "pass phrase", 128, folder & "plain.txt", folder & "sealed.bin"))
+        Assert.False(IO.File.Exists(folder & "plain.txt")) ' the plain file is removed
+        Assert.DoesNotContain("settings", IO.File.ReadAllText(folder & "sealed.bin"))
+        Assert.False(files.DecryptFile("licence", "other phrase", 128, folder & "sealed.bin", folder & "wrong.txt"))
+        Assert.False(IO.File.Exists(folder & "wrong.txt"))
+        Assert.True(files.DecryptFile("licence", "pass phrase", 128, folder & "sealed.bin", folder & "back.txt"))
+        Assert.Equal("settings to keep", IO.File.ReadAllText(folder & "back.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub RSAEncryptsWithThePublicKeyAndDecryptsWithBoth()
+        Dim owner As New Priritia.IO.EncryptionRSA With {.strClassPassword = "--GALROZA--"}
+        owner.GenerateRandomParameters()
+        Dim sender As New Priritia.IO.EncryptionRSA With {.strClassPassword = "--GALROZA--"}
+        Assert.True(sender.SetPublicKey(owner.GetPublicKey()))
+
+        Dim text = "activation 123456"
+        Assert.True(sender.Encrypt(text))
+        Assert.NotEqual("activation 123456", text)
+        Assert.True(owner.Decrypt(text))
+        Assert.Equal("activation 123456", text)
+
+        Dim bytes As Byte() = {1, 2, 3, 250}
+        Assert.True(sender.Encrypt(bytes))
+        Assert.Equal(128, bytes.Length)
+        Assert.True(owner.Decrypt(bytes))
+        Assert.Equal(New Byte() {1, 2, 3, 250}, bytes)
+
+        ' The public key alone cannot decrypt: an error is raised.
+        Dim sealed As Byte() = {9, 8, 7}
+        sender.Encrypt(sealed)
+        Assert.ThrowsAny(Of Exception)(Function() sender.Decrypt(sealed))
+    End Sub
+
+    <Fact>
+    Public Sub SignThenVerify()
+        Dim signer As New Priritia.EncryptionRSASigning With {.strClassPassword = "--GALROZA--"}
+        Dim signature = signer.Sign("product 42")
+        Assert.True(signer.Verify("product 42", signature))
+        Assert.False(signer.Verify("product 43", signature))
+    End Sub
+End Class
