@@ -4,7 +4,7 @@ Imports Priritia.IO
 
 Public Class FileAccess
 
-    Dim Security As New Encryption
+    Dim Security As New Priritia.Strings.Encryption
     Private Const MasterEncryptionKey As String = "<ENCRYPTION-PASSPHRASE>"
     Private UserEncryptionKey As String
 
@@ -130,7 +130,7 @@ Public Class FileAccess
 
         ' Every field in both files goes through Security, so these must be set before any read or
         ' write.
-        Security.strClassPassword = "<CLASS-PASSWORD>"
+        Security.strClassPassword = "--GALROZA--"
         Security.strEncryptionPassPhrase = MasterEncryptionKey
 
         ' Eight entries, 0 to 7, to match the loops in ReadMain and WriteMain. These arrays must

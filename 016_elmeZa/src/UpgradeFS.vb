@@ -57,7 +57,7 @@ Public Class UpgradeFS
         Private Security As New Priritia.Strings.Encryption
 
         Public Sub New()
-            Me.Security.strClassPassword = "<CLASS_PASSWORD>"
+            Me.Security.strClassPassword = "--GALROZA--"
         End Sub
 
         Public Function UpgradeFileSystem(ByVal strPath As String) As Boolean

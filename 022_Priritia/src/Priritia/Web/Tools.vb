@@ -4,20 +4,15 @@ Public Class Tools
 
     Public Const conSwNormal As Short = 1
 
-    Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
+    'ShellExecute: the shell32 module (stubs/shell32) stands in for shell32.dll's ShellExecuteA
 
     Private Const FLAG_ICC_FORCE_CONNECTION As Short = &H1
 
     Private Const FLAG_ICC_DONOTFORCE_CONNECTION As Short = &H0
 
-    Private Declare Function InternetCheckConnection Lib "wininet.dll" Alias "InternetCheckConnectionA" (ByVal lpszUrl As String, ByVal dwFlags As Integer, ByVal dwReserved As Integer) As Integer
+    'InternetCheckConnection: the wininet module (stubs/wininet) stands in for wininet.dll's InternetCheckConnectionA
 
-    Private Declare Function URLDownloadToFile Lib "urlmon" Alias "URLDownloadToFileA" ( _
-            ByVal pCaller As Integer, _
-            ByVal szURL As String, _
-            ByVal szFileName As String, _
-            ByVal dwReserved As Integer, _
-            ByVal lpfnCB As Integer) As Integer
+    'URLDownloadToFile: the urlmon module (stubs/urlmon) stands in for urlmon.dll's URLDownloadToFileA
 
     Private ret As Boolean
 
