@@ -88,7 +88,7 @@ export DISPLAY=:$(head -1 "$run/display")
 # Windows' ANSI code page: Mono takes Encoding.Default from the locale's charset (UTF-8 here), and
 # the code turns bytes into text with it (RSA, sockets); a C locale in ISO-8859-1 gives Windows-1252.
 mkdir -p "$run/locale" && localedef -i C -f ISO-8859-1 "$run/locale/C.ISO-8859-1" 2>/dev/null &&
-    export LOCPATH=$run/locale LC_ALL=C.ISO-8859-1
+    export LOCPATH=$run/locale && export LC_ALL=C.ISO-8859-1 2>/dev/null
 
 "$@"
 rc=$?

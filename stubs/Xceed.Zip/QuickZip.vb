@@ -14,7 +14,7 @@ Public Class QuickZip
     ''' and an entry of the same name is replaced.
     ''' </summary>
     Public Shared Sub Zip(ByVal zipFileName As String, ByVal filesToZip As String())
-        Using archive As ZipArchive = ZipFile.Open(zipFileName, If(File.Exists(zipFileName), ZipArchiveMode.Update, ZipArchiveMode.Create))
+        Using archive As ZipArchive = ZipFile.Open(zipFileName, ZipArchiveMode.Update)
             For Each fileName As String In filesToZip
                 Dim entryName As String = Path.GetFileName(fileName)
                 Dim old As ZipArchiveEntry = archive.GetEntry(entryName)
