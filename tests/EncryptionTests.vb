@@ -1,11 +1,5 @@
 ' 019: settings-cell and file encryption (Twofish), RSA encryption with a public key, RSA signing.
 Public Class EncryptionTests
-    Private Shared Function NewFolder() As String
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "enc-" & Guid.NewGuid.ToString("N")) & "/"
-        IO.Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     <Fact>
     Public Sub CellsNeedTheSamePassPhrase()
         Dim cells As New Priritia.Strings.Encryption With {.strClassPassword = "--GALROZA--", .strEncryptionPassPhrase = "first"}
@@ -24,7 +18,7 @@ Public Class EncryptionTests
 
     <Fact>
     Public Sub EncryptFileThenDecryptFile()
-        Dim folder = NewFolder()
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "enc-" & Guid.NewGuid.ToString("N"))).FullName & "/"
         Dim files As New Priritia.IO.Encryption With {.strClassPassword = "--GALROZA--"}
         IO.File.WriteAllText(folder & "plain.txt", "settings to keep")
         Assert.True(files.EncryptFile("licence", "pass phrase", 128, folder & "plain.txt", folder & "sealed.bin"))
