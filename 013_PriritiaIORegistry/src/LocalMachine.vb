@@ -25,7 +25,7 @@ Public Class LocalMachine
         End If
     End Function
 
-    Public Function Read(ByVal strRegKeyName As String, ByVal strName As String, ByVal strDataDefault As String) As String
+    Public Function Read(ByVal strRegKeyName As String, ByVal strName As String, Optional ByVal strDataDefault As String = "") As String
         If VerifyPassword() Then
             Dim regKey As RegistryKey
             regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(strRegKeyName, False)
