@@ -8,7 +8,8 @@
 #   an SMTP server (stubs/smtp.py over Debian's aiosmtpd) on 127.0.0.1:$SMTP_PORT (2525), keeping
 #     what it gets in $HOSTS_RUN/smtp,
 #   a DNS server (Debian's dnsmasq) on 127.0.0.53, the system resolver here,
-#   the vendor's web site (stubs/web over http on 127.0.0.1:80).
+#   the vendor's web site (stubs/web over http on 127.0.0.1:80),
+#   the activation server (stubs/activation.py, refuses always) on 127.0.0.1:4000, 443, 21, 119.
 # The vendor's host names resolve to 127.0.0.1. Mono keeps its registry and event log (one file
 # per entry) under $HOSTS_RUN. Usage: stubs/hosts.sh <command> [arguments]
 set -u
@@ -78,12 +79,16 @@ if [ -d "$here/web" ]; then
     pids+=($!)
 fi
 
+/usr/bin/python3 "$here/activation.py" >"$run/activation.log" 2>&1 &
+pids+=($!)
+
 for i in $(seq 100); do
     [ -s "$run/display" ] && [ -S "$run/dovecot/login/pop3" ] 2>/dev/null && break
     (exec 3<>/dev/tcp/127.0.0.1/110) 2>/dev/null && [ -s "$run/display" ] && break
     sleep 0.1
 done
 for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$SMTP_PORT) 2>/dev/null && break; sleep 0.1; done
+for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/119) 2>/dev/null && break; sleep 0.1; done
 export DISPLAY=:$(head -1 "$run/display")
 
 "$@"
