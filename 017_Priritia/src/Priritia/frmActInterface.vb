@@ -26,7 +26,7 @@ Friend Class frmActInterface
 
 	Private Sub cmdActivate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdActivate.Click
 		Dim act As New Activation.Client.Tools
-		act.strPassword = "<activation-password>"
+		act.strPassword = "--GALROZA--"
 		
 		Dim rc As Integer
 		Dim strKey As String

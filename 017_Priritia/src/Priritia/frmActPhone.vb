@@ -25,7 +25,7 @@ Partial Public Class frmActPhone
     Private Sub frmActPhone_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim objAct As New Activation.Client.Tools
 
-        objAct.strPassword = "<activation-password>"
+        objAct.strPassword = "--GALROZA--"
 
         ' The challenge is built from both values, so they must be set before Load runs.
         Me.lblCode.Text = objAct.GenerateChallengeActCode(Me.intProdID, Me.strActKey)
@@ -37,7 +37,7 @@ Partial Public Class frmActPhone
 
         Dim objAct As New Activation.Client.Tools
 
-        objAct.strPassword = "<activation-password>"
+        objAct.strPassword = "--GALROZA--"
 
         ' The response is upper-cased so the check ignores letter case, and the box shows that
         ' normalized text.

@@ -50,7 +50,7 @@ Partial Public Class frmLegal
 
         objAct = New Activation.Client.Tools()
 
-        objAct.strPassword = "<activation-password>"
+        objAct.strPassword = "--GALROZA--"
 
         ' An empty key is reported without contacting the server.
         If Me.strActivationKey = "" Then

@@ -76,7 +76,7 @@ Public Class Tools
         If VerifyPassword() = True Then
             Dim strTestRead As String
             Dim objRegistry As New Priritia.IO.Registry.LocalMachine
-            objRegistry.strPassword = "--GALROZA--"
+            objRegistry.strPassword = "--ARX--"
             If Trim(strHWID) = "--" Then
                 strTestRead = "Win9x-" & Trim(objRegistry.Read("System\CurrentControlSet\Control\ComputerName\ComputerName", "ComputerName", ""))
             Else
@@ -97,7 +97,7 @@ Public Class Tools
             Dim i As Integer
             Dim strName As String
             Dim objRegistry As New Priritia.IO.Registry.LocalMachine
-            objRegistry.strPassword = "--GALROZA--"
+            objRegistry.strPassword = "--ARX--"
             For i = 0 To 9
                 strName = objRegistry.Read("HARDWARE\DESCRIPTION\System\MultifunctionAdapter\" & Trim(Str(i)) & "\DiskController\0\DiskPeripheral\0", "Identifier")
                 If strName <> "" Then
@@ -120,7 +120,7 @@ Public Class Tools
             Dim intCpuSpeed, i As Integer
             Dim strCpuSpeed As String
             Dim objRegistry As New Priritia.IO.Registry.LocalMachine
-            objRegistry.strPassword = "--GALROZA--"
+            objRegistry.strPassword = "--ARX--"
             strCpuSpeed = Trim(objRegistry.Read("HARDWARE\DESCRIPTION\System\CentralProcessor\0", "~MHz"))
             If strCpuSpeed = "" Then
                 Return True
@@ -139,7 +139,7 @@ Public Class Tools
     Public Function GenerateChallengeActCode(ByVal intProductID2Digit As Integer, ByVal strKey As String) As String
         If VerifyPassword() = True Then
             Dim objGeneral As New Priritia.Licensing.General
-            objGeneral.strPassword = "--GALROZA--"
+            objGeneral.strPassword = "--ARX--"
             Return objGeneral.ASCIIKey2Chr(Right(Me.CreateHWID, 5)) & objGeneral.ASCIIKey2Chr(Right(strKey, 5)) & Trim(Str(intProductID2Digit))
         End If
 
@@ -148,13 +148,13 @@ Public Class Tools
 
         If VerifyPassword() = True Then
             Dim objActKey As New Priritia.Licensing.ChkBitInfoKey, intMajor, intMinor As Integer
-            objActKey.strPassword = "--GALROZA--"
+            objActKey.strPassword = "--ARX--"
             If objActKey.VerifyLicenseKey(strResponseCode, intProductID2Digit, intMajor, intMinor) = False Then
                 Return False
             End If
             Dim objGeneral As New General
             Dim strReturn As String, intRVKID, intRMinor As Integer
-            objGeneral.strPassword = "--GALROZA--"
+            objGeneral.strPassword = "--ARX--"
             strReturn = objGeneral.ASCIIKey2Chr(Right(Me.CreateHWID, 5)) & objGeneral.ASCIIKey2Chr(Right(strActKey, 5)) & Trim(Str(intProductID2Digit))
             intRVKID = CInt(Val(Left(strReturn, 4)))
             intRMinor = CInt(Val(Right(strReturn, 2)))
@@ -170,7 +170,7 @@ Public Class Tools
     Private Function CreateHWID() As String
         If VerifyPassword() = True Then
             Dim objRegistry As New Priritia.IO.Registry.LocalMachine
-            objRegistry.strPassword = "--GALROZA--"
+            objRegistry.strPassword = "--ARX--"
             Dim strCpuName As String
             Dim i As Integer
             For i = 0 To 9
@@ -196,7 +196,7 @@ Public Class Tools
 
         If VerifyPassword() = True Then
             Dim objRegistry As New Priritia.IO.Registry.LocalMachine
-            objRegistry.strPassword = "--GALROZA--"
+            objRegistry.strPassword = "--ARX--"
             Dim objCrypt As New Strings.Encryption
             objCrypt.strClassPassword = "--GALROZA--"
             objCrypt.strEncryptionPassPhrase = "<encryption-passphrase>"
@@ -260,7 +260,7 @@ Public Class Tools
             Dim Network As New Communication
             Network.strClassPassword = "--GALROZA--"
             Dim Registry As New Priritia.IO.Registry.LocalMachine
-            Registry.strPassword = "--GALROZA--"
+            Registry.strPassword = "--ARX--"
             Dim Encrypt As New Strings.Encryption
             Encrypt.strClassPassword = "--GALROZA--"
             Encrypt.strEncryptionPassPhrase = "<encryption-passphrase>"
@@ -336,7 +336,7 @@ Public Class Tools
             Dim Network As New Communication
             Network.strClassPassword = "--GALROZA--"
             Dim Registry As New Priritia.IO.Registry.LocalMachine
-            Registry.strPassword = "--GALROZA--"
+            Registry.strPassword = "--ARX--"
             Dim Encrypt As New Strings.Encryption
             Encrypt.strClassPassword = "--GALROZA--"
             Encrypt.strEncryptionPassPhrase = "<encryption-passphrase>"
