@@ -11,6 +11,9 @@
 #   the vendor's web site (stubs/web over http on 127.0.0.1:80).
 # The vendor's host names resolve to 127.0.0.1. Mono keeps its registry and event log (one file
 # per entry) under $HOSTS_RUN. Usage: stubs/hosts.sh <command> [arguments]
+# The service control manager's table (stubs/System.ServiceProcess) is $SERVICE_TABLE, else
+# $HOSTS_RUN/services listing the engine (PELRINEX bin/POP3CNT.exe); services of the latter that
+# are still running at the end are stopped.
 set -u
 here=$(cd "$(dirname "$0")" && pwd)
 if [ -z "${HOSTS_INSIDE:-}" ]; then
@@ -29,6 +32,11 @@ printf '127.0.0.1 localhost %s\n::1 localhost\n' "$names" > "$run/hosts"
 echo "nameserver 127.0.0.53" > "$run/resolv.conf"
 mount --bind "$run/hosts" /etc/hosts
 mount --bind "$run/resolv.conf" /etc/resolv.conf
+
+if [ -z "${SERVICE_TABLE:-}" ]; then
+    export SERVICE_TABLE=$run/services
+    echo "PELRINEX $(dirname "$here")/bin/POP3CNT.exe" > "$SERVICE_TABLE"
+fi
 
 pids=()
 Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$run/display" >"$run/xvfb.log" 2>&1 &
@@ -88,6 +96,10 @@ export DISPLAY=:$(head -1 "$run/display")
 
 "$@"
 rc=$?
+for lock in "$run"/*.lock; do
+    pid=$(cat "$lock" 2>/dev/null) && grep -qa mono-service "/proc/$pid/cmdline" 2>/dev/null || continue
+    kill "$pid"; for i in $(seq 100); do [ -e "$lock" ] || break; sleep 0.1; done
+done
 kill "${pids[@]}" 2>/dev/null
 wait 2>/dev/null
 [ -n "${HOSTS_KEEP:-}" ] || rm -rf "$run"
