@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
 # The hosts the suite talks to, as stand-ins on this machine: runs a command in a private network
 # and mount namespace (its own loopback, /etc/hosts and resolv.conf), with
-#   an X display (Xvfb; DISPLAY is set),
+#   an X display (Xvfb; DISPLAY is set; -noreset, as a client that connects while the server
+#     resets after its last client left is never served),
 #   a POP3 server (Debian's dovecot-pop3d) on 127.0.0.1:110, users in $HOSTS_RUN/users
 #     ("name:{PLAIN}password:65534:65534::$HOSTS_RUN/mail/name::"), mail put in by
 #     $HOSTS_RUN/deliver <user> < message,
@@ -39,7 +40,7 @@ if [ -z "${SERVICE_TABLE:-}" ]; then
 fi
 
 pids=()
-Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$run/display" >"$run/xvfb.log" 2>&1 &
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp -noreset 3>"$run/display" >"$run/xvfb.log" 2>&1 &
 pids+=($!)
 
 touch "$run/users"
