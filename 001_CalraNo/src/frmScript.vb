@@ -231,7 +231,7 @@ Public Class frmScript
             Case "0" 'add as filtering script
                 Dim access As New Priritia.Scripting.Access
                 Dim strError As String
-                access.strPassword = "<SCRIPT_ACCESS_PASSWORD>"
+                access.strPassword = "--ARX--"
                 Select Case fileScript.variables.strScripts(intSelected, 1)
                     Case "0"
                         access.Language = "JScript"
