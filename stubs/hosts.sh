@@ -41,7 +41,10 @@ if [ -z "${SERVICE_TABLE:-}" ]; then
 fi
 
 pids=()
-Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp -noreset 3>"$run/display" >"$run/xvfb.log" 2>&1 &
+# The X socket folder and the display are this run's own, so that runs side by side don't meet.
+mount -t tmpfs tmpfs /tmp/.X11-unix
+echo 0 > "$run/display"
+Xvfb :0 -nolock -screen 0 1280x1024x24 -nolisten tcp -noreset >"$run/xvfb.log" 2>&1 &
 pids+=($!)
 
 touch "$run/users"
@@ -92,8 +95,7 @@ fi
 pids+=($!)
 
 for i in $(seq 100); do
-    [ -s "$run/display" ] && [ -S "$run/dovecot/login/pop3" ] 2>/dev/null && break
-    (exec 3<>/dev/tcp/127.0.0.1/110) 2>/dev/null && [ -s "$run/display" ] && break
+    [ -S /tmp/.X11-unix/X0 ] && (exec 3<>/dev/tcp/127.0.0.1/110) 2>/dev/null && break
     sleep 0.1
 done
 for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$SMTP_PORT) 2>/dev/null && break; sleep 0.1; done
