@@ -5,7 +5,7 @@ Public Class galrozaUpdate
     Public Function GetUpdates(ByVal strServer As String, ByVal intPort As Integer, ByVal strProductID As String, ByVal strAppLocation As String, ByRef strUpdateList() As String) As Boolean
         Dim objCom As New Communication
 
-        objCom.strClassPassword = "<CLASS_PASSWORD>" ' Pre-Installation Password
+        objCom.strClassPassword = "--GALROZA--" ' Pre-Installation Password
         Dim objTcpClient As New Net.Sockets.TcpClient
         objTcpClient.SendTimeout = 15000
         objTcpClient.ReceiveTimeout = 15000
@@ -73,7 +73,7 @@ Public Class galrozaUpdate
                 Dim minor As Integer
 
                 Try
-                    strUpdateVersion = FileVersionInfo.GetVersionInfo(strAppLocation & Trim(strUpdateList(c))).FileVersion
+                    strUpdateVersion = FileVersionInfo.GetVersionInfo((strAppLocation & Trim(strUpdateList(c))).Replace("\", System.IO.Path.DirectorySeparatorChar)).FileVersion ' Mono reads a version by its own separator only
                 Catch ex As Exception
                     strUpdateVersion = "0.0.0.0"
                 End Try
@@ -122,7 +122,7 @@ Public Class galrozaUpdate
     Public Function DoUpdates(ByVal strServer As String, ByVal intPort As Integer, ByVal strProductID As String, ByVal strAppLocation As String, ByVal strUpdateList() As String, Optional ByRef thisProgressbar As ProgressBar = Nothing) As Boolean
         Dim objCom As New Communication
 
-        objCom.strClassPassword = "<CLASS_PASSWORD>" ' Pre-Installation Password
+        objCom.strClassPassword = "--GALROZA--" ' Pre-Installation Password
 
         Dim objTcpClient As New Net.Sockets.TcpClient
         objTcpClient.SendTimeout = 15000
@@ -181,7 +181,7 @@ Public Class galrozaUpdate
 
 
                     Try
-                        strUpdateVersion = FileVersionInfo.GetVersionInfo(strAppLocation & Trim(strUpdateList(i))).FileVersion
+                        strUpdateVersion = FileVersionInfo.GetVersionInfo((strAppLocation & Trim(strUpdateList(i))).Replace("\", System.IO.Path.DirectorySeparatorChar)).FileVersion ' Mono reads a version by its own separator only
                     Catch ex As Exception
                         strUpdateVersion = "0.0.0.0"
                     End Try
