@@ -49,17 +49,25 @@ Namespace Global.Priritia.Process
             Return New Process With {.strName = strName}
         End Function
 
-        ''' <summary>Ends the program; True once it has ended.</summary>
+        ''' <summary>
+        ''' Ends the program; True once it has ended (within ten seconds), that is once it is no
+        ''' longer listed as that program. (Mono's WaitForExit may miss the end of a program it
+        ''' did not start.)
+        ''' </summary>
         Public Function Terminate(ByVal objProcess As Process) As Boolean
             Try
-                Dim objRunning As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessById(objProcess.intProcessID)
-                objRunning.Kill()
-                Return objRunning.WaitForExit(10000)
+                System.Diagnostics.Process.GetProcessById(objProcess.intProcessID).Kill()
             Catch ex As ArgumentException
                 Return True ' it had already ended
             Catch ex As Exception
                 Return False
             End Try
+            For intTry As Integer = 1 To 100
+                Enumerate()
+                If Find(objProcess.strName).intProcessID <> objProcess.intProcessID Then Return True
+                System.Threading.Thread.Sleep(100)
+            Next
+            Return False
         End Function
 
     End Class
