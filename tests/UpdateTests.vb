@@ -55,6 +55,10 @@ Public Class UpdateTests
             Next
             Assert.True(New galrozaUpdate().GetUpdates(Server, 4500, Product, app, found))
             Assert.Empty(found.Where(Function(s) Trim(s) <> ""))
+
+            ' A name that leads out of the folder is refused, and nothing is written there.
+            Assert.False(New galrozaUpdate().DoUpdates(Server, 4500, Product, app, {"../new.dll"}, Nothing))
+            Assert.False(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(app.TrimEnd("\"c)), "new.dll")))
         Finally
             updateServer.Kill()
             updateServer.WaitForExit()
@@ -67,20 +71,6 @@ Public Class UpdateTests
         Dim found() As String = Nothing
         Assert.True(New galrozaUpdate().GetUpdates(Server, 4500, Product, "/tmp/\", found))
         Assert.Null(found)
-    End Sub
-
-    <Fact>
-    Public Sub ApplyRefusesANameOutsideTheFolder()
-        Dim served As String = Nothing
-        Dim app = MakeFolders(served)
-        Dim updateServer = StartServer(served)
-        Try
-            Assert.False(New galrozaUpdate().DoUpdates(Server, 4500, Product, app, {"../new.dll"}, Nothing))
-            Assert.False(IO.File.Exists(IO.Path.Combine(IO.Path.GetDirectoryName(app.TrimEnd("\"c)), "new.dll")))
-        Finally
-            updateServer.Kill()
-            updateServer.WaitForExit()
-        End Try
     End Sub
 
     <Fact>

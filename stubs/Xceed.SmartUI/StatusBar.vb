@@ -7,30 +7,15 @@ Namespace Xceed.SmartUI.Controls.StatusBar
     Public Class SmartStatusBar
         Inherits StatusStrip
         Implements ISupportInitialize
-        Private ReadOnly colItems As SmartItemCollection
-        Private imgItems As ImageList
 
         Public Sub New(ByVal container As IContainer)
-            colItems = New SmartItemCollection(Me)
+            Items = New SmartItemCollection(Me)
             container.Add(Me)
         End Sub
 
         Public Shadows ReadOnly Property Items As SmartItemCollection
-            Get
-                Return colItems
-            End Get
-        End Property
-
+        ''' <summary>The items' images, by their ImageIndex; given to them at EndInit.</summary>
         Public Property ItemsImageList As ImageList
-            Get
-                Return imgItems
-            End Get
-            Set(ByVal value As ImageList)
-                imgItems = value
-                colItems.SetImageList(value)
-            End Set
-        End Property
-
         Public Property UIStyle As Global.Xceed.SmartUI.UIStyle.UIStyle
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -38,6 +23,7 @@ Namespace Xceed.SmartUI.Controls.StatusBar
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            Items.SetImageList(ItemsImageList)
             ResumeLayout()
         End Sub
     End Class

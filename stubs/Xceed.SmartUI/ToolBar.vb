@@ -6,40 +6,24 @@ Namespace Xceed.SmartUI.Controls.ToolBar
     Public Class SmartToolBar
         Inherits ToolStrip
         Implements ISupportInitialize
-        Private ReadOnly colItems As SmartItemCollection
-        Private imgItems As ImageList
 
         Public Sub New(ByVal container As IContainer)
             MyBase.New(New ToolStripItem() {})
-            colItems = New SmartItemCollection(Me)
+            Items = New SmartItemCollection(Me)
             container.Add(Me)
         End Sub
 
         Public Shadows ReadOnly Property Items As SmartItemCollection
-            Get
-                Return colItems
-            End Get
-        End Property
-
+        ''' <summary>The items' images, by their ImageIndex; given to them at EndInit.</summary>
         Public Property ItemsImageList As ImageList
-            Get
-                Return imgItems
-            End Get
-            Set(ByVal value As ImageList)
-                imgItems = value
-                colItems.SetImageList(value)
-            End Set
-        End Property
-
         Public Property UIStyle As Global.Xceed.SmartUI.UIStyle.UIStyle
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
             SuspendLayout()
         End Sub
 
-        ''' <summary>Gives the image list also to the drop-downs filled after it was set.</summary>
         Public Sub EndInit() Implements ISupportInitialize.EndInit
-            colItems.SetImageList(imgItems)
+            Items.SetImageList(ItemsImageList)
             ResumeLayout()
         End Sub
     End Class
