@@ -12,7 +12,8 @@
 #   the vendor's web site (stubs/web over http on 127.0.0.1:80),
 #   the activation server (stubs/activation.py, refuses always) on 127.0.0.1:4000, 443, 21, 119.
 # The vendor's host names resolve to 127.0.0.1. Mono keeps its registry and event log (one file
-# per entry) under $HOSTS_RUN. Usage: stubs/hosts.sh <command> [arguments]
+# per entry) under $HOSTS_RUN, HKEY_CURRENT_USER in its home ($HOME is $HOSTS_RUN/home).
+# Usage: stubs/hosts.sh <command> [arguments]
 # The service control manager's table (stubs/System.ServiceProcess) is $SERVICE_TABLE, else
 # $HOSTS_RUN/services listing the engine (PELRINEX bin/POP3CNT.exe); services of the latter that
 # are still running at the end are stopped.
@@ -26,6 +27,8 @@ run=$(mktemp -d /tmp/hosts.XXXXXX)
 chmod 755 "$run"
 export HOSTS_RUN=$run SMTP_PORT=${SMTP_PORT:-2525} MONO_IOMAP=all
 export MONO_REGISTRY_PATH=$run/registry MONO_EVENTLOG_TYPE=local:$run/eventlog
+# Mono keeps HKEY_CURRENT_USER in $HOME/.mono/registry: a home of the run's own.
+export HOME=$run/home && mkdir -p "$HOME"
 mkdir -p "$run/registry" "$run/eventlog" "$run/smtp" "$run/mail"
 chown 65534:65534 "$run/mail"
 
