@@ -265,7 +265,7 @@ Public Class FileAccess
 
         Dim boolResult = TextFile.Read(strPath, "", strFileName, strArray, -1)
 
-        ' Keeps the buffer at 101 slots whatever length the read left, so indexes up to 95 stay
+        ' Keeps the buffer at 101 slots whatever length the read left, so indexes up to 100 stay
         ' addressable.
         ReDim Preserve strArray(100)
 
@@ -313,20 +313,20 @@ Public Class FileAccess
             ' Any value above 1 is divided by 10^15, so 500000000000000 becomes 0.5. Values of 1
             ' or less are kept. A value that will not convert to Double throws, leaving it and the
             ' later times in this block as they were.
-            Schedule.LongStartWeekday = Security.Decrypt(strArray(80))
+            Schedule.LongStartWeekday = Security.Decrypt(strArray(96))
             If Schedule.LongStartWeekday > 1 Then Schedule.LongStartWeekday = Schedule.LongStartWeekday / 1000000000000000
-            Schedule.LongEndWeekday = Security.Decrypt(strArray(81))
+            Schedule.LongEndWeekday = Security.Decrypt(strArray(97))
             If Schedule.LongEndWeekday > 1 Then Schedule.LongEndWeekday = Schedule.LongEndWeekday / 1000000000000000
-            Schedule.LongStartWeekend = Security.Decrypt(strArray(82))
+            Schedule.LongStartWeekend = Security.Decrypt(strArray(98))
             If Schedule.LongStartWeekend > 1 Then Schedule.LongStartWeekend = Schedule.LongStartWeekend / 1000000000000000
-            Schedule.LongEndWeekend = Security.Decrypt(strArray(83))
+            Schedule.LongEndWeekend = Security.Decrypt(strArray(99))
             If Schedule.LongEndWeekend > 1 Then Schedule.LongEndWeekend = Schedule.LongEndWeekend / 1000000000000000
 
         Catch ex As Exception
 
         End Try
 
-        If Trim(Security.Decrypt(strArray(84))) = "" Or Trim(Security.Decrypt(strArray(84))) = "0" Then
+        If Trim(Security.Decrypt(strArray(100))) = "" Or Trim(Security.Decrypt(strArray(100))) = "0" Then
             Schedule.boolTimeEnabled = False
         Else
             Schedule.boolTimeEnabled = True
@@ -465,14 +465,14 @@ Public Class FileAccess
             End If
         Next
 
-        strArray(80) = Security.Encrypt(Trim(Str(Schedule.LongStartWeekday)))
-        strArray(81) = Security.Encrypt(Trim(Str(Schedule.LongEndWeekday)))
-        strArray(82) = Security.Encrypt(Trim(Str(Schedule.LongStartWeekend)))
-        strArray(83) = Security.Encrypt(Trim(Str(Schedule.LongEndWeekend)))
+        strArray(96) = Security.Encrypt(Trim(Str(Schedule.LongStartWeekday)))
+        strArray(97) = Security.Encrypt(Trim(Str(Schedule.LongEndWeekday)))
+        strArray(98) = Security.Encrypt(Trim(Str(Schedule.LongStartWeekend)))
+        strArray(99) = Security.Encrypt(Trim(Str(Schedule.LongEndWeekend)))
         If Schedule.boolTimeEnabled = True Then
-            strArray(84) = Security.Encrypt("1")
+            strArray(100) = Security.Encrypt("1")
         Else
-            strArray(84) = Security.Encrypt("0")
+            strArray(100) = Security.Encrypt("0")
         End If
 
         strArray(30) = Security.Encrypt(Licensing.Owner)
