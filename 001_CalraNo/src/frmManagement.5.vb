@@ -328,12 +328,14 @@ Partial Friend Class frmManagement
             End If
         End If
 		
+        Dim GalrozaReg As New Priritia.IO.Registry.CurrentUser
+        GalrozaReg.strPassword = "--ARX--"
         If xmnuToolsAutoSave.Checked = True Then
-            SaveSetting("PELRINEX", "Interface", "AutoSave", "1")
+            GalrozaReg.Write("Software\\Priritia & Associates\\GALROZA POP3 Connector\\Interface\\", "AutoSave", "1")
         Else
-            SaveSetting("PELRINEX", "Interface", "AutoSave", "0")
+            GalrozaReg.Write("Software\\Priritia & Associates\\GALROZA POP3 Connector\\Interface\\", "AutoSave", "0")
         End If
-        SaveSetting("PELRINEX", "Interface", "LVMode", localListView.View)
+        GalrozaReg.Write("Software\\Priritia & Associates\\GALROZA POP3 Connector\\Interface\\", "LVMode", CStr(CInt(localListView.View)))
 
     End Sub
 
@@ -411,6 +413,9 @@ Partial Friend Class frmManagement
                 'set send rules to null
                 FileRulesSend.strRules(RuleIndex).strOrgEmail = ""
                 FileRulesSend.strRules(RuleIndex).strNewEmail = ""
+                'the later rules move up a row, as Write stops at the first empty row
+                Array.Copy(FileRulesSend.strRules, RuleIndex + 1, FileRulesSend.strRules, RuleIndex, FileRulesSend.strRules.Length - RuleIndex - 1)
+                FileRulesSend.strRules(FileRulesSend.strRules.Length - 1) = Nothing
                 'save
                 If FileRulesSend.Write(AppPath, strRuleSendFile) = False Then
                     xstatusbarLocal.Items(0).Text = "Unable to save rules."
@@ -427,6 +432,9 @@ Partial Friend Class frmManagement
                 'set send rules to null
                 FileRulesRcpt.strRules(RuleIndex).strOrgEmail = ""
                 FileRulesRcpt.strRules(RuleIndex).strNewEmail = ""
+                'the later rules move up a row, as Write stops at the first empty row
+                Array.Copy(FileRulesRcpt.strRules, RuleIndex + 1, FileRulesRcpt.strRules, RuleIndex, FileRulesRcpt.strRules.Length - RuleIndex - 1)
+                FileRulesRcpt.strRules(FileRulesRcpt.strRules.Length - 1) = Nothing
                 'save
                 If FileRulesRcpt.Write(AppPath, strRuleRcptFile) = False Then
                     xstatusbarLocal.Items(0).Text = "Unable to save."

@@ -130,7 +130,7 @@ ErrorHandler:
 		txtPort.Text = FileMain.SMTPAlerts.strPort
 		txtUsername.Text = FileMain.SMTPAlerts.strUsername
 		txtPassword.Text = FileMain.SMTPAlerts.strPassword
-		chkSMTPAuth.Checked = FileMain.SMTPRouting.boolAuthentication
+		chkSMTPAuth.Checked = FileMain.SMTPAlerts.boolAuthentication
 	End Sub
 	
 	Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
@@ -146,7 +146,7 @@ ErrorHandler:
 			' The username and password are stored as typed, without trimming.
 			FileMain.SMTPAlerts.strUsername = txtUsername.Text
 			FileMain.SMTPAlerts.strPassword = txtPassword.Text
-			FileMain.SMTPRouting.boolAuthentication = chkSMTPAuth.Checked
+			FileMain.SMTPAlerts.boolAuthentication = chkSMTPAuth.Checked
 			' This flag is set only on a successful save. Cancel leaves it unchanged.
 			boolChangesMade = True
 			Me.Close()
