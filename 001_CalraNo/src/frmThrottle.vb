@@ -15,8 +15,8 @@ Friend Class frmThrottle
 		txtAmount.Enabled = False
 		TrackBar.Enabled = False
 		
-		' A stored count outside 1 to 100000 falls back to the slider maximum.
-		If CLng(FileMain.Variables.strThrottleCount) < TrackBar.Minimum Or CLng(FileMain.Variables.strThrottleCount) > TrackBar.Maximum Then
+		' A stored count outside 1 to 100000, or none yet, falls back to the slider maximum.
+		If Val(FileMain.Variables.strThrottleCount) < TrackBar.Minimum Or Val(FileMain.Variables.strThrottleCount) > TrackBar.Maximum Then
 			
 			TrackBar.Value = TrackBar.Maximum
 			
