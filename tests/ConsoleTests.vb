@@ -13,9 +13,9 @@ Public Class ConsoleTests
         Return MainMod.AppPath
     End Function
 
-    Private Shared Sub Handler(form As Object, name As String, ParamArray args() As Object)
-        form.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
-    End Sub
+    Private Shared Function Handler(form As Object, name As String, ParamArray args() As Object) As Object
+        Return form.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form, args)
+    End Function
 
     <Fact>
     Public Sub TrialShows30DaysOnAFreshFolderAndExpiresAfter31()
@@ -36,6 +36,113 @@ Public Class ConsoleTests
         Dim saved As New FileAccess
         saved.Read(appPath)
         Assert.Equal("1", saved.Licensing.ExpiredProduct)
+    End Sub
+
+    <Fact>
+    Public Sub AccountsAddedThenMovedDownAreSavedInTheirNewOrder()
+        Dim appPath = NewAppPath()
+        MainMod.frmManage.localListView.Items.Clear()
+        For Each name In {"Sales", "Support"}
+            Using account As New frmPOPSettings
+                account.txtAccountName.Text = name
+                account.txtServer.Text = "127.0.0.1"
+                account.txtUserName.Text = LCase(name)
+                account.txtPassword.Text = "pw"
+                account.txtPassword2.Text = "pw"
+                account.txtRemoteUserDomain.Text = LCase(name) & "@local.test"
+                Handler(account, "OKBut_Click", account, EventArgs.Empty)
+            End Using
+        Next
+        ' Accounts > Move Down with Sales selected (SelectedItems counts once the list has a handle).
+        Assert.NotEqual(IntPtr.Zero, MainMod.frmManage.localListView.Handle)
+        MainMod.frmManage.localListView.Items(0).Selected = True
+        Handler(MainMod.frmManage, "AccountMoveDown")
+        Assert.True(MainMod.FileMain.Write(appPath))
+        Dim saved As New FileAccess
+        Assert.True(saved.Read(appPath))
+        Assert.Equal({"Support", "Sales"}, saved.POPaccounts.Take(2).Select(Function(a) a.AccountName))
+        Assert.True(saved.POPaccounts(2).AccountName = "")
+        Assert.Equal("sales@local.test", saved.POPaccounts(1).LocalUserEmail)
+        Assert.Equal("pw", saved.POPaccounts(1).Password)
+    End Sub
+
+    <Fact>
+    Public Sub UndeliverableMailAndInternetCheckSaveTheirSlots()
+        Dim appPath = NewAppPath()
+        MainMod.FileMain.Read(appPath)
+        Using undeliverable As New frmUndeliverable
+            undeliverable.txtPostMaster.Text = "postmaster@local.test"
+            undeliverable.chkSystemAdmin.Checked = True
+            Handler(undeliverable, "OKButton_Click", undeliverable, EventArgs.Empty)
+        End Using
+        Using internet As New frmInternetCheck
+            Handler(internet, "frmInternetCheck_Load", internet, EventArgs.Empty)
+            Assert.True(internet.chkInternet.Checked) ' "0", the default: check before each query
+            internet.chkInternet.Checked = False
+            Handler(internet, "OKButton_Click", internet, EventArgs.Empty)
+        End Using
+        Assert.True(MainMod.FileMain.Write(appPath))
+        Dim saved As New FileAccess
+        saved.Read(appPath)
+        Assert.Equal("postmaster@local.test", saved.Variables.PostMaster)
+        Assert.Equal("1", saved.Variables.chkSystemAdmin)
+        Assert.Equal("1", saved.Variables.chkInternet)
+    End Sub
+
+    <Fact>
+    Public Sub MessageThrottlingOpensOnAFreshFolderAndSavesItsCount()
+        NewAppPath()
+        Using throttle As New frmThrottle
+            Handler(throttle, "frmLogMode_Load", throttle, EventArgs.Empty)
+            Assert.Equal("100000", throttle.txtAmount.Text) ' no count saved yet: the slider maximum
+            throttle.chkEnabled.Checked = True
+            throttle.txtAmount.Text = "25"
+            Handler(throttle, "OKButton_Click", throttle, EventArgs.Empty)
+        End Using
+        Assert.True(MainMod.FileMain.Variables.boolThrottleEnabled)
+        Assert.Equal("25", MainMod.FileMain.Variables.strThrottleCount)
+    End Sub
+
+    <Fact>
+    Public Sub KeywordFilterSavesItsListAndResponse()
+        Dim appPath = NewAppPath()
+        Using keywords As New frmASKeywords
+            keywords.chkKeywordEnabled.Checked = True
+            keywords.txtNewItem.Text = "casino.test"
+            Handler(keywords, "cmdAdd_Click", keywords, EventArgs.Empty)
+            keywords.OptionFail2.Checked = True
+            Handler(keywords, "OKButton_Click", keywords, EventArgs.Empty)
+        End Using
+        Dim saved As New FilterKeywords
+        Assert.True(saved.Read(appPath))
+        Assert.True(saved.variables.boolEnabled)
+        Assert.Equal(2, saved.variables.intResponse)
+        Assert.Equal("casino.test", saved.variables.strDomains(20))
+    End Sub
+
+    <Fact>
+    Public Sub ResendDeliversAStoredMessageAndTakesItOutOfTheStore()
+        Dim appPath = NewAppPath()
+        MainMod.FileMain.Read(appPath)
+        MainMod.FileMain.SMTPRouting.strServername = "127.0.0.1"
+        MainMod.FileMain.SMTPRouting.strPort = Environment.GetEnvironmentVariable("SMTP_PORT")
+        ' As the engine stores a message it failed to send (023 RouteMail).
+        Dim store As New Priritia.Messaging.MessageStore With {.strClassPassword = "--GALROZA--"}
+        Dim subject = "stored " & Guid.NewGuid.ToString("N")
+        store.AMI.strFromAddress = "ann@x.test"
+        store.AMI.strToAddresses = {"bob@y.test"}
+        store.AMI.strStatus = "Send Failed"
+        Dim id As String = ""
+        Assert.True(store.WriteMSG("Subject: " & subject & vbCrLf & vbCrLf & "body", id))
+        Using console As New frmManagement
+            Assert.True(CBool(Handler(console, "Resend", id)))
+        End Using
+        Dim strArray() As String = Nothing
+        store.GenerateMessageArray(strArray)
+        Assert.DoesNotContain(id, strArray)
+        Dim sent = IO.Directory.GetFiles(IO.Path.Combine(Environment.GetEnvironmentVariable("HOSTS_RUN"), "smtp")).
+            Select(Function(f) IO.File.ReadAllText(f)).Single(Function(m) m.Contains(subject))
+        Assert.Contains("X-Envelope-To: bob@y.test", sent)
     End Sub
 
     <Fact>
