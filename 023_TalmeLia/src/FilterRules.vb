@@ -100,7 +100,7 @@ Public Class FilterRules
         'Need to do a copy of the Header to Do the Filtering and pass a copy back to the User
         Dim NewHeader As Priritia.Messaging.HeaderReader.Header
         Dim newHeaderReader As New Priritia.Messaging.HeaderReader
-        newHeaderReader.strClassPassword = "--ARX--"
+        newHeaderReader.strClassPassword = "--GALROZA--"
 
         If newHeaderReader.Copy(Header, NewHeader) Then
             boolReturn = isFiltered2(strASAddresslocal, strMsg, strReason, NewHeader, Header, strRemoteUsers, svc, XMLReports, boolDeleteMsg)
@@ -131,11 +131,11 @@ Public Class FilterRules
         If Not VerifyPassword() Then Exit Function
 
         Dim idx As Integer
-        Dim iKey As Priritia.Strings.arxAsciiDec
+        Dim iKey As Priritia.Strings.galrozaAsciiDec
         Dim iString As New Priritia.Strings.Functions
         Dim FilterHeader As New Priritia.Messaging.HeaderReader
-        FilterHeader.strClassPassword = "--ARX--"
-        Dim iBase64 As Priritia.Strings.arxBase64
+        FilterHeader.strClassPassword = "--GALROZA--"
+        Dim iBase64 As Priritia.Strings.galrozaBase64
 
         'First make the message universal for each filter. This includes fixing
         'the email addresses, removing headers, msg bodies, and white space
@@ -147,8 +147,8 @@ Public Class FilterRules
         Header.strTo = iString.FixEmailAddress(Header.strTo, False)
 
         If InStr(Header.strContentTransferEncoding, "base64", CompareMethod.Text) > 0 Then
-            iBase64 = New Priritia.Strings.arxBase64
-            iBase64.strClassPassword = "--ARX--"
+            iBase64 = New Priritia.Strings.galrozaBase64
+            iBase64.strClassPassword = "--GALROZA--"
             'get the header and the body. will then have just the base64 body
             strMsg = FilterHeader.GrabHeader(strMsg) + iBase64.Decode(FilterHeader.GrabMessageBody(strMsg).Trim)
         End If
@@ -377,8 +377,8 @@ Public Class FilterRules
         End If
 
         'Decode the message and then move on to the next step
-        iKey = New Priritia.Strings.arxAsciiDec
-        iKey.strClassPassword = "--ARX--"
+        iKey = New Priritia.Strings.galrozaAsciiDec
+        iKey.strClassPassword = "--GALROZA--"
         strMsg = iKey.DecodeDec(strMsg)
         strMsg = iKey.DecodeHex(strMsg)
 
@@ -785,7 +785,7 @@ Public Class FilterRules
         If Not VerifyPassword() Then Exit Function
         If Not FileSubject.variables.boolEnabled Then Return False
         Dim newHeaderReader As New Priritia.Messaging.HeaderReader
-        newHeaderReader.strClassPassword = "--ARX--"
+        newHeaderReader.strClassPassword = "--GALROZA--"
         isSubject = CheckSubject(Header.strSubject, strReason)
     End Function
 
@@ -914,7 +914,7 @@ Public Class FilterRules
     Private Function isTranslationalFound(ByVal strMsg As String, ByRef strReason As String, ByVal Header As Priritia.Messaging.HeaderReader.Header) As Boolean
         ' Scan the Message Body for any Filterable Keywords
         If Not VerifyPassword() Then Exit Function
-        Dim decTrans As Priritia.Strings.arxAsciiDec
+        Dim decTrans As Priritia.Strings.galrozaAsciiDec
 
         If Not FileTrans.variables.boolEnabled Then Return False
         Dim iFilter As New Priritia.Strings.Functions
@@ -981,8 +981,8 @@ Public Class FilterRules
         Catch ex As Exception
         End Try
 
-        decTrans = New Priritia.Strings.arxAsciiDec
-        decTrans.strClassPassword = "--ARX--"
+        decTrans = New Priritia.Strings.galrozaAsciiDec
+        decTrans.strClassPassword = "--GALROZA--"
         strMsg = decTrans.DecodeDec(strMsg)
         strMsg = decTrans.DecodeHex(strMsg)
         If strMsg.Length <= 20000 Then

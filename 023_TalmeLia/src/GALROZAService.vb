@@ -19,7 +19,13 @@ Public Class GALROZAService
         If System.Diagnostics.EventLog.SourceExists(theEventLog1) = False Then
             System.Diagnostics.EventLog.CreateEventSource(theEventLog1, theCat1)
         End If
-        MainMod.Filter.strClassPassword = "CLASS_PASSWORD_PLACEHOLDER"
+        ' ProjectInstaller creates the counters' category at setup; where it has not run, the service creates it.
+        If Not PerformanceCounterCategory.Exists(pcntMailRouted.CategoryName) Then
+            With New ProjectInstaller().PerformanceCounterInstaller1
+                PerformanceCounterCategory.Create(.CategoryName, .CategoryHelp, .CategoryType, .Counters)
+            End With
+        End If
+        MainMod.Filter.strClassPassword = "--ARX--"
     End Sub
 
     'Service overrides dispose to clean up the component list.
@@ -393,7 +399,7 @@ Public Class GALROZAService
                                 End Try
                                 If MainMod.FileMain.Variables.boolAlertService Then
                                     Dim objMail As New Priritia.Messaging.SMTPMail
-                                    objMail.strClassPassword = "CLASS_PASSWORD_PLACEHOLDER"
+                                    objMail.strClassPassword = "--GALROZA--"
                                     strTmp += "FROM: " & MainMod.FileMain.Variables.PostMaster & vbCrLf
                                     strTmp += "TO: " & Trim(MainMod.FileMain.Variables.strAlertEmail) & vbCrLf
                                     strTmp += "SUBJECT: Service Failure Alert!" & vbCrLf
@@ -471,7 +477,7 @@ Public Class GALROZAService
             If MainMod.FileMain.Variables.boolAlertService Then
                 Try
                     Dim objMail As New Priritia.Messaging.SMTPMail
-                    objMail.strClassPassword = "CLASS_PASSWORD_PLACEHOLDER"
+                    objMail.strClassPassword = "--GALROZA--"
                     strTmp += "FROM: " & MainMod.FileMain.Variables.PostMaster & vbCrLf
                     strTmp += "TO: " & Trim(MainMod.FileMain.Variables.strAlertEmail) & vbCrLf
                     strTmp += "SUBJECT: Service Failure Alert!" & vbCrLf
@@ -643,7 +649,7 @@ Public Class GALROZAService
                         .POPaccounts(intCount).intFailures += 1
                         If (.POPaccounts(intCount).intFailures Mod 5 = 0) And (MainMod.FileMain.Variables.boolAlertMailbox) Then
                             Dim objMail As New Priritia.Messaging.SMTPMail
-                            objMail.strClassPassword = "CLASS_PASSWORD_PLACEHOLDER"
+                            objMail.strClassPassword = "--GALROZA--"
                             strTmp = "FROM: " & MainMod.FileMain.Variables.PostMaster & vbCrLf
                             strTmp += "TO: " & Trim(MainMod.FileMain.Variables.strAlertEmail) & vbCrLf
                             strTmp += "SUBJECT: GALROZA POP3 Connector Mailbox Delivery Alert!" & vbCrLf
@@ -828,7 +834,7 @@ Public Class GALROZAService
         Dim strError As String
 
         Dim strFeaturecode As String = "Pop_Connector_V4"
-        Key.strPassword = "CLASS_PASSWORD_PLACEHOLDER"
+        Key.strPassword = "--GALROZA--"
         If Key.SameHardwareFile(strFeaturecode, "") = False Then
             Try
                 localEventLog.WriteEntry("Hardware changes detected, You will need to reactivate this software.", EventLogEntryType.Error, 9906)

@@ -41,8 +41,8 @@ Public Class RouteMail
         Dim POPMail As New POPMail
         Dim HeaderReader As New HeaderReader
         Dim mailHeader As New Header, mailHeader2 As New Header
-        POPMail.strClassPassword = "--ARX--"
-        HeaderReader.strClassPassword = "--ARX--"
+        POPMail.strClassPassword = "--GALROZA--"
+        HeaderReader.strClassPassword = "--GALROZA--"
 
         Dim strError As String = ""
         Dim strResponse As String = ""
@@ -354,7 +354,7 @@ Public Class RouteMail
 
                         If boolReroute = True Then
                             Dim NoSend As New ReturnMail
-                            NoSend.strClassPassword = "--ARX--"
+                            NoSend.strClassPassword = "--GALROZA--"
                             ' The bounce carries the original headers from mailHeader, without the
                             ' added Received or Filtered lines. It goes from PostMaster to the
                             ' original sender through the routing SMTP server.
@@ -575,11 +575,11 @@ ResetVariables:
         'variable declarations
         Dim SMTPMail As New SMTPMail
         Dim strSMTPFrom As String
-        SMTPMail.strClassPassword = "--ARX--"
-        Dim arxBase64 As New Priritia.Strings.arxBase64
+        SMTPMail.strClassPassword = "--GALROZA--"
+        Dim arxBase64 As New Priritia.Strings.galrozaBase64
         Dim intNumber As Integer
         Dim mystore As Priritia.Messaging.MessageStore
-        arxBase64.strClassPassword = "--ARX--"
+        arxBase64.strClassPassword = "--GALROZA--"
 
         If SMTPMail.Logon(MailServerName, MailServerPort, intSMTPTimeOut, strError) = False Then
             Try : System.Diagnostics.EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Warning, 7000) : Catch : End Try
@@ -632,7 +632,7 @@ ResetVariables:
         If SMTPMail.isCode("250", SMTPMail.RetrieveData(30, ""), True, strError) = False Then
             'Messages are sent to the badly routed messages area for inspection by a qualified administrator.
             mystore = New Priritia.Messaging.MessageStore
-            mystore.strClassPassword = "--ARX--"
+            mystore.strClassPassword = "--GALROZA--"
             mystore.AMI.strFromAddress = FromEmailAddress
             ReDim mystore.AMI.strToAddresses(strMultiAddress.GetLength(0) - 1)
             For intAssign As Integer = 0 To strMultiAddress.GetLength(0) - 1
@@ -654,7 +654,7 @@ ResetVariables:
                 If SMTPMail.isCode("250", SMTPMail.RetrieveData(30, ""), True, strError) = False Then
                     'Handle a bad destination
                     mystore = New Priritia.Messaging.MessageStore
-                    mystore.strClassPassword = "--ARX--"
+                    mystore.strClassPassword = "--GALROZA--"
                     mystore.AMI.strFromAddress = FromEmailAddress
                     ReDim mystore.AMI.strToAddresses(strMultiAddress.GetLength(0) - 1)
                     For intAssign As Integer = 0 To strMultiAddress.GetLength(0) - 1
@@ -677,7 +677,7 @@ ResetVariables:
                         If SMTPMail.isCode("250", SMTPMail.RetrieveData(30, ""), True, strError) = False Then
                             'Handle a bad destination
                             mystore = New Priritia.Messaging.MessageStore
-                            mystore.strClassPassword = "--ARX--"
+                            mystore.strClassPassword = "--GALROZA--"
                             mystore.AMI.strFromAddress = FromEmailAddress
                             ReDim mystore.AMI.strToAddresses(strMultiAddress.GetLength(0) - 1)
                             For intAssign As Integer = 0 To strMultiAddress.GetLength(0) - 1
@@ -697,7 +697,7 @@ ResetVariables:
                 ' check with no RCPT sent.
                 If intNumber = 0 Then
                     mystore = New Priritia.Messaging.MessageStore
-                    mystore.strClassPassword = "--ARX--"
+                    mystore.strClassPassword = "--GALROZA--"
                     mystore.AMI.strFromAddress = FromEmailAddress
                     ReDim mystore.AMI.strToAddresses(strMultiAddress.GetLength(0) - 1)
                     For intAssign As Integer = 0 To strMultiAddress.GetLength(0) - 1
@@ -733,7 +733,7 @@ ResetVariables:
                 'handle a bad message.
 
                 mystore = New Priritia.Messaging.MessageStore
-                mystore.strClassPassword = "--ARX--"
+                mystore.strClassPassword = "--GALROZA--"
                 mystore.AMI.strFromAddress = FromEmailAddress
                 ReDim mystore.AMI.strToAddresses(strMultiAddress.GetLength(0) - 1)
                 For intAssign As Integer = 0 To strMultiAddress.GetLength(0) - 1
