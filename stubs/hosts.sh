@@ -60,7 +60,14 @@ userdb {
 EOF
 dovecot -F -c "$run/dovecot.conf" >>"$run/dovecot.log" 2>&1 &
 pids+=($!)
-printf '#!/bin/sh\nexec /usr/lib/dovecot/dovecot-lda -c %s -d "$1"\n' "$run/dovecot.conf" > "$run/deliver"
+# dovecot reads the users file at most once a second, so a user added within that second is
+# unknown (exit 67) for a moment: try again for up to 3 seconds.
+cat > "$run/deliver" <<EOF
+#!/bin/sh
+m=\$(mktemp); cat > "\$m"
+for i in \$(seq 30); do /usr/lib/dovecot/dovecot-lda -c $run/dovecot.conf -d "\$1" < "\$m"; rc=\$?; [ \$rc = 67 ] || break; sleep 0.1; done
+rm -f "\$m"; exit \$rc
+EOF
 chmod +x "$run/deliver"
 
 /usr/bin/python3 "$here/smtp.py" 127.0.0.1 "$SMTP_PORT" "$run/smtp" >"$run/smtp.log" 2>&1 &
