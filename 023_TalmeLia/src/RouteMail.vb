@@ -289,7 +289,7 @@ Public Class RouteMail
                             'filtering
                             If Filter.FileProperties.variables.boolEnabled = True Then
                                 boolHold = False
-                                If Filter.isFiltered(Filter.FileProperties.variables.strSpamAddress, strComposite, strReturnPathSpam, strRemoteUsers, mailHeader, mySvc, boolHold) = True Then
+                                If Filter.isFiltered(Filter.FileProperties.variables.strSpamAddress, strComposite, strReturnPathSpam, strRemoteUsers, mailHeader2, mySvc, boolHold) = True Then
                                     If FileMain.Variables.strLogMode >= "4" Then
                                         Try : mySvc.localEventLog.WriteEntry("Message " & Trim(Str(i)) & " was filtered.", EventLogEntryType.Information, 8012) : Catch : End Try
                                     End If
