@@ -709,7 +709,6 @@ Public Class FilterRules
             Dim hostem As System.Net.IPHostEntry
             hostem = New System.Net.IPHostEntry
             hostem = System.Net.Dns.Resolve("place4porn.net.in.dnsbl.org")
-            DNSBlackListLookup = CBool(strSpamAddress)
             hostem = Nothing
         Catch ex As Exception
             Return False
@@ -721,7 +720,7 @@ Public Class FilterRules
             Dim hostem As System.Net.IPHostEntry
             hostem = New System.Net.IPHostEntry
             hostem = System.Net.Dns.Resolve(Trim(Mid(strEmailAddress, InStr(1, strEmailAddress, "@", CompareMethod.Text) + 1)) + ".in.dnsbl.org")
-            DNSBlackListLookup = True
+            Return True
             hostem = Nothing
         Catch ex As Exception
             Return False
