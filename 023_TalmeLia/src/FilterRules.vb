@@ -735,7 +735,7 @@ Public Class FilterRules
             If Trim(FileDNS.variables.strDomains(idxDOM + 20)) = "" Then
                 Return False
             End If
-            If InStr(1, UCase(Trim(strDomain)), UCase(Trim(FileDNS.variables.strDomains(idxDOM))), CompareMethod.Text) > 0 Then
+            If InStr(1, UCase(Trim(strDomain)), UCase(Trim(FileDNS.variables.strDomains(idxDOM + 20))), CompareMethod.Text) > 0 Then
                 Return True
             End If
         Next
@@ -749,7 +749,7 @@ Public Class FilterRules
             If Trim(FileDNSBlack.variables.strDomains(idxDOM + 20)) = "" Then
                 Return False
             End If
-            If InStr(1, UCase(Trim(strDomain)), UCase(Trim(FileDNSBlack.variables.strDomains(idxDOM))), CompareMethod.Text) > 0 Then
+            If InStr(1, UCase(Trim(strDomain)), UCase(Trim(FileDNSBlack.variables.strDomains(idxDOM + 20))), CompareMethod.Text) > 0 Then
                 Return True
             End If
         Next
