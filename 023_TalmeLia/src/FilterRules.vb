@@ -105,10 +105,10 @@ Public Class FilterRules
         If newHeaderReader.Copy(Header, NewHeader) Then
             boolReturn = isFiltered2(strASAddresslocal, strMsg, strReason, NewHeader, Header, strRemoteUsers, svc, XMLReports, boolDeleteMsg)
             If boolReturn Then
-                XMLReports(20).longNumNumerator = XMLReports(10).longNumNumerator + 1
-                XMLReports(20).longNumDenominator = XMLReports(10).longNumDenominator + 1
+                XMLReports(20).longNumNumerator = XMLReports(20).longNumNumerator + 1
+                XMLReports(20).longNumDenominator = XMLReports(20).longNumDenominator + 1
             Else
-                XMLReports(20).longNumDenominator = XMLReports(10).longNumDenominator + 1
+                XMLReports(20).longNumDenominator = XMLReports(20).longNumDenominator + 1
             End If
             Dim intLoop As Integer
             For intLoop = 0 To XMLReports.Length - 1
