@@ -896,8 +896,7 @@ Namespace Priritia.Messaging
                 End If
 
                 Dim objFunctions As Functions
-                ' Reset here, so any array the caller passed in is dropped.
-                strAddresses = Nothing
+                ' Added to the addresses the caller passes in (the engine asks once per remote domain).
                 If Not strValues Is Nothing Then
 
                     Dim i As Integer
