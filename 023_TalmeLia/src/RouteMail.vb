@@ -304,7 +304,7 @@ Public Class RouteMail
                                         If POPMail.SendData("dele " & Trim(Str(i)) & vbCrLf, strError) = True Then
 
                                             'successfully sent command
-                                            If POPMail.isCode(POPMail.RetrieveData(False, 30, "", False), "+OK", True, strError) = False Then
+                                            If POPMail.isCode("+OK", POPMail.RetrieveData(False, 30, "", False), True, strError) = False Then
                                                 Try : mySvc.localEventLog.WriteEntry(strError, EventLogEntryType.Error, 8013) : Catch : End Try
                                                 GoTo Falsity
                                             Else
@@ -371,7 +371,7 @@ Public Class RouteMail
                             If boolKeepMail = False Then
                                 If POPMail.SendData("dele " & Trim(Str(i)) & vbCrLf, strError) = True Then
                                     'successfully sent command
-                                    If POPMail.isCode(POPMail.RetrieveData(False, 30, "", False), "+OK", True, strError) = False Then
+                                    If POPMail.isCode("+OK", POPMail.RetrieveData(False, 30, "", False), True, strError) = False Then
                                         Try : mySvc.localEventLog.WriteEntry(strError, EventLogEntryType.Error, 8020) : Catch : End Try
                                         GoTo Falsity
                                     Else
@@ -494,7 +494,7 @@ Public Class RouteMail
                                     If POPMail.SendData("dele " & Trim(Str(i)) & vbCrLf, strError) = True Then
 
                                         'successfully sent command
-                                        If POPMail.isCode(POPMail.RetrieveData(False, 30, "", False), "+OK", True, strError) = False Then
+                                        If POPMail.isCode("+OK", POPMail.RetrieveData(False, 30, "", False), True, strError) = False Then
                                             Try : mySvc.localEventLog.WriteEntry(strError, EventLogEntryType.Error, 8020) : Catch : End Try
                                             ' A rejected DELE ends the whole session, not just
                                             ' this message.
