@@ -356,11 +356,11 @@ Public Class RouteMail
                             Dim NoSend As New ReturnMail
                             NoSend.strClassPassword = "--GALROZA--"
                             ' The bounce carries the original headers from mailHeader, without the
-                            ' added Received or Filtered lines. It goes from PostMaster to the
-                            ' original sender through the routing SMTP server.
+                            ' added Received or Filtered lines. It goes to the original sender
+                            ' (ReturnMail's source) through the routing SMTP server.
                             strComposite = HeaderReader.Assemble(mailHeader) & HeaderReader.GrabMessageBody(strComposite)
 
-                            If NoSend.Send(FileMain.SMTPRouting.strServername, FileMain.SMTPRouting.strPort, FileMain.Variables.PostMaster, StripLineBreaks(HeaderReader.RemoveEntryName(mailHeader.strFrom)), _
+                            If NoSend.Send(FileMain.SMTPRouting.strServername, FileMain.SMTPRouting.strPort, StripLineBreaks(HeaderReader.RemoveEntryName(mailHeader.strFrom)), FileMain.Variables.PostMaster, _
                            FileMain.SMTPRouting.strServername, FileMain.SMTPRouting.strLocalDomain, strComposite, mySvc, FileMain.SMTPRouting.boolAuthentication, FileMain.SMTPRouting.strUsername, FileMain.SMTPRouting.strPassword, strResponse) = False Then
                                 Try : mySvc.localEventLog.WriteEntry("There is no valid recipient for message " & Str(i) & ", the connector was unable to send an undeliverable message to sender" & vbCrLf & mailHeader.strFrom & vbCrLf & mailHeader.strTo & vbCrLf & mailHeader.strSubject, EventLogEntryType.Warning, 7101) : Catch : End Try
                             Else
