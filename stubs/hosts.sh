@@ -1,16 +1,21 @@
 #!/usr/bin/env bash
 # The hosts the suite talks to, as stand-ins on this machine: runs a command in a private network
 # and mount namespace (its own loopback, /etc/hosts and resolv.conf), with
-#   an X display (Xvfb; DISPLAY is set),
+#   an X display (Xvfb; DISPLAY is set; -noreset, as a client that connects while the server
+#     resets after its last client left is never served),
 #   a POP3 server (Debian's dovecot-pop3d) on 127.0.0.1:110, users in $HOSTS_RUN/users
 #     ("name:{PLAIN}password:65534:65534::$HOSTS_RUN/mail/name::"), mail put in by
 #     $HOSTS_RUN/deliver <user> < message,
 #   an SMTP server (stubs/smtp.py over Debian's aiosmtpd) on 127.0.0.1:$SMTP_PORT (2525), keeping
 #     what it gets in $HOSTS_RUN/smtp,
 #   a DNS server (Debian's dnsmasq) on 127.0.0.53, the system resolver here,
-#   the vendor's web site (stubs/web over http on 127.0.0.1:80).
+#   the vendor's web site (stubs/web over http on 127.0.0.1:80),
+#   the activation server (stubs/activation.py, refuses always) on 127.0.0.1:4000, 443, 21, 119.
 # The vendor's host names resolve to 127.0.0.1. Mono keeps its registry and event log (one file
 # per entry) under $HOSTS_RUN. Usage: stubs/hosts.sh <command> [arguments]
+# The service control manager's table (stubs/System.ServiceProcess) is $SERVICE_TABLE, else
+# $HOSTS_RUN/services listing the engine (PELRINEX bin/POP3CNT.exe); services of the latter that
+# are still running at the end are stopped.
 set -u
 here=$(cd "$(dirname "$0")" && pwd)
 if [ -z "${HOSTS_INSIDE:-}" ]; then
@@ -30,8 +35,13 @@ echo "nameserver 127.0.0.53" > "$run/resolv.conf"
 mount --bind "$run/hosts" /etc/hosts
 mount --bind "$run/resolv.conf" /etc/resolv.conf
 
+if [ -z "${SERVICE_TABLE:-}" ]; then
+    export SERVICE_TABLE=$run/services
+    echo "PELRINEX $(dirname "$here")/bin/POP3CNT.exe" > "$SERVICE_TABLE"
+fi
+
 pids=()
-Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$run/display" >"$run/xvfb.log" 2>&1 &
+Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp -noreset 3>"$run/display" >"$run/xvfb.log" 2>&1 &
 pids+=($!)
 
 touch "$run/users"
@@ -85,16 +95,28 @@ if [ -d "$here/web" ]; then
     pids+=($!)
 fi
 
+/usr/bin/python3 "$here/activation.py" >"$run/activation.log" 2>&1 &
+pids+=($!)
+
 for i in $(seq 100); do
     [ -s "$run/display" ] && [ -S "$run/dovecot/login/pop3" ] 2>/dev/null && break
     (exec 3<>/dev/tcp/127.0.0.1/110) 2>/dev/null && [ -s "$run/display" ] && break
     sleep 0.1
 done
 for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$SMTP_PORT) 2>/dev/null && break; sleep 0.1; done
+for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/119) 2>/dev/null && break; sleep 0.1; done
 export DISPLAY=:$(head -1 "$run/display")
+# Windows' ANSI code page: Mono takes Encoding.Default from the locale's charset (UTF-8 here), and
+# the code turns bytes into text with it (RSA, sockets); a C locale in ISO-8859-1 gives Windows-1252.
+mkdir -p "$run/locale" && localedef -i C -f ISO-8859-1 "$run/locale/C.ISO-8859-1" 2>/dev/null &&
+    export LOCPATH=$run/locale && export LC_ALL=C.ISO-8859-1 2>/dev/null
 
 "$@"
 rc=$?
+for lock in "$run"/*.lock; do
+    pid=$(cat "$lock" 2>/dev/null) && grep -qa mono-service "/proc/$pid/cmdline" 2>/dev/null || continue
+    kill "$pid"; for i in $(seq 100); do [ -e "$lock" ] || break; sleep 0.1; done
+done
 kill "${pids[@]}" 2>/dev/null
 wait 2>/dev/null
 [ -n "${HOSTS_KEEP:-}" ] || rm -rf "$run"
