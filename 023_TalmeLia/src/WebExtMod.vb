@@ -27,7 +27,7 @@ Module WebExtMod
         Dim clsWeb As New Priritia.Web.Tools
         ' The date is stored only after a non-blank file is read, so a failed download or an empty
         ' file is tried again on the next call.
-        If strLastUpdateDate <> Today Then
+        If strLastUpdateDate <> CStr(Today) Then
             clsWeb.DownloadFile("http://updates.example/software/connector/download/revision.dat", Application.StartupPath & "\Revision.dat")
             If LCase(Dir(Application.StartupPath & "\Revision.dat")) = LCase("Revision.dat") Then
                 FileOpen(1, Application.StartupPath & "\Revision.dat", OpenMode.Input)
