@@ -24,7 +24,6 @@ Public Class EngineTests
             .SMTPRouting.strLocalDomain = "local.test"
             .Variables.chkInternet = "1"
             .Variables.strLogMode = "4"
-            .Variables.strThrottleCount = "100"
         End With
         Filter.variables.strSpamAddress = "spam@local.test"
     End Sub

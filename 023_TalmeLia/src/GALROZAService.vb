@@ -642,7 +642,7 @@ Public Class GALROZAService
                 If .POPaccounts(intCount).boolDisabled = False Then
                     Dim RMail As New RouteMail
                     If Not RMail.Route(.POPaccounts(intCount).AccountName, .POPaccounts(intCount).Username, .POPaccounts(intCount).Password, .POPaccounts(intCount).MailServer, .POPaccounts(intCount).strPrefix, MainMod.FileMain.SMTPRouting.boolAuthentication, MainMod.FileMain.SMTPRouting.strUsername, MainMod.FileMain.SMTPRouting.strPassword, MainMod.FileMain.SMTPRouting.strServername, MainMod.FileMain.SMTPRouting.strPort, .POPaccounts(intCount).LocalUserEmail, _
-                    MainMod.FileMain.SMTPRouting.strLocalDomain, .POPaccounts(intCount).strRemoteUserDomains, .POPaccounts(intCount).boolSharedPop, .POPaccounts(intCount).KeepMailonHost, .POPaccounts(intCount).boolRememberMessages, Me, RouteParam1, RouteParam2, MainMod.FileMain.Variables.boolThrottleEnabled, CLng(MainMod.FileMain.Variables.strThrottleCount)) Then
+                    MainMod.FileMain.SMTPRouting.strLocalDomain, .POPaccounts(intCount).strRemoteUserDomains, .POPaccounts(intCount).boolSharedPop, .POPaccounts(intCount).KeepMailonHost, .POPaccounts(intCount).boolRememberMessages, Me, RouteParam1, RouteParam2, MainMod.FileMain.Variables.boolThrottleEnabled, Val(MainMod.FileMain.Variables.strThrottleCount)) Then
                         longMailRouted = longMailRouted + RouteParam1
                         longMailAttempted = longMailAttempted + RouteParam2
                         longMailFailed = longMailFailed + (RouteParam2 - RouteParam1)
