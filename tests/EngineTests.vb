@@ -263,6 +263,93 @@ Public Class EngineTests
         Assert.Equal(2, Left(user))
     End Sub
 
+    Private Sub Alerts()
+        Settings.SMTPAlerts.strServername = "127.0.0.1"
+        Settings.SMTPAlerts.strPort = Settings.SMTPRouting.strPort
+        Settings.Variables.strAlertEmail = "admin@local.test"
+        Settings.Variables.PostMaster = "postmaster@local.test"
+    End Sub
+
+    ' A query that fails (here on a damaged keyword list) is logged and mailed as the service alert.
+    <Fact>
+    Public Sub FailedQueryMailsServiceAlert()
+        Account(Message("ann@sender.test", "unread"))
+        Alerts()
+        Settings.Variables.boolAlertService = True
+        Dim keywords(1020) As String
+        keywords(0) = "damaged"
+        Call New Priritia.IO.FileAccess1D().Write(Folder, "", "keywords.dat", keywords)
+        Dim log = Query()
+        Assert.Contains("ERROR: System.FormatException", log)
+        Dim alert = Assert.Single(Mail)
+        Assert.Contains("X-Envelope-To: admin@local.test", alert)
+        Assert.Contains("SUBJECT: Service Failure Alert!", alert)
+    End Sub
+
+    ' The service's timer runs the query again and again; so does this derived class, in this process
+    ' (its settings folder is the tests' folder).
+    Private Class Service
+        Inherits TalmeLia.GALROZAService
+        Public Sub Query()
+            StartMailQuery()
+        End Sub
+    End Class
+
+    ' Every fifth failure in a row of an account (here a server refusing the connection) mails the mailbox alert.
+    <Fact>
+    Public Sub FifthFailureMailsMailboxAlert()
+        Dim home = Windows.Forms.Application.StartupPath & "/"
+        Settings.POPaccounts(0) = New elmeZa.FileAccess.AccountInfo With {.AccountName = "gone", .MailServer = "127.0.0.9", .Username = "u"}
+        Alerts()
+        Settings.Variables.boolAlertMailbox = True
+        Settings.Write(home)
+        Dim before = Directory.GetFiles(Run & "/smtp")
+        Try
+            Dim engine As New Service
+            For i = 1 To 5
+                engine.Query()
+                Assert.Equal(i \ 5, Directory.GetFiles(Run & "/smtp").Except(before).Count)
+            Next
+        Finally
+            For Each file In {"main.dat", "accounts.dat", "Revision.dat"}
+                IO.File.Delete(home & file)
+            Next
+        End Try
+        Dim alert = IO.File.ReadAllText(Directory.GetFiles(Run & "/smtp").Except(before).Single)
+        Assert.Contains("SUBJECT: GALROZA POP3 Connector Mailbox Delivery Alert!", alert)
+        Assert.Contains("5 continuous failures occured for account: gone", alert)
+    End Sub
+
+    ' Started as a service (taldazo through the service stand-in), the engine queries 10 seconds later.
+    <Fact>
+    Public Sub ServiceQueriesAfterStart()
+        Dim user = Account(Message("ann@sender.test", "by the service"))
+        Settings.Write(Folder)
+        IO.File.WriteAllText(Folder & "services", "PELRINEX " & Folder & "POP3CNT.exe")
+        Dim before = Directory.GetFiles(Run & "/smtp")
+        Assert.Equal("Service has started" & vbCrLf, Taldazo("start"))
+        For i = 1 To 60
+            If Directory.GetFiles(Run & "/smtp").Except(before).Any Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Equal("Service has stopped" & vbCrLf, Taldazo("stop"))
+        Assert.Contains("Subject: by the service", IO.File.ReadAllText(Directory.GetFiles(Run & "/smtp").Except(before).Single))
+        Dim log = String.Join(vbLf, Directory.GetFiles(Folder & "eventlog", "*.log", SearchOption.AllDirectories).Select(AddressOf IO.File.ReadAllText))
+        Assert.Contains("Service Started.", log)
+        Assert.Contains("1 of 1 routed.", log)
+    End Sub
+
+    Private Function Taldazo(command As String) As String
+        Dim start As New ProcessStartInfo("mono", "taldazo.exe " & command & " PELRINEX") With {.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
+        start.EnvironmentVariables("SERVICE_TABLE") = Folder & "services"
+        start.EnvironmentVariables("MONO_EVENTLOG_TYPE") = "local:" & Folder & "eventlog"
+        Using control = Process.Start(start)
+            Dim output = control.StandardOutput.ReadToEnd
+            control.WaitForExit()
+            Return output
+        End Using
+    End Function
+
     <Fact>
     Public Sub TriggersRunBeforeAndAfterQuery()
         Settings.TriggerBefore = New elmeZa.FileAccess.Trigger With {.boolEnabled = True, .boolWait = True, .strTrigger = "touch " & Folder & "before"}
