@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
-# The hosts the suite talks to, as stand-ins on this machine: runs a command in a private network
-# and mount namespace (its own loopback, /etc/hosts and resolv.conf), with
+# The hosts the suite talks to, as stand-ins on this machine: runs a command in a private network,
+# mount and process namespace (its own loopback, /etc/hosts, resolv.conf and process list), with
 #   an X display (Xvfb; DISPLAY is set; -noreset, as a client that connects while the server
 #     resets after its last client left is never served),
 #   a POP3 server (Debian's dovecot-pop3d) on 127.0.0.1:110, users in $HOSTS_RUN/users
@@ -19,7 +19,7 @@
 set -u
 here=$(cd "$(dirname "$0")" && pwd)
 if [ -z "${HOSTS_INSIDE:-}" ]; then
-    exec env HOSTS_INSIDE=1 unshare --net --mount --fork "$0" "$@"
+    exec env HOSTS_INSIDE=1 unshare --net --mount --pid --mount-proc --fork "$0" "$@"
 fi
 ip link set lo up
 run=$(mktemp -d /tmp/hosts.XXXXXX)
