@@ -131,9 +131,7 @@ Public Class General
                 intYrCtr = intYrCtr + 1
             Loop
         Else
-            'This works for the opposite case, as in the case of the day just passed.
-            CompareDates = -1
-            Exit Function
+            'date1 before date2: the days counted above stand.
         End If
 
 
