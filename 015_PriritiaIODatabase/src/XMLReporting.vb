@@ -12,8 +12,8 @@ Public Class XMLReporting
 
     Public Function CreateAverage(ByRef report As Report)
         Try
-            ' Long / Long gives a Double, so 3 and 4 give "0.75"; Str pads non-negative numbers
-            ' with a space, hence Trim.
+            ' Long / Long gives a Double, so 3 and 4 give ".75" (Str drops the leading zero); Str pads
+            ' non-negative numbers with a space, hence Trim.
             report.strAverage = Str(report.longNumNumerator / report.longNumDenominator).Trim
         Catch ex As Exception
             report.strAverage = "0"
