@@ -59,7 +59,7 @@ Partial Friend Class frmAbout
         Const conPath As String = "SOFTWARE\\Microsoft\\Shared Tools\\MSInfo\\"
         Dim sysInfoPath As String
         ' Try To Get System Info Program Path\Name From Registry...
-        Reg.strPassword = "<REGISTRY_PASSWORD>"
+        Reg.strPassword = "--ARX--"
         sysInfoPath = Reg.Read(conPath, "Path", "")
         ' Validate Existance Of Known 32 Bit File Version
         If Dir(sysInfoPath) = "" Then
