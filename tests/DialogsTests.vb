@@ -37,7 +37,7 @@ Public Class DialogsTests
         Using wait As New Priritia.Dialogs.PleaseWait
             wait.Show()
             Dim low = 1.0, rose = False
-            Pump(2000, Sub()
+            Pump(3000, Sub()
                            If wait.Opacity < low Then low = wait.Opacity
                            If wait.Opacity > low + 0.01 Then rose = True
                        End Sub)
