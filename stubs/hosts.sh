@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
-# The hosts the suite talks to, as stand-ins on this machine: runs a command in a private network
-# and mount namespace (its own loopback, /etc/hosts and resolv.conf), with
+# The hosts the suite talks to, as stand-ins on this machine: runs a command in a private network,
+# mount and process namespace (its own loopback, /etc/hosts, resolv.conf and process list), with
 #   an X display (Xvfb; DISPLAY is set; -noreset, as a client that connects while the server
 #     resets after its last client left is never served),
 #   a POP3 server (Debian's dovecot-pop3d) on 127.0.0.1:110, users in $HOSTS_RUN/users
@@ -19,7 +19,7 @@
 set -u
 here=$(cd "$(dirname "$0")" && pwd)
 if [ -z "${HOSTS_INSIDE:-}" ]; then
-    exec env HOSTS_INSIDE=1 unshare --net --mount --fork "$0" "$@"
+    exec env HOSTS_INSIDE=1 unshare --net --mount --pid --mount-proc --fork "$0" "$@"
 fi
 ip link set lo up
 run=$(mktemp -d /tmp/hosts.XXXXXX)
@@ -41,7 +41,10 @@ if [ -z "${SERVICE_TABLE:-}" ]; then
 fi
 
 pids=()
-Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp -noreset 3>"$run/display" >"$run/xvfb.log" 2>&1 &
+# The X socket folder and the display are this run's own, so that runs side by side don't meet.
+mount -t tmpfs tmpfs /tmp/.X11-unix
+echo 0 > "$run/display"
+Xvfb :0 -nolock -screen 0 1280x1024x24 -nolisten tcp -noreset >"$run/xvfb.log" 2>&1 &
 pids+=($!)
 
 touch "$run/users"
@@ -99,8 +102,7 @@ fi
 pids+=($!)
 
 for i in $(seq 100); do
-    [ -s "$run/display" ] && [ -S "$run/dovecot/login/pop3" ] 2>/dev/null && break
-    (exec 3<>/dev/tcp/127.0.0.1/110) 2>/dev/null && [ -s "$run/display" ] && break
+    [ -S /tmp/.X11-unix/X0 ] && (exec 3<>/dev/tcp/127.0.0.1/110) 2>/dev/null && break
     sleep 0.1
 done
 for i in $(seq 50); do (exec 3<>/dev/tcp/127.0.0.1/$SMTP_PORT) 2>/dev/null && break; sleep 0.1; done
