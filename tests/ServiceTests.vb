@@ -41,10 +41,7 @@ Public Class ServiceTests
         Assert.Equal("Service cannot use the control request stop at this time" & vbCrLf & "Restart operation failed" & vbCrLf, Taldazo("restart PELRINEX"))
     End Sub
 
-    ' The lead completes this once the engine (023) builds on main: reference it from
-    ' tests/Tests.vbproj, so that POP3CNT.exe stands beside the tests, and drop the Skip (seen to
-    ' pass so with the engine branch's POP3CNT.exe).
-    <Fact(Skip:="needs POP3CNT.exe, the engine (issue 9)")>
+    <Fact>
     Public Sub StartPauseContinueRestartAndStopTheEngine()
         Assert.Equal("Service has started" & vbCrLf, Taldazo("start PELRINEX"))
         Assert.Equal("Service has been paused" & vbCrLf, Taldazo("pause PELRINEX"))
