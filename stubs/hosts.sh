@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
-# The hosts the suite talks to, as stand-ins on this machine: runs a command in a private network
-# and mount namespace (its own loopback, /etc/hosts and resolv.conf), with
+# The hosts the suite talks to, as stand-ins on this machine: runs a command in a private network,
+# mount and process namespace (its own loopback, /etc/hosts, resolv.conf and process list), with
 #   an X display (Xvfb; DISPLAY is set; -noreset, as a client that connects while the server
 #     resets after its last client left is never served),
 #   a POP3 server (Debian's dovecot-pop3d) on 127.0.0.1:110, users in $HOSTS_RUN/users
@@ -20,7 +20,7 @@
 set -u
 here=$(cd "$(dirname "$0")" && pwd)
 if [ -z "${HOSTS_INSIDE:-}" ]; then
-    exec env HOSTS_INSIDE=1 unshare --net --mount --fork "$0" "$@"
+    exec env HOSTS_INSIDE=1 unshare --net --mount --pid --mount-proc --fork "$0" "$@"
 fi
 ip link set lo up
 run=$(mktemp -d /tmp/hosts.XXXXXX)
@@ -76,7 +76,14 @@ userdb {
 EOF
 dovecot -F -c "$run/dovecot.conf" >>"$run/dovecot.log" 2>&1 &
 pids+=($!)
-printf '#!/bin/sh\nexec /usr/lib/dovecot/dovecot-lda -c %s -d "$1"\n' "$run/dovecot.conf" > "$run/deliver"
+# dovecot reads the users file at most once a second, so a user added within that second is
+# unknown (exit 67) for a moment: try again for up to 3 seconds.
+cat > "$run/deliver" <<EOF
+#!/bin/sh
+m=\$(mktemp); cat > "\$m"
+for i in \$(seq 30); do /usr/lib/dovecot/dovecot-lda -c $run/dovecot.conf -d "\$1" < "\$m"; rc=\$?; [ \$rc = 67 ] || break; sleep 0.1; done
+rm -f "\$m"; exit \$rc
+EOF
 chmod +x "$run/deliver"
 
 /usr/bin/python3 "$here/smtp.py" 127.0.0.1 "$SMTP_PORT" "$run/smtp" >"$run/smtp.log" 2>&1 &

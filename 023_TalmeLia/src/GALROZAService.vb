@@ -19,7 +19,13 @@ Public Class GALROZAService
         If System.Diagnostics.EventLog.SourceExists(theEventLog1) = False Then
             System.Diagnostics.EventLog.CreateEventSource(theEventLog1, theCat1)
         End If
-        MainMod.Filter.strClassPassword = "CLASS_PASSWORD_PLACEHOLDER"
+        ' ProjectInstaller creates the counters' category at setup; where it has not run, the service creates it.
+        If Not PerformanceCounterCategory.Exists(pcntMailRouted.CategoryName) Then
+            With New ProjectInstaller().PerformanceCounterInstaller1
+                PerformanceCounterCategory.Create(.CategoryName, .CategoryHelp, .CategoryType, .Counters)
+            End With
+        End If
+        MainMod.Filter.strClassPassword = "--ARX--"
     End Sub
 
     'Service overrides dispose to clean up the component list.
@@ -393,7 +399,7 @@ Public Class GALROZAService
                                 End Try
                                 If MainMod.FileMain.Variables.boolAlertService Then
                                     Dim objMail As New Priritia.Messaging.SMTPMail
-                                    objMail.strClassPassword = "CLASS_PASSWORD_PLACEHOLDER"
+                                    objMail.strClassPassword = "--GALROZA--"
                                     strTmp += "FROM: " & MainMod.FileMain.Variables.PostMaster & vbCrLf
                                     strTmp += "TO: " & Trim(MainMod.FileMain.Variables.strAlertEmail) & vbCrLf
                                     strTmp += "SUBJECT: Service Failure Alert!" & vbCrLf
@@ -471,7 +477,7 @@ Public Class GALROZAService
             If MainMod.FileMain.Variables.boolAlertService Then
                 Try
                     Dim objMail As New Priritia.Messaging.SMTPMail
-                    objMail.strClassPassword = "CLASS_PASSWORD_PLACEHOLDER"
+                    objMail.strClassPassword = "--GALROZA--"
                     strTmp += "FROM: " & MainMod.FileMain.Variables.PostMaster & vbCrLf
                     strTmp += "TO: " & Trim(MainMod.FileMain.Variables.strAlertEmail) & vbCrLf
                     strTmp += "SUBJECT: Service Failure Alert!" & vbCrLf
@@ -636,14 +642,14 @@ Public Class GALROZAService
                 If .POPaccounts(intCount).boolDisabled = False Then
                     Dim RMail As New RouteMail
                     If Not RMail.Route(.POPaccounts(intCount).AccountName, .POPaccounts(intCount).Username, .POPaccounts(intCount).Password, .POPaccounts(intCount).MailServer, .POPaccounts(intCount).strPrefix, MainMod.FileMain.SMTPRouting.boolAuthentication, MainMod.FileMain.SMTPRouting.strUsername, MainMod.FileMain.SMTPRouting.strPassword, MainMod.FileMain.SMTPRouting.strServername, MainMod.FileMain.SMTPRouting.strPort, .POPaccounts(intCount).LocalUserEmail, _
-                    MainMod.FileMain.SMTPRouting.strLocalDomain, .POPaccounts(intCount).strRemoteUserDomains, .POPaccounts(intCount).boolSharedPop, .POPaccounts(intCount).KeepMailonHost, .POPaccounts(intCount).boolRememberMessages, Me, RouteParam1, RouteParam2, MainMod.FileMain.Variables.boolThrottleEnabled, CLng(MainMod.FileMain.Variables.strThrottleCount)) Then
+                    MainMod.FileMain.SMTPRouting.strLocalDomain, .POPaccounts(intCount).strRemoteUserDomains, .POPaccounts(intCount).boolSharedPop, .POPaccounts(intCount).KeepMailonHost, .POPaccounts(intCount).boolRememberMessages, Me, RouteParam1, RouteParam2, MainMod.FileMain.Variables.boolThrottleEnabled, Val(MainMod.FileMain.Variables.strThrottleCount)) Then
                         longMailRouted = longMailRouted + RouteParam1
                         longMailAttempted = longMailAttempted + RouteParam2
                         longMailFailed = longMailFailed + (RouteParam2 - RouteParam1)
                         .POPaccounts(intCount).intFailures += 1
                         If (.POPaccounts(intCount).intFailures Mod 5 = 0) And (MainMod.FileMain.Variables.boolAlertMailbox) Then
                             Dim objMail As New Priritia.Messaging.SMTPMail
-                            objMail.strClassPassword = "CLASS_PASSWORD_PLACEHOLDER"
+                            objMail.strClassPassword = "--GALROZA--"
                             strTmp = "FROM: " & MainMod.FileMain.Variables.PostMaster & vbCrLf
                             strTmp += "TO: " & Trim(MainMod.FileMain.Variables.strAlertEmail) & vbCrLf
                             strTmp += "SUBJECT: GALROZA POP3 Connector Mailbox Delivery Alert!" & vbCrLf
@@ -828,7 +834,7 @@ Public Class GALROZAService
         Dim strError As String
 
         Dim strFeaturecode As String = "Pop_Connector_V4"
-        Key.strPassword = "CLASS_PASSWORD_PLACEHOLDER"
+        Key.strPassword = "--GALROZA--"
         If Key.SameHardwareFile(strFeaturecode, "") = False Then
             Try
                 localEventLog.WriteEntry("Hardware changes detected, You will need to reactivate this software.", EventLogEntryType.Error, 9906)
