@@ -24,7 +24,9 @@ Partial Friend Class frmManagement
         Else
             If MsgBox("Would you like to query the POP mail accounts for new mail that are setup on this server?", MsgBoxStyle.YesNo, "Query Mail") = MsgBoxResult.Yes Then
                 Dim lngTmp As Integer
-                lngTmp = Shell(Application.StartupPath & "\POP3CNT.EXE -query", AppWinStyle.NormalFocus)
+                ' The path is joined with the system's separator: Mono takes the program's folder
+                ' (where it finds the engine's libraries) up to the last "/" only.
+                lngTmp = Shell(IO.Path.Combine(Application.StartupPath, "POP3CNT.EXE") & " -query", AppWinStyle.NormalFocus)
                 If lngTmp <> 0 Then MsgBox("Mail has been queried, do not query mail again until the previous query has finished.  Check the application event log.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Query Mail")
                 Exit Sub
             End If
