@@ -40,7 +40,8 @@ Public Class InternetUpdates
             'do nothing 
         End Try
         Try
-            Shell(AppPath + "Update\arxupdateclient.exe " + AppPath + "," + strUpdateProductID + "," + strUpdateProgramStop + "," + strUpdateServer + "," + Trim(Str(intUpdatePort)), AppWinStyle.NormalFocus, False, -1)
+            ' The program's path joined with the system's separator, as for the engine (QueryMail).
+            Shell(IO.Path.Combine(Application.StartupPath, "Update", "arxupdateclient.exe") + " " + AppPath + "," + strUpdateProductID + "," + strUpdateProgramStop + "," + strUpdateServer + "," + Trim(Str(intUpdatePort)), AppWinStyle.NormalFocus, False, -1)
         Catch err As Exception
             MsgBox("Unable to load the update program", MsgBoxStyle.Exclamation, strAppName)
         End Try
