@@ -235,13 +235,21 @@ Public Class EngineTests
         Assert.Equal(0, Left(user))
     End Sub
 
-    ' Today is a day off in the schedule: nothing is fetched.
+    ' Today is a day off in the schedule, then the time of day is outside its window: nothing is fetched.
     <Fact>
-    Public Sub ScheduleSkipsDayOff()
+    Public Sub ScheduleSkipsDayOffAndTimeOutsideWindow()
         Dim user = Account(Message("ann@sender.test", "waiting"))
         Settings.Schedule.boolWeekdays(Weekday(Today) - 1) = True
         Dim log = Query()
         Assert.Contains("Mail is not scheduled to be downloaded on " & WeekdayName(Weekday(Today)), log)
+        Settings.Schedule.boolWeekdays(Weekday(Today) - 1) = False
+        Dim away = (Now.ToOADate - Fix(Now.ToOADate) + 0.5) Mod 1
+        With Settings.Schedule
+            .boolTimeEnabled = True
+            .LongStartWeekday = away : .LongEndWeekday = away + 0.01
+            .LongStartWeekend = away : .LongEndWeekend = away + 0.01
+        End With
+        Assert.Contains("Mail is not scheduled to be downloaded during this time.", Query())
         Assert.Empty(Mail)
         Assert.Equal(1, Left(user))
     End Sub
