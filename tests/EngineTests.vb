@@ -193,6 +193,31 @@ Public Class EngineTests
         Assert.Equal("5", stats.SelectSingleNode("//report[strName='Total Email Filtered']/longDenominator").InnerText)
     End Sub
 
+    ' User scripts set as a filter, in their order: a disabled one (it would delete all), one that
+    ' fails (logged; the mail goes on), one that flags a word in the subject ("[SPAM]").
+    <Fact>
+    Public Sub UserScriptsFilter()
+        Dim user = Account(Message("ann@sender.test", "flagme please"), Message("bob@sender.test", "other"))
+        Filter.variables.boolEnabled = True
+        Dim scripts As New elmeZa.Scripting
+        scripts.variables.boolEnabled = True
+        Dim bodies = {"email.boolFilterMessage = true; email.intFilterOption = 2;", "nosuch();",
+                      "if (email.strSubject.indexOf('flagme') >= 0) { email.boolFilterMessage = true; email.intFilterOption = 4; }"}
+        For i = 0 To 2
+            IO.File.WriteAllText(Folder & i & ".js", "function main() { " & bodies(i) & " }")
+            scripts.variables.strScripts(i, 0) = CStr(i > 0)
+            scripts.variables.strScripts(i, 1) = "0"
+            scripts.variables.strScripts(i, 2) = Folder & i & ".js"
+            scripts.variables.strScripts(i, 3) = "0"
+        Next
+        scripts.Write(Folder)
+        Dim log = Query()
+        Assert.Equal(2, Mail.Length)
+        Assert.Contains("Subject: [SPAM] flagme please", Mail(0))
+        Assert.Contains("Subject: other", Mail(1))
+        Assert.Contains("The following user script failed: " & Folder & "1.js", log)
+    End Sub
+
     ' A sender rule sends the boss's mail elsewhere; a recipient rule changes the account's local user.
     <Fact>
     Public Sub RoutingRulesChangeRecipients()

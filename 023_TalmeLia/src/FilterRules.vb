@@ -540,6 +540,7 @@ Public Class FilterRules
                     strRemoteUsers(0) = strASAddresslocal
                     strReason = "Subject Line: " + strReason
                     isFiltered2 = True
+                    Exit Function
                 Case 2
                     boolDeleteMsg = True
                     isFiltered2 = True
@@ -565,6 +566,49 @@ Public Class FilterRules
             End Select
         Else
             XMLReports(10).longNumDenominator = XMLReports(10).longNumDenominator + 1
+        End If
+
+        'Last let the user scripts set as a filter decide
+        Dim intScriptResponse As Integer
+        If isUserScript(strMsg, Header, strWorkString, intScriptResponse, svc) Then
+            Select Case intScriptResponse
+                Case 0
+                    For idx = 0 To strRemoteUsers.GetLength(0) - 1
+                        If Not Trim(strRemoteUsers(idx)) = "" Then
+                            strRemoteUsers(idx) = "~" + strRemoteUsers(idx)
+                        End If
+                    Next
+                    isFiltered2 = True
+                    Exit Function
+                Case 1
+                    'Clear out all remote rcpt
+                    Array.Clear(strRemoteUsers, 0, strRemoteUsers.Length)
+                    'Place User information into remote users
+                    strRemoteUsers(0) = strASAddresslocal
+                    strReason = "User Script: " + strWorkString
+                    isFiltered2 = True
+                    Exit Function
+                Case 2
+                    boolDeleteMsg = True
+                    isFiltered2 = True
+                    Exit Function
+                Case 3
+                    For idx = 0 To strRemoteUsers.GetLength(0) - 1
+                        If Not Trim(strRemoteUsers(idx)) = "" Then
+                            strRemoteUsers(idx) = "~" + strRemoteUsers(idx)
+                        End If
+                    Next
+                    'Place User information into remote users
+                    strRemoteUsers(0) = strASAddresslocal
+                    strReason = "User Script: " + strWorkString
+                    isFiltered2 = True
+                    Exit Function
+                Case 4
+                    strReason = "User Script: " + strWorkString
+                    HeaderNew.strSubject = "Subject: [SPAM] " + FilterHeader.RemoveEntryName(HeaderNew.strSubject)
+                    isFiltered2 = True
+                    Exit Function
+            End Select
         End If
 
         idx = 0
@@ -621,14 +665,14 @@ Public Class FilterRules
         idxRcpt = 0
     End Function
 
-    Private Function isUserScript(ByVal strMessage As String, ByVal Header As Priritia.Messaging.HeaderReader.Header, ByVal strFilterReason As String, ByVal intDoWhat As Integer, ByRef svc As System.ServiceProcess.ServiceBase) As Boolean
+    Private Function isUserScript(ByVal strMessage As String, ByVal Header As Priritia.Messaging.HeaderReader.Header, ByRef strFilterReason As String, ByRef intDoWhat As Integer, ByRef svc As System.ServiceProcess.ServiceBase) As Boolean
         If Not VerifyPassword() Then Exit Function
         If Not FileScripts.variables.boolEnabled Then Return False
         Dim FilterScript As New classStructures
         Dim sa As Priritia.Scripting.Access
         Dim x As Integer
         For x = 0 To FileScripts.variables.strScripts.GetLength(0) - 1
-            If FileScripts.variables.strScripts(x, 0) <> Boolean.TrueString Then
+            If FileScripts.variables.strScripts(x, 0) = Boolean.TrueString Then
                 If FileScripts.variables.strScripts(x, 1) = "0" Then
                     sa = New Priritia.Scripting.Access
                     sa.strPassword = "--ARX--"
@@ -650,7 +694,7 @@ Public Class FilterRules
                             .strTO = Header.strTo
                             .intFilterOption = -1
                         End With
-                        sa.AddProperty("message", FilterScript)
+                        sa.AddProperty("email", FilterScript)
                         If sa.Run("main", errString) Then
                             If FilterScript.boolFilterMessage Then
                                 isUserScript = True
