@@ -93,6 +93,10 @@ Public Class SMTPTests
             Dim strError = ""
             Assert.True(NewSMTPMail().SendviaDNS("<a@example.test>", "r@mail.test", "Subject: " & id & vbCrLf & vbCrLf & "hi" & vbCrLf, Nothing, strError), strError)
             Assert.Contains("X-Envelope-To: r@mail.test" & vbCrLf, StoredMail(Run & "/mx", id))
+            ' a bounce sent that way (ReturnMail.SendDNS) is the delivery-status notice
+            Dim bounce As New ReturnMail With {.strClassPassword = "--GALROZA--"}
+            Assert.True(bounce.SendDNS("a@example.test", "r@mail.test", "mx", "local.test", "Subject: lost " & id & vbCrLf, strError), strError)
+            Assert.Contains("Final-Recipient: rfc822;r@mail.test" & vbCrLf & "Action: failed", StoredMail(Run & "/mx", "lost " & id))
 
             Assert.False(NewSMTPMail().SendviaDNS("<a@example.test>", "refused@mail.test", "Subject: no" & vbCrLf, Nothing, strError))
             Assert.Contains("550", strError)
