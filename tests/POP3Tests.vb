@@ -81,6 +81,23 @@ Public Class POP3Tests
         pop.Logoff()
     End Sub
 
+    ' DownloadMessages, logging on itself: every message, taken off the server only with remove on.
+    <Fact>
+    Public Sub DownloadMessagesRemovesOnlyWhenAsked()
+        Dim user = NewMailbox("Subject: one" & vbLf & vbLf & "a" & vbLf, "Subject: two" & vbLf & vbLf & "b" & vbLf)
+        Dim pop As New POPMail With {.strClassPassword = "--GALROZA--"}
+        Dim messages() As String = Nothing, strError = "", count As Integer
+        Assert.True(pop.DownloadMessages("127.0.0.1", user, "secret", 30, messages, False, strError, True), strError)
+        Assert.Equal(2, messages.Length)
+        messages = Nothing
+        Assert.True(pop.DownloadMessages("127.0.0.1", user, "secret", 30, messages, True, strError, True), strError)
+        Assert.Contains("Subject: two", messages(1))
+        pop = LoggedOn(user)
+        Assert.True(pop.MsgCount(count, strError))
+        Assert.Equal(0, count)
+        pop.Logoff()
+    End Sub
+
     <Fact>
     Public Sub WrongPasswordFailsAuthenticateWithServerError()
         Dim user = NewMailbox()

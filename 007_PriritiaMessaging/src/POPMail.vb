@@ -704,10 +704,7 @@ DirectErr:
                     DownloadMessage = True
                 End If
                 If boolRemove = True Then
-                    If Me.DeleteMsg(intMessageNum) = True Then
-                        POP.Logoff()
-                        Exit Function
-                    End If
+                    POP.DeleteMsg(intMessageNum)
                 End If
                 If boolLogon = True Then
                     POP.Logoff()
