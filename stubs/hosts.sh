@@ -45,7 +45,7 @@ fi
 
 pids=()
 # The X socket folder and the display are this run's own, so that runs side by side don't meet.
-mount -t tmpfs tmpfs /tmp/.X11-unix
+mkdir -p /tmp/.X11-unix && mount -t tmpfs tmpfs /tmp/.X11-unix
 echo 0 > "$run/display"
 Xvfb :0 -nolock -screen 0 1280x1024x24 -nolisten tcp -noreset >"$run/xvfb.log" 2>&1 &
 pids+=($!)

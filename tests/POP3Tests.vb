@@ -7,6 +7,8 @@ Public Class POP3Tests
         Dim run = Environment.GetEnvironmentVariable("HOSTS_RUN")
         Dim user = "pop" & Guid.NewGuid.ToString("N").Substring(0, 8)
         IO.File.AppendAllText(run & "/users", user & ":{PLAIN}secret:65534:65534::" & run & "/mail/" & user & "::" & vbLf)
+        ' dovecot reads the users file at most once a second; delivery waits for it, a log on alone doesn't
+        If messages.Length = 0 Then Threading.Thread.Sleep(1100)
         For Each message In messages
             Dim deliver = Process.Start(New ProcessStartInfo(run & "/deliver", user) With {.UseShellExecute = False, .RedirectStandardInput = True})
             deliver.StandardInput.Write(message)
