@@ -55,6 +55,24 @@ Public Class EncryptionTests
         Assert.ThrowsAny(Of Exception)(Function() sender.Decrypt(sealed))
     End Sub
 
+    ' Keys kept in files by one object: the public key serves a sender, both keys a receiver.
+    <Fact>
+    Public Sub KeysWrittenToFilesServeOtherObjects()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "rsa-" & Guid.NewGuid.ToString("N"))
+        Dim owner As New Priritia.IO.EncryptionRSA With {.strClassPassword = "--GALROZA--"}
+        owner.GenerateRandomParameters()
+        Assert.True(owner.WriteAllKeys(file & ".all"))
+        Assert.True(owner.WritePublicKey(file & ".public"))
+        Dim sender As New Priritia.IO.EncryptionRSA With {.strClassPassword = "--GALROZA--"}
+        Dim receiver As New Priritia.IO.EncryptionRSA With {.strClassPassword = "--GALROZA--"}
+        Assert.True(sender.ReadPublicKey(file & ".public"))
+        Assert.True(receiver.ReadAllKeys(file & ".all"))
+        Dim text = "activation 123456"
+        Assert.True(sender.Encrypt(text))
+        Assert.True(receiver.Decrypt(text))
+        Assert.Equal("activation 123456", text)
+    End Sub
+
     <Fact>
     Public Sub SignThenVerify()
         Dim signer As New Priritia.EncryptionRSASigning With {.strClassPassword = "--GALROZA--"}

@@ -83,7 +83,10 @@ Public Class EngineTests
         Settings.POPaccounts(0).boolRememberMessages = True
         Query()
         Assert.Single(Mail)
-        Query()
+        Directory.Delete(Folder & "eventlog", True)
+        Dim log = Query()
+        Assert.Contains("1 messages are in queue", log)
+        Assert.Contains("0 of 1 routed.", log)
         Assert.Empty(Mail)
         Assert.Equal(1, Left(user))
     End Sub

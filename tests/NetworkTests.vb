@@ -67,6 +67,17 @@ Public Class NetworkTests
         Assert.False(New Sockets With {.strClassPassword = "--GALROZA--"}.ClientConnect("127.0.0.1", 9))
     End Sub
 
+    ' Text to decimal codes, each followed by a space, and back, in both classes.
+    <Fact>
+    Public Sub KeysToDecimalCodesAndBack()
+        Dim sock As New Sockets With {.strClassPassword = "--GALROZA--"}
+        Dim com As New Communication With {.strClassPassword = "--GALROZA--"}
+        Assert.Equal("80 233 32 49 ", sock.ASCIIKey2Chr("P" & Chr(233) & " 1"))
+        Assert.Equal("P" & Chr(233) & " 1", sock.ChrKey2ASCII("80 233 32 49 "))
+        Assert.Equal("80 233 32 49 ", com.ASCIIKey2Chr("P" & Chr(233) & " 1"))
+        Assert.Equal("P" & Chr(233) & " 1", com.ChrKey2ASCII("80 233 32 49"))
+    End Sub
+
     Private Shared Function Ask(name As String, type As Dns.QueryType) As Dns.IAnswer()
         Return New Dns With {.strClassPassword = "--GALROZA--"}.GetDnsQuery(name, type).Answers
     End Function
