@@ -1,6 +1,4 @@
 Option Strict Off
-Imports System.IO
-Imports System.Net.Sockets
 Partial Public Class POPMail
 #Region "Output Methods"
     'Reads the POP3 server's answer: one line, or with boolMultiLine (UIDL, LIST, RETR) the lines up to

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Runs a user script file: Read loads it, AddProperty hands it objects under a name, and Run calls
 ''' one of its procedures. The script reads and sets the objects' public fields and properties, and

@@ -16,8 +16,11 @@ Namespace Global.Priritia.Process
         Public Sub Enumerate()
             colProcesses.Clear()
             For Each objRunning As System.Diagnostics.Process In System.Diagnostics.Process.GetProcesses()
+                Dim objProcess As New Process
                 Try
-                    colProcesses.Add(New Process With {.intProcessID = objRunning.Id, .strName = ProgramName(objRunning)})
+                    objProcess.intProcessID = objRunning.Id
+                    objProcess.strName = ProgramName(objRunning)
+                    colProcesses.Add(objProcess)
                 Catch ex As InvalidOperationException ' it ended meanwhile
                 End Try
             Next
@@ -31,7 +34,10 @@ Namespace Global.Priritia.Process
             Dim strCmdLine As String = "/proc/" & objRunning.Id & "/cmdline"
             If objRunning.ProcessName.StartsWith("mono", StringComparison.OrdinalIgnoreCase) AndAlso System.IO.File.Exists(strCmdLine) Then
                 Try
-                    Dim strExe As String = System.IO.File.ReadAllText(strCmdLine).Split(ChrW(0)).LastOrDefault(Function(strArg) strArg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase))
+                    Dim strExe As String = Nothing
+                    For Each strArg As String In System.IO.File.ReadAllText(strCmdLine).Split(ChrW(0))
+                        If strArg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then strExe = strArg
+                    Next
                     If strExe IsNot Nothing Then Return System.IO.Path.GetFileNameWithoutExtension(strExe.Replace("\", "/"))
                 Catch ex As System.IO.IOException
                 End Try
@@ -46,7 +52,9 @@ Namespace Global.Priritia.Process
             For Each objProcess As Process In colProcesses
                 If String.Equals(objProcess.strName, strWanted, StringComparison.OrdinalIgnoreCase) Then Return objProcess
             Next
-            Return New Process With {.strName = strName}
+            Dim objNone As New Process
+            objNone.strName = strName
+            Return objNone
         End Function
 
         ''' <summary>
