@@ -125,7 +125,7 @@ Friend Class frmASAttachments
 		Next I
 		
 		Dim ASKeywords As New elmeZa.FilterAttachments
-		If ASKeywords.Download(MainMod.AppPath, "attachments.dat", "http://updates.example/_private/us/software/galrozaConnector/attachments.dat") Then
+		If ASKeywords.Download(MainMod.AppPath, "attachDownload.dat", "http://updates.example/_private/us/software/galrozaConnector/attachments.dat") Then
 			If myASKeywords.Merge(ASKeywords) = True Then
 				chklstAttachments.Items.Clear()
 				chklstAttachments2.Items.Clear()
@@ -140,7 +140,7 @@ Friend Class frmASAttachments
 					End If
 				Next I
 				Try
-					Kill(MainMod.AppPath & "attachments.dat")
+					Kill(MainMod.AppPath & "attachDownload.dat")
 				Catch ex
 				End Try
 				
