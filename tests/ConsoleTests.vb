@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports CalraNo
 Imports elmeZa
 
@@ -87,6 +88,24 @@ Public Class ConsoleTests
         Assert.Equal("postmaster@local.test", saved.Variables.PostMaster)
         Assert.Equal("1", saved.Variables.chkSystemAdmin)
         Assert.Equal("1", saved.Variables.chkInternet)
+    End Sub
+
+    ' Black List, White List and Subject saved with the filter on reopen with their list and buttons usable.
+    <Fact>
+    Public Sub FilterListsSavedEnabledReopenUsable()
+        NewAppPath()
+        For Each make In New Func(Of Form)() {Function() New frmASBlockedDomains, Function() New frmASWhiteList, Function() New frmASSubject}
+            Using screen = make()
+                screen.Show()
+                CType(screen.Controls.Find("chkBlockedEnabled", True)(0), CheckBox).CheckState = CheckState.Checked
+                Handler(screen, "OKButton_Click", screen, EventArgs.Empty)
+            End Using
+            Using screen = make()
+                screen.Show()
+                Assert.True(CType(screen.Controls.Find("chkBlockedEnabled", True)(0), CheckBox).Checked)
+                Assert.True(screen.Controls.Find("cmdAdd", True)(0).Enabled)
+            End Using
+        Next
     End Sub
 
     <Fact>

@@ -116,9 +116,9 @@ Friend Class frmASBlockedDomains
             ' Checking the box raises CheckStateChanged, which enables the controls disabled
             ' above; leaving it unchecked raises nothing, so they stay disabled.
             If .variables.boolEnabled = True Then
-                Me.chkBlockedEnabled.Checked = True
+                Me.chkBlockedEnabled.CheckState = System.Windows.Forms.CheckState.Checked
             Else
-                Me.chkBlockedEnabled.Checked = False
+                Me.chkBlockedEnabled.CheckState = System.Windows.Forms.CheckState.Unchecked
             End If
             
             Select Case .variables.intResponse

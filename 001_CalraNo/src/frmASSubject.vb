@@ -118,9 +118,9 @@ Friend Class frmASSubject
             Next i
 		
 			If .variables.boolEnabled Then
-				chkBlockedEnabled.Checked = True
+				chkBlockedEnabled.CheckState = System.Windows.Forms.CheckState.Checked
 			Else
-				chkBlockedEnabled.Checked = False
+				chkBlockedEnabled.CheckState = System.Windows.Forms.CheckState.Unchecked
 			End If
 		
 			Select Case .variables.intResponse

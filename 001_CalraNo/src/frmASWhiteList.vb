@@ -103,9 +103,9 @@ Partial Friend Class frmASWhiteList
                 End If
             Next
             If .variables.boolEnabled = True Then
-                chkBlockedEnabled.Checked = True
+                chkBlockedEnabled.CheckState = System.Windows.Forms.CheckState.Checked
             Else
-                chkBlockedEnabled.Checked = False
+                chkBlockedEnabled.CheckState = System.Windows.Forms.CheckState.Unchecked
             End If
         End With
 
