@@ -24,7 +24,7 @@ Friend Class frmSMTPSettingsAlerts
 		' The log is cleared so that each run shows only its own transcript.
 		txtOutput.Text = ""
 		txtOutput.Text = txtOutput.Text & "Connecting..."
-		If smtp.Logon(txtServer.Text, txtPort.Text, CInt(strError)) Then
+		If smtp.Logon(txtServer.Text, txtPort.Text, CInt(FileMain.Variables.strSMTPTimeOut), strError) Then
 			txtOutput.Text = txtOutput.Text & vbNewLine & "Connected."
 		Else
 			txtOutput.Text = txtOutput.Text & vbNewLine & strError

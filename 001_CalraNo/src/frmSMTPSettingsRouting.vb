@@ -40,7 +40,7 @@ Friend Class frmSMTPSettingsRouting
 
         txtOutput.Text = txtOutput.Text & "Connecting..."
         ' If the logon fails, cSMTP holds the text shown in the transcript.
-        If mailMain.Logon(txtServer.Text, txtPort.Text, cSMTP, "") = True Then
+        If mailMain.Logon(txtServer.Text, txtPort.Text, CInt(FileMain.Variables.strSMTPTimeOut), cSMTP) = True Then
             txtOutput.Text = txtOutput.Text & vbNewLine & "Connected."
         Else
             txtOutput.Text = txtOutput.Text & vbNewLine & cSMTP
