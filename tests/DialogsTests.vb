@@ -72,6 +72,7 @@ Public Class DialogsTests
                                       For Each name In {"lblProductName", "lblUser", "lblCompany", "lblVersion"}
                                           text(name) = seen.Controls.Find(name, True)(0).Text
                                       Next
+                                      text("components") = String.Join(" ", CType(seen.Controls("lvVersions"), ListView).Items.Cast(Of ListViewItem).Select(Function(row) row.Text & "=" & row.SubItems(1).Text))
                                       seen.BeginInvoke(New Action(AddressOf CType(seen.Controls("cmdSysInfo"), Button).PerformClick))
                                   End Sub
             tick.Start()
@@ -82,6 +83,7 @@ Public Class DialogsTests
         Assert.Equal("30 Day Evaluation User", text("lblUser"))
         Assert.Equal("15 days left", text("lblCompany"))
         Assert.Matches("^\d\d(\.\d\d)+$", text("lblVersion"))
+        Assert.Matches("(^| )PriritiaDialogs\.dll=\d", text("components")) ' the libraries beside the program, any case
         Assert.Equal({"Interface", "Routing Engine"}, CType(seen.Controls("lstDetails"), ListBox).Items.Cast(Of String))
         Assert.Same(about.picLogo.Image, CType(seen.Controls("PictureBox1"), PictureBox).Image)
         Assert.NotNull(CType(seen.Controls.Find("Image1", True)(0), PictureBox).Image)

@@ -35,9 +35,10 @@ Partial Friend Class frmAbout
             Dim strModules() As String
             ' Only the startup folder itself is searched; the list sorts ascending, so rows appear
             ' by file name.
-            strModules = Directory.GetFiles(Application.StartupPath & "\", "*.DLL")
+            strModules = Directory.GetFiles(Application.StartupPath)
             For strVersionIer = 0 To strModules.GetLength(0) - 1
                 strDLL = strModules(strVersionIer)
+                If UCase(Path.GetExtension(strDLL)) <> ".DLL" Then Continue For
                 VersionInfo = FileVersionInfo.GetVersionInfo(strDLL)
                 ' Strips the folder and backslash, e.g. "C:\App\x.dll" keeps characters from
                 ' position 8, leaving "x.dll".
