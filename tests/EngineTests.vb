@@ -200,7 +200,7 @@ Public Class EngineTests
     ' fails (logged; the mail goes on), one that flags a word in the subject ("[SPAM]").
     <Fact>
     Public Sub UserScriptsFilter()
-        Dim user = Account(Message("ann@sender.test", "flagme please"), Message("bob@sender.test", "other"))
+        Account(Message("ann@sender.test", "flagme please"), Message("bob@sender.test", "other"))
         Filter.variables.boolEnabled = True
         Dim scripts As New elmeZa.Scripting
         scripts.variables.boolEnabled = True
