@@ -30,10 +30,13 @@ Err_Handler:
 		If Err.Number <> 0 Then
 			MsgBox("Read Engine Error: " & Err.Description)
 		End If
+		FileClose(1)
 		FilterBDFileRead = False
 	End Function
 	
 	 Public Function FilterBDFileWrite(ByVal strDomains() As String) As Boolean
+		
+		On Error GoTo Err_Handler
 		
 		' Deleting first means the file afterwards holds only the 2,000 records written by this
 		' call.
@@ -49,6 +52,13 @@ Err_Handler:
 			FilePut(1, strDomains(intLoop - 1), intLoop)
 		Next 
 		FileClose(1)
+		
+		FilterBDFileWrite = True
+		Exit Function
+		
+Err_Handler: 
+		FileClose(1)
+		FilterBDFileWrite = False
 	End Function
 	
 	 Public Function FilterFLFileRead(ByRef strDomains() As String) As Boolean
@@ -71,10 +81,13 @@ Err_Handler:
 		If Err.Number <> 0 Then
 			MsgBox("Read Engine Error: " & Err.Description)
 		End If
+		FileClose(1)
 		FilterFLFileRead = False
 	End Function
 	
 	 Public Function FilterFLFileWrite(ByVal strDomains() As String) As Boolean
+		
+		On Error GoTo Err_Handler
 		
 		If Dir(Application.StartupPath & "\AcceptD.ini") <> "" Then
 			Kill(Application.StartupPath & "\AcceptD.ini")
@@ -87,6 +100,13 @@ Err_Handler:
 			FilePut(1, strDomains(intLoop - 1), intLoop)
 		Next 
 		FileClose(1)
+		
+		FilterFLFileWrite = True
+		Exit Function
+		
+Err_Handler: 
+		FileClose(1)
+		FilterFLFileWrite = False
 	End Function
 	
 	 Public Function FilterKWFileRead(ByRef strDomains() As String) As Boolean
@@ -109,10 +129,13 @@ Err_Handler:
 		If Err.Number <> 0 Then
 			MsgBox("Read Engine Error: " & Err.Description)
 		End If
+		FileClose(1)
 		FilterKWFileRead = False
 	End Function
 	
 	 Public Function FilterKWFileWrite(ByVal strDomains() As String) As Boolean
+		
+		On Error GoTo Err_Handler
 		
 		If Dir(Application.StartupPath & "\Keywords.ini") <> "" Then
 			Kill(Application.StartupPath & "\Keywords.ini")
@@ -125,5 +148,12 @@ Err_Handler:
 			FilePut(1, strDomains(intLoop - 1), intLoop)
 		Next 
 		FileClose(1)
+		
+		FilterKWFileWrite = True
+		Exit Function
+		
+Err_Handler: 
+		FileClose(1)
+		FilterKWFileWrite = False
 	End Function
 End Class
