@@ -93,7 +93,7 @@ Friend Class frmASAttachments
 		If OptionFail2.Checked = True Then ASKeywords.variables.intResponse = 2
 		If OptionFail3.Checked = True Then ASKeywords.variables.intResponse = 3
 		If OptionFail4.Checked = True Then ASKeywords.variables.intResponse = 4
-		Array.Clear(ASKeywords.variables.strKeywords, 0, ASKeywords.variables.strKeywords.GetLength(0))
+		Array.Clear(ASKeywords.variables.strKeywords, 0, ASKeywords.variables.strKeywords.Length)
 		
 		For I = 0 To chklstAttachments.Items.Count - 1
 			ASKeywords.variables.strKeywords(I + 20, 0) = chklstAttachments.Items.Item(I)
@@ -118,9 +118,11 @@ Friend Class frmASAttachments
 		
 		Dim myASKeywords As New elmeZa.FilterAttachments
 		myASKeywords.Read(MainMod.AppPath)
+		Array.Clear(myASKeywords.variables.strKeywords, 20 * myASKeywords.variables.strKeywords.GetLength(1), myASKeywords.variables.strKeywords.Length - 20 * myASKeywords.variables.strKeywords.GetLength(1))
 		
 		For I = 0 To chklstAttachments.Items.Count - 1
 			myASKeywords.variables.strKeywords(I + 20, 0) = chklstAttachments.Items.Item(I)
+			myASKeywords.variables.strKeywords(I + 20, 1) = If(chklstAttachments.GetItemChecked(I), "1", "0")
 			myASKeywords.variables.strKeywords(I + 20, 2) = chklstAttachments2.Items.Item(I)
 		Next I
 		
@@ -179,8 +181,12 @@ Friend Class frmASAttachments
 	End Sub
 	
 	Private Sub mnuAdd_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuAdd.Click
-		chklstAttachments.Items.Add(InputBox("Add Entry Name:", "Add"))
-		chklstAttachments2.Items.Add(InputBox("Add Entry Filter:", "Add"))
+		Dim strName As String = InputBox("Add Entry Name:", "Add")
+		If Trim(strName) = "" Then Exit Sub
+		Dim strFilter As String = InputBox("Add Entry Filter:", "Add")
+		If Trim(strFilter) = "" Then Exit Sub
+		chklstAttachments.Items.Add(strName)
+		chklstAttachments2.Items.Add(strFilter)
 	End Sub
 	
 	Private Sub mnuRemove_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuRemove.Click
