@@ -109,7 +109,7 @@ Partial Friend Class frmASAutoKeywords
         If OptionFail3.Checked Then x.variables.intResponse = 3
         If OptionFail4.Checked Then x.variables.intResponse = 4
 
-        Array.Clear(x.variables.strKeywords, 0, x.variables.strKeywords.GetLength(0))
+        Array.Clear(x.variables.strKeywords, 20 * x.variables.strKeywords.GetLength(1), x.variables.strKeywords.Length - 20 * x.variables.strKeywords.GetLength(1))
 
         Dim i As Int32
         For i = 0 To chklstKeywords.Items.Count - 1
@@ -132,9 +132,12 @@ Partial Friend Class frmASAutoKeywords
         x = New FilterAutoKeywords
         x.Read(AppPath)
 
+        Array.Clear(x.variables.strKeywords, 20 * x.variables.strKeywords.GetLength(1), x.variables.strKeywords.Length - 20 * x.variables.strKeywords.GetLength(1))
+
         Dim i As Int32
         For i = 0 To chklstKeywords.Items.Count - 1
             x.variables.strKeywords(i + 20, 0) = chklstKeywords.Items(i)
+            x.variables.strKeywords(i + 20, 1) = If(chklstKeywords.GetItemChecked(i), "1", "0")
         Next
 
         'download new
@@ -223,6 +226,7 @@ Partial Friend Class frmASAutoKeywords
     Private Sub cmdResetList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResetList.Click
         If MsgBox("Are you sure you want to reset and erase all settings within this list?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel) = vbYes Then
             chklstKeywords.Items.Clear()
+            lblCount.Text = "Keyword Count: " & chklstKeywords.Items.Count
         End If
     End Sub
 End Class
