@@ -59,6 +59,10 @@ Friend Class frmASBlockedDomains
     
     Private Sub cmdChange_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdChange.Click
         
+        If Len(Trim(Me.txtNewItem.Text)) = 0 Then
+            MsgBox("Please enter a valid domain", MsgBoxStyle.Information, "Filtering")
+            Exit Sub
+        End If
         Dim i As Short
         For i = 0 To lstDomains.Items.Count - 1
             If lstDomains.GetSelected(i) = True Then
