@@ -60,6 +60,10 @@ Friend Class frmASForLookup
         For shtCounter = 0 To lstDomains.Items.Count - 1
             ' Only the first selected item is replaced.
             If lstDomains.GetSelected(shtCounter) Then
+                If Len(Trim(txtNewItem.Text)) = 0 Then
+                    MsgBox("Please enter a valid domain", MsgBoxStyle.OKOnly + MsgBoxStyle.Information, "Filtering")
+                    Exit Sub
+                End If
                 lstDomains.Items(shtCounter) = txtNewItem.Text
                 Exit Sub
             End If
