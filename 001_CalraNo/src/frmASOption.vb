@@ -12,11 +12,11 @@ Friend Class frmASOption
         chkSpam.Checked = Filter.variables.boolEnabled
         txtSPAMAddress.Text = Filter.variables.strSpamAddress
 
-        If txtSPAMAddress.Text Is Nothing AndAlso InStr(txtSPAMAddress.Text, "@", CompareMethod.Text) = 0 Then
+        If txtSPAMAddress.Text = "" OrElse InStr(txtSPAMAddress.Text, "@", CompareMethod.Text) = 0 Then
             ' Suggest an address from the stored local domain first, then the Windows
             ' USERDNSDOMAIN variable, and use the bare postmaster name when neither is set.
-            If FileMain.SMTPRouting.strLocalDomain Is Nothing Then
-                If Environ("USERDNSDOMAIN") Is Nothing Then
+            If FileMain.SMTPRouting.strLocalDomain = "" Then
+                If Environ("USERDNSDOMAIN") = "" Then
                     txtSPAMAddress.Text = FileMain.Variables.PostMaster
                 Else
                     txtSPAMAddress.Text = FileMain.Variables.PostMaster & "@" & Environ("USERDNSDOMAIN")
