@@ -60,6 +60,7 @@ Friend Class frmASSubject
 	
 	Private Sub cmdChange_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdChange.Click
 		Dim i As Short
+		If Len(Trim(txtNewItem.Text)) = 0 Then Exit Sub
 		For i = 0 To lstKeywords.Items.Count - 1
 			If lstKeywords.GetSelected(i) Then
 				lstKeywords.Items.Item(i) = txtNewItem.Text
