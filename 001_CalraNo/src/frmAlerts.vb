@@ -18,12 +18,12 @@ Public Class frmAlerts
     Private Sub frmNotifications_Load(ByVal sender As System.Object, _
                        ByVal e As System.EventArgs) Handles MyBase.Load
         txtEmail.Text = FileMain.Variables.strAlertEmail
-        ' An empty stored address falls back to the postmaster at the local domain.
-        If txtEmail.Text = "" Then txtEmail.Text = FileMain.Variables.PostMaster & "@" & FileMain.SMTPRouting.strLocalDomain
-        ' This only runs for a stored address without "@", because the default above always
-        ' contains one.
+        ' An empty stored address falls back to the postmaster; its domain is added below.
+        If txtEmail.Text = "" Then txtEmail.Text = FileMain.Variables.PostMaster
+        ' This runs for a stored or default address without "@" and adds the best known
+        ' domain.
         If InStr(txtEmail.Text, "@", CompareMethod.Text) = 0 Then
-            If FileMain.SMTPRouting.strLocalDomain Is Nothing Then
+            If FileMain.SMTPRouting.strLocalDomain = "" Then
                 If Environ("USERDNSDOMAIN") Is Nothing Then
                     txtEmail.Text = FileMain.Variables.PostMaster
                 Else
