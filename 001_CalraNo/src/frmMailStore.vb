@@ -90,7 +90,7 @@ Public Class frmMailStore
 
     Private Sub cmdSendMessage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSendMessage.Click
         Dim objWeb As New Priritia.Web.Tools
-        Dim ssURL As String = "mailto: support@mailhelp.example?subject=ANALYZE MESSAGE: ARXPOP-" & Application.ProductVersion & "&body=Below is the message that you would like to be submitted for review:: " & strMail
+        Dim ssURL As String = "mailto: support@mailhelp.example?subject=ANALYZE MESSAGE: ARXPOP-" & Application.ProductVersion & "&body=Below is the message that you would like to be submitted for review:: " & Uri.EscapeDataString(Strings.Left(strMail, 65519))
         objWeb.Browse(ssURL)
     End Sub
 
@@ -101,7 +101,7 @@ Public Class frmMailStore
         objHeader.strClassPassword = "--GALROZA--"
         ssHeader = objHeader.GrabHeader(strMail)
 
-        Dim ssURL As String = "mailto: support@mailhelp.example?subject=ANALYZE HEADER: ARXPOP-" & Application.ProductVersion & "&body=Below is the message that you would like to be submitted for review:: " & ssHeader
+        Dim ssURL As String = "mailto: support@mailhelp.example?subject=ANALYZE HEADER: ARXPOP-" & Application.ProductVersion & "&body=Below is the message that you would like to be submitted for review:: " & Uri.EscapeDataString(Strings.Left(ssHeader, 65519))
         objWeb.Browse(ssURL)
 
     End Sub
@@ -111,7 +111,7 @@ Public Class frmMailStore
         Dim objWeb As New Priritia.Web.Tools
         ' The message text is read but not sent; only the AMI details go into the mail body.
         If MsgStore.ReadMSG(strEML, strFileName, "") Then
-            Dim ssURL As String = "mailto: support@mailhelp.example?subject=ANALYZE AMI: ARXPOP-" & Application.ProductVersion & "&body=Below is the message that you would like to be submitted for review:: " & MsgStore.AMI.strAmiInfo
+            Dim ssURL As String = "mailto: support@mailhelp.example?subject=ANALYZE AMI: ARXPOP-" & Application.ProductVersion & "&body=Below is the message that you would like to be submitted for review:: " & Uri.EscapeDataString(Strings.Left(MsgStore.AMI.strAmiInfo, 65519))
             objWeb.Browse(ssURL)
         Else
             MsgBox("Unable to read the EML, cannot send", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Send AMI")
@@ -136,6 +136,7 @@ Public Class frmMailStore
             MsgStore.UpdateMsgStatus(strFileName, "")
             MsgBox("Unable to update message store, try using the Resend To button", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Mail Store")
             Me.Close()
+            Exit Sub
         End If
 
         ' An empty or invalid sender is replaced by "<>", the SMTP null reverse-path.
@@ -186,7 +187,7 @@ Public Class frmMailStore
             MsgStore.UpdateMsgStatus(strFileName, "")
             MsgBox("Unable to update message store, try using the Resend To button", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Mail Store")
             Me.Close()
-            GoTo After
+            Exit Sub
         End If
 
 
