@@ -407,6 +407,7 @@ Partial Friend Class frmManagement
         For X = 0 To localListView.Items.Count - 1
             If localListView.Items(X).Selected = True Then Exit For
         Next 
+        If X = localListView.Items.Count Then Exit Function
         RuleIndex = X
         Select Case localTreeView.SelectedNode.Tag
             Case "E"
@@ -531,6 +532,7 @@ Partial Friend Class frmManagement
                 Else
                     xstatusbarLocal.Items(0).Text = "Ready"
                     xtoolbarLocal.Items(0).Enabled = False
+                    boolChangesMade = False
                     temp = ""
                     With localTreeView.SelectedNode
                         ' The list is rebuilt for whichever tree node is selected, using that
@@ -539,9 +541,8 @@ Partial Friend Class frmManagement
                     End With
                 End If
             End If
-            ' Reached only with auto save on. The flag is cleared after any write attempt, so a
-            ' failed write is not tried again until another change is made.
-            boolChangesMade = False
+            ' Reached only with auto save on. The flag is cleared only after a successful write,
+            ' so a failed write is tried again on the next tick.
             Try
                 ' The row is reselected inside Try because the rebuilt list may no longer have
                 ' that index.
