@@ -264,7 +264,7 @@ Partial Friend Class frmManagement
         If OpenFileDialog.FileName = "" Or Dir(OpenFileDialog.FileName) = "" Then Exit Sub
 
         If svcControlGALROZA.Status = ServiceProcess.ServiceControllerStatus.Running Then
-            If MsgBox("To restore your settings, the service must stop.  Do you want to continue?", MsgBoxStyle.YesNoCancel, "Restore") = MsgBoxResult.No Then
+            If MsgBox("To restore your settings, the service must stop.  Do you want to continue?", MsgBoxStyle.YesNoCancel, "Restore") <> MsgBoxResult.Yes Then
                 Exit Sub
             End If
         End If
@@ -275,12 +275,14 @@ Partial Friend Class frmManagement
             svcControlGALROZA.Stop()
         End If
 
-        ' There is no time limit here: the loop ends only when the service reports Stopped.
+        ' There is no time limit here: the loop ends when the service reports Stopped, and the
+        ' restore stops if the service is back to Running, as when it failed the stop.
         ' Refresh is required on each pass because ServiceController caches Status until Refresh
         ' is called. DoEvents keeps the console painting while it waits.
         Do While svcControlGALROZA.Status <> ServiceProcess.ServiceControllerStatus.Stopped
             Application.DoEvents()
             svcControlGALROZA.Refresh()
+            If svcControlGALROZA.Status = ServiceProcess.ServiceControllerStatus.Running Then Exit Sub
         Loop
 
         Try
