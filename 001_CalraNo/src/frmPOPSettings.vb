@@ -103,6 +103,7 @@ LogoutFailure:
             ' The account name also names the message cache file, so it cannot be changed after
             ' the account exists.
             txtAccountName.Enabled = False
+            cmdReset.Enabled = chkRemember.Checked
         Else
             ' There is no saved account to clear a cache for yet.
             cmdReset.Enabled = False
@@ -255,8 +256,8 @@ LogoutFailure:
     End Sub
 
     Private Sub chkRemember_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkRemember.CheckedChanged
-        ' This runs on every change, including after Load, so the reset button follows the
-        ' checkbox from then on.
-        cmdReset.Enabled = chkRemember.Checked
+        ' This runs on every change, including after Load, so for a saved account the reset
+        ' button follows the checkbox from then on; for a new account it stays disabled.
+        cmdReset.Enabled = chkRemember.Checked And EditMode
     End Sub
 End Class
