@@ -42,17 +42,15 @@ Friend Class frmSchedule
     End Sub
     Private Sub OKBut_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKBut.Click
         ' Val reads the leading number and Int truncates, so "15.9 min" gives 15, and text without
-        ' digits gives 0 and is rejected as below the minimum. ChkInterval is written before any
-        ' check and keeps that value even when the dialog stays open.
-        FileMain.Schedule.ChkInterval = Int(Val(TimeTxt.Text))
-        If FileMain.Schedule.ChkInterval < vscrollMin.Minimum Then
+        ' digits gives 0 and is rejected as below the minimum. ChkInterval is written only when
+        ' the dialog saves.
+        Dim dblInterval As Double = Int(Val(TimeTxt.Text))
+        If dblInterval < vscrollMin.Minimum Then
             MsgBox("You cannot specify a value less than " & Trim(Str(vscrollMin.Minimum)) & " minute.", 48, "Schedule")
-            FileMain.Schedule.ChkInterval = vscrollMin.Minimum
             TimeTxt.Text = Trim(Str(vscrollMin.Minimum))
             Exit Sub
-        ElseIf FileMain.Schedule.ChkInterval > vscrollMin.Maximum Then
+        ElseIf dblInterval > vscrollMin.Maximum Then
             MsgBox("You cannot specify a value greater than " & Trim(Str(vscrollMin.Maximum)) & " minutes.", 48, "Schedule")
-            FileMain.Schedule.ChkInterval = vscrollMin.Maximum
             TimeTxt.Text = Trim(Str(vscrollMin.Maximum))
             Exit Sub
         Else
@@ -73,6 +71,7 @@ Friend Class frmSchedule
                 FileMain.Schedule.boolWeekdays(5) = Not chkFriday.Checked
                 FileMain.Schedule.boolWeekdays(6) = Not chkSaturday.Checked
 
+                FileMain.Schedule.ChkInterval = dblInterval
                 FileMain.Schedule.boolTimeEnabled = chkTimeEnabled.Checked
                 FileMain.Schedule.LongStartWeekday = timeWeekdayStart.Value.ToOADate - Fix(timeWeekdayStart.Value.ToOADate)
                 FileMain.Schedule.LongEndWeekday = timeWeekdayEnd.Value.ToOADate - Fix(timeWeekdayEnd.Value.ToOADate)
