@@ -17,8 +17,8 @@ Public Class frmScript
 
     Dim fileScript As New elmeZa.Scripting
     ''' <summary>
-    ''' List index of the selected row, or -1 when none. It is used directly as the row in
-    ''' strScripts.
+    ''' Row in strScripts of the selected list item, or -1 when none. Each list item keeps its
+    ''' row in Tag.
     ''' </summary>
     Dim intSelected As Integer = -1
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
@@ -49,6 +49,7 @@ Public Class frmScript
             If fileScript.variables.strScripts(i, 2) <> "" Then
 
                 With lstScripts.Items.Add(fileScript.variables.strScripts(i, 2))
+                    .Tag = i
                     Try
                         .Checked = Boolean.Parse(fileScript.variables.strScripts(i, 0))
                     Catch ex As Exception
@@ -107,8 +108,7 @@ Public Class frmScript
         Dim i As Integer
         Dim strExt As String
 
-        OpenFile.ShowDialog()
-        If OpenFile.FileName <> "" Then
+        If OpenFile.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso OpenFile.FileName <> "" Then
 
             ' The file goes into the first row whose path is empty. With no free row nothing is
             ' linked and no message appears.
@@ -116,9 +116,9 @@ Public Class frmScript
                 If fileScript.variables.strScripts(i, 2) = "" Then
                     fileScript.variables.strScripts(i, 0) = Boolean.FalseString
                     If InStr(OpenFile.FileName, ".", CompareMethod.Text) Then
-                        ' Everything after the first dot counts as the extension, so
-                        ' "filter.v2.js" yields "v2.js" and the language becomes -1.
-                        strExt = Mid(OpenFile.FileName, InStr(OpenFile.FileName, ".", CompareMethod.Text) + 1)
+                        ' Everything after the last dot counts as the extension, so
+                        ' "filter.v2.js" yields "js".
+                        strExt = Mid(OpenFile.FileName, InStrRev(OpenFile.FileName, ".") + 1)
                         If strExt = "js" Then
                             ' FindStringExact returns the item's index, or -1 when the text is
                             ' absent.
@@ -129,8 +129,8 @@ Public Class frmScript
                             fileScript.variables.strScripts(i, 1) = "-1"
                         End If
                     Else
-                        ' Boolean.Parse rejects "-1", so RefreshList shows this row unchecked.
-                        fileScript.variables.strScripts(i, 0) = CStr(-1)
+                        ' With no extension the language is left undefined.
+                        fileScript.variables.strScripts(i, 1) = CStr(-1)
                     End If
                     fileScript.variables.strScripts(i, 2) = OpenFile.FileName
                     ' New links start disabled and with run mode 0, "as a filter".
@@ -143,13 +143,16 @@ Public Class frmScript
     End Sub
 
     Private Sub lstScripts_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstScripts.SelectedIndexChanged
-        ' SelectedIndices(0) throws when no row is selected, and that case maps to -1.
+        Dim intRow As Integer
+        ' SelectedItems(0) throws when no row is selected, and that case maps to -1.
         Try
-            intSelected = lstScripts.SelectedIndices(0)
+            intRow = CInt(lstScripts.SelectedItems(0).Tag)
         Catch ex As Exception
-            intSelected = -1
+            intRow = -1
         End Try
-        If intSelected <> -1 Then
+        ' Held at -1 while the combo boxes are filled so their change handlers store nothing.
+        intSelected = -1
+        If intRow <> -1 Then
             ' Cleared first so a value from the previous row is not left showing when the
             ' conversions below fail.
             cboLanguage.Text = ""
@@ -160,14 +163,15 @@ Public Class frmScript
             '    b) messed up in the config file
             '    we handle this very gracefully by just not displaying a value
             Try
-                cboLanguage.Text = CStr(cboLanguage.Items(CInt(fileScript.variables.strScripts(intSelected, 1))))
+                cboLanguage.Text = CStr(cboLanguage.Items(CInt(fileScript.variables.strScripts(intRow, 1))))
             Catch ex As Exception
             End Try
             Try
-                cboRunAs.Text = CStr(cboRunAs.Items(CInt(fileScript.variables.strScripts(intSelected, 3))))
+                cboRunAs.Text = CStr(cboRunAs.Items(CInt(fileScript.variables.strScripts(intRow, 3))))
             Catch ex As Exception
             End Try
         End If
+        intSelected = intRow
     End Sub
 
     Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
@@ -191,9 +195,9 @@ Public Class frmScript
         If e.CurrentValue = Windows.Forms.CheckState.Unchecked Then
             ' ItemCheck fires before the box changes, so CurrentValue is the old state and the
             ' stored flag is its opposite.
-            fileScript.variables.strScripts(e.Index, 0) = Boolean.TrueString
+            fileScript.variables.strScripts(CInt(lstScripts.Items(e.Index).Tag), 0) = Boolean.TrueString
         Else
-            fileScript.variables.strScripts(e.Index, 0) = Boolean.FalseString
+            fileScript.variables.strScripts(CInt(lstScripts.Items(e.Index).Tag), 0) = Boolean.FalseString
         End If
     End Sub
 
@@ -203,7 +207,7 @@ Public Class frmScript
             Exit Sub
         End If
         Dim scriptEditor As New Priritia.Scripting.Editor
-        scriptEditor.strFileName = Me.lstScripts.Items(intSelected).SubItems(0).Text
+        scriptEditor.strFileName = fileScript.variables.strScripts(intSelected, 2)
         ' A 1 by 2 array holding one name and object pair: "message" and a new classStructures.
         scriptEditor.objsToLoad = New Object(0, 1) {}
         Dim theMessage As New classStructures
