@@ -60,9 +60,6 @@ Friend Class frmSizeThrottle
 			MsgBox("Message size restriction must be higher than zero", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Size Trottling")
 		Else
 
-			FileMain.Variables.boolThrottleSizeEnabled = chkEnabled.Checked
-			FileMain.Variables.strThrottleSizeCount = Trim(Str(Val(txtAmount.Text) * 1024))
-
 			' Only the time-of-day fraction of each OA date is compared, because Fix removes the
 			' whole-day part. For example, 0.75 (18:00) > 0.25 (06:00) is rejected. Equal start
 			' and end times pass.
@@ -73,6 +70,9 @@ Friend Class frmSizeThrottle
 				MsgBox("Your current Weekend end time is earlier than the start time.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "Schedule")
 				Exit Sub
 			End If
+
+			FileMain.Variables.boolThrottleSizeEnabled = chkEnabled.Checked
+			FileMain.Variables.strThrottleSizeCount = Trim(Str(Val(txtAmount.Text) * 1024))
 
 			FileMain.SizeThrottleSchedule.boolWeekdays(0) = Not (chkSunday.Checked)
 			FileMain.SizeThrottleSchedule.boolWeekdays(1) = Not (chkMonday.Checked)
