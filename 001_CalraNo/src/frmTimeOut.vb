@@ -29,7 +29,15 @@ Friend Class frmTimeOut
 	Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
 		' A scroll bar reaches at most Maximum - LargeChange + 1; with Maximum 300 and the default
 		' LargeChange of 10, anything above 291 is rejected.
-		If CDbl(txtTimeoutPop.Text) > ((VScrollPop.Maximum) - (VScrollPop.LargeChange) + 1) Or CDbl(txtTimeoutSMTP.Text) > ((VScrollSmtp.Maximum) - (VScrollSmtp.LargeChange) + 1) Then
+		Dim dblPop As Double
+		Dim dblSmtp As Double
+		If Not Double.TryParse(txtTimeoutPop.Text, dblPop) OrElse Not Double.TryParse(txtTimeoutSMTP.Text, dblSmtp) _
+			OrElse dblPop < VScrollPop.Minimum OrElse dblSmtp < VScrollSmtp.Minimum _
+			OrElse dblPop <> Int(dblPop) OrElse dblSmtp <> Int(dblSmtp) Then
+			MsgBox("The timeout values must be whole numbers no less than " & Trim(Val(CStr(VScrollPop.Minimum))))
+			Exit Sub
+		End If
+		If dblPop > ((VScrollPop.Maximum) - (VScrollPop.LargeChange) + 1) Or dblSmtp > ((VScrollSmtp.Maximum) - (VScrollSmtp.LargeChange) + 1) Then
             MsgBox("The timeout values must be less than " & Trim(Val(CStr(VScrollPop.Maximum))))
 			Exit Sub
 		End If
