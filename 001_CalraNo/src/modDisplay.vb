@@ -165,6 +165,7 @@ Module modDisplay
                 'ADVANCED FEATURES SECTION
                 '-------------------------------------------------------------------------------------
             ElseIf strTag = "L" Then ' Advanced Features
+                mylistview.Columns.Clear() : mylistview.Columns.Add("Name", CInt(frmManage.localListView.Width / 2.5), HorizontalAlignment.Left) : mylistview.Columns.Add("Comment", CInt(frmManage.localListView.Width / 2.5 * 2), HorizontalAlignment.Left)
                 mylistviewitem = .Add("User Scripts") : mylistviewitem.Tag = "L1" : mylistviewitem.SubItems.Add("Provides an extension to allow VBScript and JScript file to run") : mylistviewitem.ImageIndex = 9
                 mylistviewitem = .Add("Message Trottling") : mylistviewitem.Tag = "L7" : mylistviewitem.SubItems.Add("Throttle how many messages are download per account per query") : mylistviewitem.ImageIndex = 27
                 mylistviewitem = .Add("Size Trottling") : mylistviewitem.Tag = "L8" : mylistviewitem.SubItems.Add("Throttle the size of each message") : mylistviewitem.ImageIndex = 27
