@@ -23,6 +23,7 @@ Module modSPAMFile
         Exit Function
 err_handler:
         If Not Err.Number = 0 Then MsgBox("Read Engine Error: " & Err.Description)
+        FileClose(1)
         FilterBDFileRead = False
     End Function
     Public Function FilterBDFileWrite() As Boolean
@@ -41,7 +42,7 @@ err_handler:
 
         FileClose(1)
 
-
+        FilterBDFileWrite = True
     End Function
     Public Function FilterFLFileRead() As Boolean
         On Error GoTo err_handler
@@ -60,6 +61,7 @@ err_handler:
         Exit Function
 err_handler:
         If Not Err.Number = 0 Then MsgBox("Read Engine Error: " & Err.Description)
+        FileClose(1)
         FilterFLFileRead = False
     End Function
     Public Function FilterFLFileWrite() As Boolean
@@ -75,6 +77,7 @@ err_handler:
 
         FileClose(1)
 
+        FilterFLFileWrite = True
     End Function
     Public Function FilterKWFileRead() As Boolean
         On Error GoTo err_handler
@@ -93,6 +96,7 @@ err_handler:
         Exit Function
 err_handler:
         If Not Err.Number = 0 Then MsgBox("Read Engine Error: " & Err.Description)
+        FileClose(1)
         FilterKWFileRead = False
     End Function
     Public Function FilterKWFileWrite() As Boolean
@@ -108,6 +112,7 @@ err_handler:
 
         FileClose(1)
 
+        FilterKWFileWrite = True
     End Function
 
 End Module
