@@ -71,9 +71,13 @@ Module modTaldaZoReboot
         serviceCtrl.Start()
         serviceCtrl.Refresh()
         ' Status is cached until Refresh is called, so each check is preceded by Refresh. The loop
-        ' has no time limit and exits only on Running.
+        ' has no time limit; it exits on Running, or returns False if the service falls back to Stopped.
         While serviceCtrl.Status <> ServiceControllerStatus.Running
             Application.DoEvents()
+            If serviceCtrl.Status = ServiceControllerStatus.Stopped Then
+                System.Console.Write("Service did not start" & vbCrLf)
+                Return False
+            End If
             ' Repeated Start calls throw while the service is still pending. Those errors are
             ' swallowed so the wait loop keeps polling.
             Try : serviceCtrl.Start()
@@ -95,6 +99,10 @@ Module modTaldaZoReboot
             serviceCtrl.Refresh()
             While serviceCtrl.Status <> ServiceControllerStatus.Stopped
                 Application.DoEvents()
+                If serviceCtrl.Status = ServiceControllerStatus.Running Then
+                    System.Console.Write("Service did not stop" & vbCrLf)
+                    Return False
+                End If
                 Try : serviceCtrl.Stop()
                 Catch ex As Exception
                 End Try
