@@ -184,7 +184,7 @@ Public Class welleDorReader
         'Update start location
         If intLocE < intStart + intEnd Then intStart = intLocE
         'Update end location
-        If intTester + intEnd > intEnd Then intEnd = intTester + intEnd
+        If intTester > 0 AndAlso intLocS(0) + intTester - 1 > intEnd Then intEnd = intLocS(0) + intTester - 1
     End Function
 
 
@@ -297,7 +297,7 @@ Public Class welleDorReader
             If strhold.ValidateEmailaddress(strFrom, True) = True Then
                 Return True
             Else
-                strFrom = Mid(Header.strFrom, "From: ".Length).Trim
+                strFrom = Header.strFrom.Trim
                 If strhold.ValidateEmailaddress(strFrom, True) = True Then
                     Return True
                 Else
@@ -320,7 +320,7 @@ Public Class welleDorReader
         While intA >= 1
             If Mid(strHeaderItem, intA, 1) = " " Then
                 strTemp = Mid(strHeaderItem, intA + 1, strHeaderItem.LastIndexOf(strRemoteDomain) - intA + Len(strRemoteDomain))
-                strTemp = Left(strTemp, InStr(1, LCase(strTemp), "@" & LCase(strRemoteDomain)))
+                strTemp = Left(strTemp, InStr(1, LCase(strTemp), strRemoteDomain))
 
                 If strTemp.Trim = "" Then GoTo 4
                 If intNumRead > UBound(strRemoteUsers) Then Return False
@@ -435,14 +435,14 @@ Public Class welleDorReader
             If InStr(intTemp, strGrab, "<") = 0 And InStr(intTemp, strGrab, ",") = 0 Then
                 'check to couple extra users put into wrong spot
                 intB = 0
-                If intB <= UBound(strRemoteUsers) AndAlso strHold.ValidateEmailaddress(strHold.FixEmailAddress(Header.strTo), True) Then
+                If intB <= UBound(strRemoteUsers) AndAlso strHold.ValidateEmailaddress(strHold.FixEmailAddress(Header.strTo), True) AndAlso InStr(1, LCase(Header.strTo), "@" & LCase(strRemoteDomain)) > 0 Then
                     Header.strTo = Left(Header.strTo, InStr(1, LCase(Header.strTo), "@" & LCase(strRemoteDomain)))
                     Header.strTo = Header.strTo & strLocalDomain
                     strRemoteUsers(intB) = strHold.FixEmailAddress(Header.strTo)
                     intB += 1
                     ReadHeaderTo = True
                 End If
-                If intB <= UBound(strRemoteUsers) AndAlso strHold.ValidateEmailaddress(strHold.FixEmailAddress(Header.strCc), True) Then
+                If intB <= UBound(strRemoteUsers) AndAlso strHold.ValidateEmailaddress(strHold.FixEmailAddress(Header.strCc), True) AndAlso InStr(1, LCase(Header.strCc), "@" & LCase(strRemoteDomain)) > 0 Then
                     Header.strCc = Left(Header.strCc, InStr(1, LCase(Header.strCc), "@" & LCase(strRemoteDomain)))
                     Header.strCc = Header.strCc & strLocalDomain
                     strRemoteUsers(intB) = strHold.FixEmailAddress(Header.strCc)
@@ -548,7 +548,9 @@ Public Class welleDorReader
                     CommaRead = True
                 End If
 2:
+                intNumRead = intNumRead2 - 1
                 findDuplicates(strRemoteUsers, strTemp, intNumRead)
+                intNumRead2 = intNumRead + 1
                 intPos = intNextPos + 1
             End While
             intNumRead = intNumRead2
@@ -598,7 +600,9 @@ Public Class welleDorReader
                     boolFound = True
                 End If
 4:
+                intNumRead = intNumRead2 - 1
                 findDuplicates(strRemoteUsers, strTemp, intNumRead)
+                intNumRead2 = intNumRead + 1
                 intEnd = intStart
             End While
 2:
