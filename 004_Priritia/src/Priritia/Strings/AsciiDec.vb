@@ -1,5 +1,7 @@
 Option Explicit On
 
+Imports System.Text.RegularExpressions
+
 Namespace Priritia.Strings
 ''' <summary>Class galrozaAsciiDec</summary>
 ''' <remarks>Version 1.0</remarks>
@@ -22,27 +24,29 @@ Public Class galrozaAsciiDec
             VerifyPassword = False
         End If
     End Function
+    Private Function DecChar(ByVal m As Match) As String
+        Return ChrW(CInt(m.Groups(1).Value))
+    End Function
+    Private Function HexChar(ByVal m As Match) As String
+        Return Chr(Convert.ToInt32(m.Groups(1).Value, 16))
+    End Function
 #End Region
 
 #Region " Public Routines "
     ''' <summary>Decode Decimal-Encoded Ascii</summary>
     Public Function DecodeDec(ByVal strText As String) As String
         If VerifyPassword() Then
-            ' Only codes 0 to 255 without leading zeros match. Trim drops the space Str puts
-            ' before the number, so 65 gives "&#65;" and becomes "A".
-            For i As Integer = 0 To 255
-                strText = strText.Replace("&#" & Trim(Str(i)) & ";", Chr(i))
-            Next
+            ' Only codes 0 to 255 without leading zeros match, in one pass, so 65 written
+            ' as "&#65;" becomes "A".
+            strText = Regex.Replace(strText, "&#(25[0-5]|2[0-4][0-9]|1[0-9][0-9]|[1-9][0-9]|[0-9]);", AddressOf DecChar)
             DecodeDec = strText
         End If
     End Function
     ''' <summary>Decode HexaDecimal-Encoded Ascii</summary>
     Public Function DecodeHex(ByVal strText As String) As String
         If VerifyPassword() Then
-            ' Hex gives uppercase digits without padding, so only forms like "%A;" match.
-            For i As Integer = 0 To 255
-                strText = strText.Replace("%" & Trim(Hex(i)) & ";", Chr(i))
-            Next
+            ' Only uppercase digits without padding match, in one pass, so forms like "%A;".
+            strText = Regex.Replace(strText, "%([1-9A-F][0-9A-F]|[0-9A-F]);", AddressOf HexChar)
             DecodeHex = strText
         End If
     End Function
