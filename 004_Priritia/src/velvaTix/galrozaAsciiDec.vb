@@ -1,5 +1,6 @@
 Option Explicit On
 Imports System
+Imports System.Text.RegularExpressions
 
 Namespace velvaTix
 Public Class galrozaAsciiDec
@@ -30,21 +31,16 @@ Public Class galrozaAsciiDec
 #Region " Decode Function "
     Function DecodeDec(ByVal strText As String) As String
         If VerifyPassword() = False Then Exit Function
-        ' Ascending order lets a decoded "&" join the text after it, so "&#38;#65;" becomes "A".
-        For intCount As Integer = 0 To 255 '0-255
-            ' Str puts a space before positive numbers, hence Trim. "&#065;" and codes above 255
-            ' are left as they are.
-            strText = strText.Replace("&#" & Trim(Str(intCount)) & ";", Chr(intCount))
-        Next intCount
+        ' One pass over the text, so a decoded "&" is not read again: "&#38;#65;" becomes "&#65;".
+        ' "&#065;" and codes above 255 are left as they are.
+        strText = Regex.Replace(strText, "&#(0|[1-9][0-9]{0,2});", Function(m As Match) If(CInt(m.Groups(1).Value) <= 255, CStr(ChrW(CInt(m.Groups(1).Value))), m.Value))
         Return strText
     End Function
     Function DecodeHex(ByVal strText As String) As String
         If VerifyPassword() = False Then Exit Function
-        For intCount As Integer = 0 To 255
-            ' Hex gives uppercase with no leading zeros, so "%A;" matches but "%0A;" and "%a;" do
-            ' not.
-            strText = strText.Replace("%" & Trim(Hex(intCount)) & ";", Chr(intCount))
-        Next intCount
+        ' Only uppercase with no leading zeros is matched, so "%A;" matches but "%0A;" and "%a;" do
+        ' not.
+        strText = Regex.Replace(strText, "%(0|[1-9A-F][0-9A-F]?);", Function(m As Match) CStr(Chr(Convert.ToInt32(m.Groups(1).Value, 16))))
         Return strText
     End Function
 #End Region
