@@ -82,6 +82,7 @@ Public Class galrozaBase64
     Function Decode(ByVal strIn As String) As String 'Take 4 Base 64 bytes-> convert to 3 Base 128 bytes
         If VerifyPassword() = False Then Exit Function
         Dim strOut As String
+        strIn = Replace(Replace(strIn, vbCr, ""), vbLf, "")
         For strPos As Integer = 1 To Len(strIn) Step 4 'A Bast64 unit consists of 4 chars
             Dim num1, num2, num3, num4 As Integer
             Dim intBase128_1, intBase128_2, intBase128_3 As Integer
