@@ -93,9 +93,9 @@ Namespace Priritia.Strings
         Public Function isIPv4(ByVal strString As String) As Boolean
             Dim strNames() As String = strString.Split(CChar("."))
             If Not strNames Is Nothing Then
-                If strNames.Length >= 3 Then
+                If strNames.Length = 4 Then
                     ' Upper-casing first matters because RemoveAlpha strips only the capitals A–Z.
-                    ' The test passes any text with at least three dot-separated parts and none of
+                    ' The test passes any text with exactly four dot-separated parts and none of
                     ' those letters.
                     If RemoveAlpha(strString.ToUpper) = strString.ToUpper Then '---if we take out the letters and it doesn't change--then it is just an IP address.
                         Return True
@@ -212,7 +212,7 @@ Namespace Priritia.Strings
                 strValue = strValue.Replace("@", "A")
                 strValue = strValue.Replace("$", "S")
                 strValue = strValue.Replace("0", "O")
-                strValue = strValue.Replace("3", "S")
+                strValue = strValue.Replace("3", "E")
                 strValue = strValue.Replace("4", "A")
                 strReturn = strValue
             End If
@@ -380,10 +380,9 @@ Namespace Priritia.Strings
                         Case "Y"
                         Case "Z"
 
-                        ' Apostrophe, slash and underscore are kept as well.
-                        Case "'"
-                        Case "/"
-                        Case "_"
+                        ' Apostrophe, slash and underscore are kept as well when boolKeepPunctuation is True.
+                        Case "'", "/", "_"
+                            If Not boolKeepPunctuation Then strTest = ""
 
                         Case Else
                             strTest = ""
@@ -514,17 +513,17 @@ Namespace Priritia.Strings
                     'start of an attribute
                     Dim int_charstart As Integer = int_curchar
                     While Not Mid(strTempText, int_curchar, 1) = ">" 'find the end of the attribute
-                        ' An unclosed "<!" leaves the function with its default return value,
-                        ' Nothing, instead of the text.
-                        If int_curchar > Len(strTempText) Then Exit Function
+                        ' An unclosed "<!" returns the text with the unclosed part left in place.
+                        If int_curchar > Len(strTempText) Then Return strTempText
                         int_curchar += 1
                     End While
                     ' Both sides are trimmed before joining, so whitespace around a removed part
                     ' disappears: "a <!-- x --> b" becomes "ab".
-                    strTempText = (Trim(Mid(strTempText, 1, int_charstart - 1)) & Trim(Mid(strTempText, int_curchar + 1)))
-                    ' Stepping back one lets Next land on the same position, which now holds the
-                    ' text that followed the removed part.
-                    int_curchar = int_charstart - 1
+                    Dim strHead As String = Trim(Mid(strTempText, 1, int_charstart - 1))
+                    strTempText = (strHead & Trim(Mid(strTempText, int_curchar + 1)))
+                    ' Stepping back to the end of the kept text lets Next land where the text that
+                    ' followed the removed part now starts.
+                    int_curchar = Len(strHead)
                 End If
             Next
             Return (strTempText)
@@ -538,14 +537,14 @@ Namespace Priritia.Strings
                     'start of an attribute
                     Dim int_charstart As Integer = int_curchar
                     While Not Mid(strTempText, int_curchar, 1) = ">" 'find the end of the attribute
-                        ' A "<" with no later ">", as in "a < b", makes the function return
-                        ' Nothing.
-                        If int_curchar > Len(strTempText) Then Exit Function
+                        ' A "<" with no later ">", as in "a < b", returns the text with that part
+                        ' left in place.
+                        If int_curchar > Len(strTempText) Then Return strTempText
                         int_curchar += 1
                     End While
-                    ' Trimming both sides joins words separated only by tags: "<b>Hello</b>
-                    ' <i>World</i>" becomes "HelloWorld".
-                    strTempText = (Trim(Mid(strTempText, 1, int_charstart - 1)) & Trim(Mid(strTempText, int_curchar + 1)))
+                    ' Both sides are joined untrimmed, so "<b>Hello</b> <i>World</i>" becomes
+                    ' "Hello World".
+                    strTempText = (Mid(strTempText, 1, int_charstart - 1) & Mid(strTempText, int_curchar + 1))
                     int_curchar = int_charstart - 1
                 End If
             Next
@@ -560,6 +559,7 @@ Namespace Priritia.Strings
             ' passes. Nothing gives False because boolvalid stays False. Any character
             ' FixEmailAddress strips, such as a space, makes the address invalid.
             If LCase(FixEmailAddress(strAddress, boolvalid)) = LCase(strAddress) And boolvalid Then
+                If boolRequireFullDNS And InStr(Mid(strAddress, InStr(strAddress, "@") + 1), ".") = 0 Then Return False
                 Return True
             Else
                 Return False
@@ -650,6 +650,8 @@ Namespace Priritia.Strings
             End If
 
             If strEmailAddress.Trim = "" Then boolValid = False
+            ' An address without "@" is marked invalid.
+            If InStr(strEmailAddress, "@", CompareMethod.Text) = 0 Then boolValid = False
             ' An address ending in "@" is marked invalid but is still returned.
             If Mid(strEmailAddress, InStr(strEmailAddress, "@", CompareMethod.Text) + 1).Trim.Length = 0 Then boolValid = False
             Return strEmailAddress
