@@ -79,7 +79,7 @@ Public Class strings
         strValue = strValue.Replace("@", "A")
         strValue = strValue.Replace("$", "S")
         strValue = strValue.Replace("0", "O")
-        strValue = strValue.Replace("3", "S")
+        strValue = strValue.Replace("3", "E")
         strValue = strValue.Replace("4", "A")
 
 
@@ -105,15 +105,15 @@ Public Class strings
         strValue = strValue.Replace("Í", "I")
         strValue = strValue.Replace("Î", "I")
         strValue = strValue.Replace("Ï", "I")
-        strValue = strValue.Replace("Ò", "")
-        strValue = strValue.Replace("Ó", "")
-        strValue = strValue.Replace("Ô", "")
-        strValue = strValue.Replace("Õ", "")
-        strValue = strValue.Replace("Ö", "")
-        strValue = strValue.Replace("Ù", "")
-        strValue = strValue.Replace("Ú", "")
-        strValue = strValue.Replace("Û", "")
-        strValue = strValue.Replace("Ü", "")
+        strValue = strValue.Replace("Ò", "O")
+        strValue = strValue.Replace("Ó", "O")
+        strValue = strValue.Replace("Ô", "O")
+        strValue = strValue.Replace("Õ", "O")
+        strValue = strValue.Replace("Ö", "O")
+        strValue = strValue.Replace("Ù", "U")
+        strValue = strValue.Replace("Ú", "U")
+        strValue = strValue.Replace("Û", "U")
+        strValue = strValue.Replace("Ü", "U")
 
         Return strValue
 
@@ -289,6 +289,7 @@ Public Class strings
         '////////////////////////////////////////////////////////////////
         Dim i As Object
         Dim j As Integer
+        Dim strHead As String
         Dim outstring As String
 
         outstring = CStr(strText)
@@ -302,13 +303,14 @@ Public Class strings
                 j = CInt(i)
                 Do Until Mid(outstring, CInt(i), 1) = ">"
                     i = i + 1
-                    ' An "<!" with no later ">" makes the function return Nothing.
-                    If i > Len(outstring) Then Exit Function
+                    ' An "<!" with no later ">" returns the text with that part left in place.
+                    If i > Len(outstring) Then Return outstring
                 Loop
 
                 ' Trim on both pieces also removes whitespace next to the removed block.
-                outstring = Trim(Mid(outstring, 1, j - 1)) & Trim(Mid(outstring, i + 1))
-                i = j
+                strHead = Trim(Mid(outstring, 1, j - 1))
+                outstring = strHead & Trim(Mid(outstring, i + 1))
+                i = Len(strHead)
             End If
 
         Next i
@@ -320,22 +322,24 @@ Public Class strings
         '////////////////////////////////////////////////////////////////
         Dim i As Object
         Dim j As Integer
+        Dim strHead As String
         Dim outstring As String
 
         outstring = CStr(strText)
         For i = 1 To Len(outstring)
 
             ' Any "<", even in plain text like "a < b", removes everything through the next ">".
-            ' If no ">" follows, Nothing is returned.
+            ' If no ">" follows, the text is returned with that part left in place.
             If Mid(outstring, CInt(i), 1) = "<" Then
                 j = CInt(i)
                 Do Until Mid(outstring, CInt(i), 1) = ">"
                     i = i + 1
-                    If i > Len(outstring) Then Exit Function
+                    If i > Len(outstring) Then Return outstring
                 Loop
 
-                outstring = Trim(Mid(outstring, 1, j - 1)) & Trim(Mid(outstring, i + 1))
-                i = j
+                strHead = Mid(outstring, 1, j - 1)
+                outstring = strHead & Mid(outstring, i + 1)
+                i = Len(strHead)
             End If
 
         Next i
@@ -435,6 +439,7 @@ Public Class strings
                     ValidateEmailaddress = True
                 Else
                     ValidateEmailaddress = False
+                    Exit Function
                 End If
             End If
 
