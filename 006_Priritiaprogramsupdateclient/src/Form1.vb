@@ -31,9 +31,8 @@ Partial Public Class Form1
 
     Private Sub cmdStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStart.Click
 
-        ' The lookup runs on a new thread so the click handler returns at once.
-        Dim thrStart As New Threading.Thread(AddressOf doStart)
-        thrStart.Start()
+        ' The lookup is queued on the UI thread so the click handler returns at once.
+        Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf doStart))
 
     End Sub
 
@@ -72,7 +71,15 @@ Partial Public Class Form1
         Dim astrUpdates() As String
         ' Val reads the leading digits and gives 0 for non-numeric text, so "4500x" becomes port
         ' 4500.
-        If objUpdate.GetUpdates(DesiredProduct, CInt(Val(intPort)), Version, Host, astrUpdates) = True Then
+        ' The lookup runs on its own thread while this one keeps the window drawn.
+        Dim bFound As Boolean
+        Dim thrStart As New Threading.Thread(Sub() bFound = objUpdate.GetUpdates(DesiredProduct, CInt(Val(intPort)), Version, Host, astrUpdates))
+        thrStart.Start()
+        Do While thrStart.IsAlive
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+        If bFound = True Then
 
             ProgressBar.Value = 60
             ' A successful call that returns no array is reported the same way as a failed
@@ -156,8 +163,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub cmdUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUpdate.Click
-        Dim thrUpdate As New Threading.Thread(AddressOf DoUpdate)
-        thrUpdate.Start()
+        Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf DoUpdate))
     End Sub
     Private Sub DoUpdate()
 
@@ -238,16 +244,19 @@ Partial Public Class Form1
 
             lstStatus.Items.Add("Verifying that the applications are now shutdown...")
             ' Gives terminated programs time to exit before they are checked a second time.
-            Threading.Thread.Sleep(5000)
+            Dim dtWait As Date = Now.AddSeconds(5)
+            Do While Now < dtWait
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
 
             For ctr = 0 To (strTermList.Length - 1) Step 1
 
                 objProcess.Enumerate()
                 objGalroza = objProcess.Find(strTermList(ctr))
 
-                If CDbl(objGalroza.intProcessID) = 0 Then
-                    bIsProcessDead = True
-                Else
+                ' Once any listed program is found still running, the flag stays False.
+                If CDbl(objGalroza.intProcessID) <> 0 Then
                     bIsProcessDead = False
                     lstStatus.Items.Add("Update is unable to close application, (" & strTermList(ctr) & "), please close it manually and try updating again.")
                 End If
@@ -269,7 +278,12 @@ Partial Public Class Form1
 
                 Dim objUpdate As galrozaUpdate
                 objUpdate = New galrozaUpdate()
-                bIsUpdateSuccessfull = objUpdate.DoUpdates(DesiredProduct, CInt(Val(intPort)), Version, InstalledVersion, aUpdates, Nothing)
+                Dim thrUpdate As New Threading.Thread(Sub() bIsUpdateSuccessfull = objUpdate.DoUpdates(DesiredProduct, CInt(Val(intPort)), Version, InstalledVersion, aUpdates, Nothing))
+                thrUpdate.Start()
+                Do While thrUpdate.IsAlive
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                Loop
 
                 If bIsUpdateSuccessfull Then
                     lstUpdates.Items.Clear()
@@ -290,6 +304,9 @@ Partial Public Class Form1
 
             ' Shows the full exception text; the status bar is still reset afterwards.
             MsgBox("The update experienced a critical error: " & ex.ToString())
+            cmdUpdate.Enabled = True
+            cmdStart.Enabled = True
+            cmdClose.Enabled = True
 
         End Try
 
