@@ -39,9 +39,9 @@ Public Class frmScrollingBar
     ''' The timer is synchronized to this control, so the panels are moved on the UI thread.
     ''' </summary>
     Private Sub tmrMove_Elapsed(ByVal sender As System.Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrMove.Elapsed
-        ' Steps of one pixel land exactly on this width, and the block then restarts just off the
+        ' Once the block reaches or passes this width, it restarts just off the
         ' left edge.
-        If panelMove.Left = panelBack.Width Then
+        If panelMove.Left >= panelBack.Width Then
             panelMove.Left = -panelMove.Width
         End If
         panelMove.Left += 1
