@@ -92,6 +92,10 @@ Public Class velteRen
             ReadMailStore = False
             Exit Function
         End If
+        If Dir(strLocation & "\" & strFilename & ".msg") = "" Then
+            ReadMailStore = False
+            Exit Function
+        End If
         FileOpen(9, strLocation & "\" & strFilename & ".msg", OpenMode.Input)
         ' The whole file is read in one call, sized by its length on disk.
         strMail = InputString(9, CInt(FileLen(strLocation & "\" & strFilename & ".msg")))
