@@ -55,6 +55,7 @@ Public Class DialogsTests
             .strAppName = "Connector Console", .strDetails = {"Interface", "Routing Engine"}}
         about.picLogo.Image = New Drawing.Bitmap(16, 16)
         Dim seen As Form = Nothing, text As New Dictionary(Of String, String), ticks = 0
+        Dim details() As String = Nothing, logo As Drawing.Image = Nothing, image1 As Drawing.Image = Nothing
         Using tick As New Timer With {.Interval = 200}
             AddHandler tick.Tick, Sub()
                                       ticks += 1
@@ -73,6 +74,9 @@ Public Class DialogsTests
                                           text(name) = seen.Controls.Find(name, True)(0).Text
                                       Next
                                       text("components") = String.Join(" ", CType(seen.Controls("lvVersions"), ListView).Items.Cast(Of ListViewItem).Select(Function(row) row.Text & "=" & row.SubItems(1).Text))
+                                      details = CType(seen.Controls("lstDetails"), ListBox).Items.Cast(Of String).ToArray()
+                                      logo = CType(seen.Controls("PictureBox1"), PictureBox).Image
+                                      image1 = CType(seen.Controls.Find("Image1", True)(0), PictureBox).Image
                                       seen.BeginInvoke(New Action(AddressOf CType(seen.Controls("cmdSysInfo"), Button).PerformClick))
                                   End Sub
             tick.Start()
@@ -84,9 +88,10 @@ Public Class DialogsTests
         Assert.Equal("15 days left", text("lblCompany"))
         Assert.Matches("^\d\d(\.\d\d)+$", text("lblVersion"))
         Assert.Matches("(^| )PriritiaDialogs\.dll=\d", text("components")) ' the libraries beside the program, any case
-        Assert.Equal({"Interface", "Routing Engine"}, CType(seen.Controls("lstDetails"), ListBox).Items.Cast(Of String))
-        Assert.Same(about.picLogo.Image, CType(seen.Controls("PictureBox1"), PictureBox).Image)
-        Assert.NotNull(CType(seen.Controls.Find("Image1", True)(0), PictureBox).Image)
+        Assert.Equal({"Interface", "Routing Engine"}, details)
+        Assert.Same(about.picLogo.Image, logo)
+        Assert.NotNull(image1)
+        Assert.True(seen.IsDisposed)
         Assert.Equal("About", text("sysinfo"))
     End Sub
 End Class

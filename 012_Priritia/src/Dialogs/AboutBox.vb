@@ -34,6 +34,7 @@ Public Class AboutBox
             Next xi
         End If
         obForm.ShowDialog()
+        obForm.Dispose()
     End Function
 End Class
 End Namespace
