@@ -38,7 +38,6 @@ Public Class SMTPMail
 
     Public Sub New()
         tmrRealTimer.Interval = 1000
-        tmrRealTimer.Start()
     End Sub
 
     Private Sub onTick(ByVal sender As Object, ByVal e As ElapsedEventArgs) Handles tmrRealTimer.Elapsed
@@ -70,7 +69,7 @@ Public Class SMTPMail
                 tcpStream = tcpClient.GetStream
             Catch e As Exception
                 strError = e.ToString
-                RetrieveData = False
+                RetrieveData = ""
                 Exit Function
             End Try
 
@@ -141,7 +140,7 @@ Public Class SMTPMail
 
             Catch ex As Exception
                 strError = ex.ToString
-                RetrieveData = False
+                RetrieveData = ""
                 Exit Function
             End Try
 
@@ -346,6 +345,7 @@ Public Class SMTPMail
                         End If
                     End If
                 End If
+                If boolStage = False Then oSMTP.Logoff(False)
                 If boolStage = True Then
                     SendviaDNS = True
                     Exit For
@@ -397,6 +397,7 @@ Public Class SMTPMail
 
             If strData.Logon(MailServerName, MailServerPort, intSMTPTimeOut, strError) = False Then
                 If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Warning, 9006)
+                strData.Logoff(False)
                 Exit Function
             Else
                 If Trim(FromEmailAddress) = "" Then
@@ -479,8 +480,10 @@ Public Class SMTPMail
             Else
                 'Send multiple email addresses off of the list contained in this array.
                 'rcpt for each person
+                Dim intRcptCount As Integer = 0
                 For IntCount = 0 To strMultiAddress.GetLength(0) - 1
                     If Len(Trim(strMultiAddress(IntCount))) <> 0 Then
+                        intRcptCount += 1
                         'Send the recepient... this is everybody... Includes "To" and "CC"
                         strData.SendData("rcpt to: " & strMultiAddress(IntCount) & vbCrLf)
                         If strData.isCode("250", strData.RetrieveData(, ), True, strError) = False Then
@@ -492,7 +495,7 @@ Public Class SMTPMail
                     End If
                 Next
 
-                If IntCount = 0 Then
+                If intRcptCount = 0 Then
                     If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, "Could not find an address to send this message.  " & _
                         "If this error continues to occur with this message please contact customer support.", EventLogEntryType.Error, 7200)
                     strData.Logoff(False, strError)
