@@ -29,7 +29,6 @@ Public Class SMTPMail
     Public Sub New()
         tmrRealTimer = New Timers.Timer
         tmrRealTimer.Interval = 1000
-        tmrRealTimer.Start()
     End Sub
 
     Private Sub onTick(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrRealTimer.Elapsed
@@ -67,7 +66,7 @@ Public Class SMTPMail
                 clientStream = tcpClient.GetStream()
             Catch e As Exception
                 strError = e.ToString
-                Return False
+                Return ""
             End Try
 
             System.Windows.Forms.Application.DoEvents()
@@ -121,7 +120,7 @@ Public Class SMTPMail
                 End If
             Catch e As Exception
                 strError = e.ToString
-                Return False
+                Return ""
             End Try
         End If
     End Function
@@ -177,9 +176,16 @@ Public Class SMTPMail
             strRetrieve = RetrieveData(30, strError)
 
             If strRetrieve <> "" Then
-                If Not isCode("220", strRetrieve, True, strError) Then Return False
+                If Not isCode("220", strRetrieve, True, strError) Then
+                    tcpClient.Close()
+                    tmrRealTimer.Stop()
+                    Return False
+                End If
             Else
                 strError = "No response was recieved from the remote location"
+                tcpClient.Close()
+                tmrRealTimer.Stop()
+                Return False
             End If
         End If
     End Function
@@ -393,7 +399,7 @@ Public Class classReturnEmail
             Dim strMultiAddress(0) As String
             strMultiAddress(0) = strSourceEmail
             Dim strReturnMessage As String = ConstructReturnMessage(strSourceEmail, strDestEmail, strLocalServername, strLocalDomain, strEmailMessage)
-            Return objSmtp.SendEmail(strSmtpServer, strSmtpPort, False, "<>", strMultiAddress, "<>", strReturnMessage, 60, svc, boolAuthenticate, strUsername, strPassword, 3, strError)
+            Return objSmtp.SendEmail(strSmtpServer, strSmtpPort, False, "<>", strMultiAddress, "<>", strReturnMessage, 60, svc, boolAuthenticate, strUsername, strPassword, 3, strMessage)
         End If
     End Function
 
@@ -423,13 +429,14 @@ Public Class classReturnEmail
 
         Dim strServerDate As String
         Dim strUTCTime As String
-        If System.TimeZone.CurrentTimeZone.IsDaylightSavingTime(Now()) = True Then
-            strUTCTime = Trim(Str(CType(System.TimeZone.CurrentTimeZone.GetUtcOffset(Now()).Hours, Integer) + 1))
+        Dim tsOffset As TimeSpan = System.TimeZone.CurrentTimeZone.GetUtcOffset(Now())
+        If tsOffset < TimeSpan.Zero Then
+            strUTCTime = "-" & Format(Math.Abs(tsOffset.Hours), "00")
         Else
-            strUTCTime = Trim(Str(CType(System.TimeZone.CurrentTimeZone.GetUtcOffset(Now()).Hours, Integer)))
+            strUTCTime = "+" & Format(tsOffset.Hours, "00")
         End If
 
-        strUTCTime = strUTCTime & "00"
+        strUTCTime = strUTCTime & Format(Math.Abs(tsOffset.Minutes), "00")
 
         strServerDate = Mid(Format(Now, "dddd"), 1, 3) & Format(Now, ", dd MMM yyyy HH:mm:ss ") & strUTCTime
 
