@@ -72,11 +72,9 @@ Public Class XMLDesigner
                 Kill(strFileName)
             End If
 
-            ' File number 1 is fixed; if it is already open elsewhere, this throws and the
-            ' function returns False.
-            FileOpen(1, strFileName, OpenMode.Output, OpenAccess.Write, OpenShare.Default)
-            Print(1, strXML)
-            FileClose(1)
+            ' The file is written as UTF-8 to match the header; if it cannot be written, this
+            ' throws and the function returns False.
+            System.IO.File.WriteAllText(strFileName, strXML, New System.Text.UTF8Encoding(False))
 
             WriteXML = True
 
