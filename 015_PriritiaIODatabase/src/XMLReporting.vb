@@ -14,7 +14,11 @@ Public Class XMLReporting
         Try
             ' Long / Long gives a Double, so 3 and 4 give ".75" (Str drops the leading zero); Str pads
             ' non-negative numbers with a space, hence Trim.
-            report.strAverage = Str(report.longNumNumerator / report.longNumDenominator).Trim
+            If report.longNumDenominator = 0 Then
+                report.strAverage = "0"
+            Else
+                report.strAverage = Str(report.longNumNumerator / report.longNumDenominator).Trim
+            End If
         Catch ex As Exception
             report.strAverage = "0"
         End Try
@@ -59,7 +63,7 @@ Public Class XMLReporting
     Public Function WriteXMLReport(ByVal strFileName As String)
         Dim x As New XMLDesigner
         x.strXML = Me.strXML
-        x.WriteXML(strFileName)
+        Return x.WriteXML(strFileName)
 
     End Function
 
