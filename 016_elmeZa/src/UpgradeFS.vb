@@ -274,6 +274,7 @@ Public Class UpgradeFS
 
             Catch ex As Exception
 
+                FileClose(1)
                 MsgBox(ex.ToString)
                 ' unable to open the file; setting return value accordingly
 
@@ -290,7 +291,7 @@ Public Class UpgradeFS
                 Dim Primary As New FilterKeywords
                 Dim Old As New SpamFile
 
-                Old.FilterKWFileRead(Primary.variables.strDomains, strPath)
+                If Not Old.FilterKWFileRead(Primary.variables.strDomains, strPath) Then Return False
 
                 If Primary.Write(strPath) Then
                     Try
@@ -313,7 +314,7 @@ Public Class UpgradeFS
                 Dim Primary As New FilterDNS
                 Dim Old As New SpamFile
 
-                Old.FilterFLFileRead(Primary.variables.strDomains, strPath)
+                If Not Old.FilterFLFileRead(Primary.variables.strDomains, strPath) Then Return False
 
                 If Primary.Write(strPath) Then
                     Try
@@ -336,7 +337,7 @@ Public Class UpgradeFS
                 Dim Primary As New FilterBlockedDomains
                 Dim Old As New SpamFile
 
-                Old.FilterBDFileRead(Primary.variables.strDomains, strPath)
+                If Not Old.FilterBDFileRead(Primary.variables.strDomains, strPath) Then Return False
 
                 If Primary.Write(strPath) Then
                     Try
@@ -358,13 +359,14 @@ Public Class UpgradeFS
                 Dim Loops As Short
                 On Error GoTo ErrorHandler
                 FileOpen(1, strPath & "\BlockedD.ini", OpenMode.Random)
-                For Loops = 1 To 2000
+                For Loops = 1 To Math.Min(2000, strDomains.Length)
                     FileGet(1, strDomains(Loops - 1), Loops)
                 Next Loops
                 FileClose(1)
                 Return True
 
 ErrorHandler:
+                FileClose(1)
                 ' unable to open the file; setting return value accordingly,
                 If Not Err.Number = 0 Then
                     MsgBox("Read Engine Error: " & Err.Description)
@@ -395,13 +397,14 @@ ErrorHandler:
                 Dim Loops As Short
                 On Error GoTo ErrorHandler
                 FileOpen(1, strPath & "\AcceptD.ini", OpenMode.Random)
-                For Loops = 1 To 2000
+                For Loops = 1 To Math.Min(2000, strDomains.Length)
                     FileGet(1, strDomains(Loops - 1), Loops)
                 Next Loops
                 FileClose(1)
                 Return True
 
 ErrorHandler:
+                FileClose(1)
                 ' unable to open the file; setting return value accordingly,
                 If Not Err.Number = 0 Then
                     MsgBox("Read Engine Error: " & Err.Description)
@@ -432,13 +435,14 @@ ErrorHandler:
                 Dim Loops As Short
                 On Error GoTo ErrorHandler
                 FileOpen(1, strPath & "\Keywords.ini", OpenMode.Random)
-                For Loops = 1 To 2000
+                For Loops = 1 To Math.Min(2000, strDomains.Length)
                     FileGet(1, strDomains(Loops - 1), Loops)
                 Next Loops
                 FileClose(1)
                 Return True
 
 ErrorHandler:
+                FileClose(1)
                 ' unable to open the file; setting return value accordingly,
                 If Not Err.Number = 0 Then
                     MsgBox("Read Engine Error: " & Err.Description)
