@@ -27,7 +27,7 @@ Friend Class galrozaNetwork
     Public Function ClientDisconnect(ByRef tcpClient As TcpClient, ByRef networkStream As NetworkStream) As Boolean
 
         Try
-            networkStream.Close()
+            If networkStream IsNot Nothing Then networkStream.Close()
             tcpClient.Close()
             Return True
         Catch ex As Exception
@@ -54,7 +54,7 @@ Friend Class galrozaNetwork
 
 
         While (InStr(strStringData, vbCrLf, CompareMethod.Text) = 0)
-            If DateAndTime.Timer > longReadTimeout Then
+            If tcpClientLocal.ReceiveTimeout > 0 AndAlso DateAndTime.Timer > longReadTimeout Then
                 Exit While
             End If
             Try
@@ -73,6 +73,7 @@ Friend Class galrozaNetwork
             longBytesReceived = myByteArray.Length
             strResult = strStringData
             boolSuccess = True
+            If intStringLenght = 0 Then Exit While
 
         End While
 
@@ -91,7 +92,7 @@ Friend Class galrozaNetwork
         ' so other characters go out as '?'.
         If networkStreamLocal.CanWrite Then
             '
-            If DateAndTime.Timer > longWriteTimeout Then
+            If tcpClientLocal.ReceiveTimeout > 0 AndAlso DateAndTime.Timer > longWriteTimeout Then
                 Exit Function
             End If
 
