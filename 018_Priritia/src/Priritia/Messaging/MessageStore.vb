@@ -47,7 +47,7 @@ Public AMI As amiStructure ' is also the location holder of strMessageInfo
 
 Public Function Reset()
 
-    Array.Clear(strMessageInfo, 0, strMessageInfo.GetLength(0) + strMessageInfo.GetLength(1))
+    Array.Clear(strMessageInfo, 0, strMessageInfo.Length)
     AMI = Nothing
     
 End Function
@@ -65,13 +65,14 @@ Public Function Cleanup() As Boolean
     Dim i As Integer, strTwoFileName As String
     astrAmiFiles = System.IO.Directory.GetFiles(strMessageStoreLocation, "*.ami")
     astrMailFiles = System.IO.Directory.GetFiles(strMessageStoreLocation, "*.eml")
+    Array.Sort(astrMailFiles, StringComparer.OrdinalIgnoreCase)
     For i = 0 To astrAmiFiles.Length - 1
         ' This drops the four-character extension so the other half of the pair can be looked up,
         ' for example "C:\App\Store\123.ami" becomes "C:\App\Store\123". A message is kept only
         ' when both base.eml and base.ami exist.
         strTwoFileName = Mid(astrAmiFiles(i), 1, astrAmiFiles(i).Length - 4)
         If strTwoFileName <> "" Then
-            If Array.BinarySearch(astrMailFiles, strTwoFileName & ".eml") < 0 Then
+            If Array.BinarySearch(astrMailFiles, strTwoFileName & ".eml", StringComparer.OrdinalIgnoreCase) < 0 Then
                 Try
                     Kill(astrAmiFiles(i))
                 Catch eAmi As Exception
@@ -86,11 +87,12 @@ Public Function Cleanup() As Boolean
     ReDim astrMailFiles(0)
 
     astrAmiFiles = System.IO.Directory.GetFiles(strMessageStoreLocation, "*.ami")
+    Array.Sort(astrAmiFiles, StringComparer.OrdinalIgnoreCase)
     astrMailFiles = System.IO.Directory.GetFiles(strMessageStoreLocation, "*.eml")
     For i = 0 To astrMailFiles.Length - 1
         strTwoFileName = Mid(astrMailFiles(i), 1, astrMailFiles(i).Length - 4)
         If strTwoFileName <> "" Then
-            If Array.BinarySearch(astrAmiFiles, strTwoFileName & ".ami") < 0 Then
+            If Array.BinarySearch(astrAmiFiles, strTwoFileName & ".ami", StringComparer.OrdinalIgnoreCase) < 0 Then
                 Try
                     Kill(astrMailFiles(i))
                 Catch eEml As Exception
@@ -151,9 +153,9 @@ Public Function DestroyFolder(ByVal strFolder As String) As Boolean
 
     If Right(strFolder, 1) = "\" Then strFolder = Mid(strFolder, 1, Len(strFolder) - 1)
 
-    If Dir(strFolder, vbDirectory) = "" Then
+    If Dir(strFolder, vbDirectory) <> "" Then
         Try
-            Kill(strFolder)
+            RmDir(strFolder)
             Return True
         Catch eDir As Exception
             Return False
@@ -355,7 +357,7 @@ Public Function WriteMSG(ByVal strMail As String, Optional ByRef strReturnedMsgI
 
 End Function
 
-Private Function WriteMailStore(ByVal strMail As String, ByRef strMessageID As String, ByVal strError As String) As Boolean
+Private Function WriteMailStore(ByVal strMail As String, ByRef strMessageID As String, ByRef strError As String) As Boolean
 
     If CreateFolder(strMessageStoreLocation) Then
         ' strMessageID is ByRef, so the caller gets the ID actually used. It differs from the
@@ -371,6 +373,7 @@ Private Function WriteMailStore(ByVal strMail As String, ByRef strMessageID As S
 
         Catch eEml As Exception
             strError = eEml.ToString
+            FileClose(9)
             Return False
 
         End Try
@@ -484,6 +487,7 @@ Try
                 Dim FileAccess2DClass As Priritia.IO.FileAccess2D
                 FileAccess2DClass = New Priritia.IO.FileAccess2D
                 ReadMailStoreInfo = FileAccess2DClass.Read(strMessageStoreLocation, "", strMessageID & ".ami", strMessageInfo, -1)
+                If Not ReadMailStoreInfo Then Return False
 
                 AMI.strStatus = strMessageInfo(0, 1)
                 AMI.strError = strMessageInfo(1, 1)
@@ -491,11 +495,11 @@ Try
                 ' Val returns 0 for an empty or non-numeric row.
                 AMI.intDeliveryAttempts = Val(strMessageInfo(3, 1))
                 AMI.intDaysInQueue = Val(strMessageInfo(4, 1))
-                ' Text is converted to Double implicitly here. An empty or non-numeric row throws,
-                ' and the Catch returns False.
-                AMI.dblTimeStartQueue = strMessageInfo(5, 1)
-                AMI.dblTimeEndQueue = strMessageInfo(6, 1)
-                AMI.dblTimeDeliveryAttempt = strMessageInfo(7, 1)
+                ' Text is converted to Double with the invariant culture, matching what Str wrote. An
+                ' empty or non-numeric row throws, and the Catch returns False.
+                AMI.dblTimeStartQueue = Double.Parse(strMessageInfo(5, 1), System.Globalization.CultureInfo.InvariantCulture)
+                AMI.dblTimeEndQueue = Double.Parse(strMessageInfo(6, 1), System.Globalization.CultureInfo.InvariantCulture)
+                AMI.dblTimeDeliveryAttempt = Double.Parse(strMessageInfo(7, 1), System.Globalization.CultureInfo.InvariantCulture)
                 AMI.intReRouted = Val(strMessageInfo(8, 1))
 
                 i = 0
@@ -556,15 +560,18 @@ Private Function DeleteMailStoreInfo(ByVal strMessageID As String) As Boolean
 End Function
 
 Public Function UpdateQueueInTime()
-    strMessageInfo(5, 1) = Now.ToOADate.ToString
+    AMI.dblTimeStartQueue = Now.ToOADate
+    strMessageInfo(5, 1) = AMI.dblTimeStartQueue.ToString
 End Function
 
 Public Function UpdateQueueOutTime()
-    strMessageInfo(6, 1) = Now.ToOADate.ToString
+    AMI.dblTimeEndQueue = Now.ToOADate
+    strMessageInfo(6, 1) = AMI.dblTimeEndQueue.ToString
 End Function
 
 Public Function UpdateDeliveryAttempt()
-    strMessageInfo(7, 1) = Now.ToOADate.ToString
+    AMI.dblTimeDeliveryAttempt = Now.ToOADate
+    strMessageInfo(7, 1) = AMI.dblTimeDeliveryAttempt.ToString
 End Function
 
 Public Function UpdateMsgStatus(ByVal strMessageID As String, Optional ByRef strError As String = "") As Boolean
@@ -573,10 +580,11 @@ Public Function UpdateMsgStatus(ByVal strMessageID As String, Optional ByRef str
     If Not VerifyPassword() Then Exit Function
 
     Try
-        strMessageInfo(4, 1) = Trim(Str(Decimal.Subtract(CDec(strMessageInfo(5, 1)), CDec(Now.ToOADate.ToString))))
+        strMessageInfo(4, 1) = Trim(Str(Decimal.Subtract(CDec(Now.ToOADate), CDec(AMI.dblTimeStartQueue))))
     Catch
         strMessageInfo(4, 1) = "0"
     End Try
+    If AMI.dblTimeStartQueue > 0 Then AMI.intDaysInQueue = CInt(Fix(Val(strMessageInfo(4, 1))))
     Return WriteMailStoreInfo(strMessageID, strError)
     'return true, nested functions handles the exit situation
 End Function
