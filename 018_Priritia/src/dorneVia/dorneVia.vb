@@ -54,7 +54,7 @@ Public Class dorneVia
     End Sub
 
     Public Function Reset()
-        Array.Clear(strMessageInfo, 0, (strMessageInfo.GetLength(0) + strMessageInfo.GetLength(1)))
+        Array.Clear(strMessageInfo, 0, strMessageInfo.Length)
         AMI = New amiStructure
     End Function
 
@@ -86,7 +86,7 @@ Public Class dorneVia
             ' Drops ".ami" and keeps the full path, so "...\Store\123.ami" becomes
             ' "...\Store\123".
             strTemp = Mid(strAMIFiles(intLps), 1, (strAMIFiles(intLps).Length - 4))
-            If ((strTemp <> "") And (Array.BinarySearch(strEMLfiles, (strTemp & ".eml")) < 0)) Then
+            If ((strTemp <> "") And (Array.IndexOf(strEMLfiles, (strTemp & ".eml")) < 0)) Then
                 'Found a *.ami file with no corresponding *.eml file.
                 Try
                     Kill(strAMIFiles(intLps))
@@ -103,7 +103,7 @@ Public Class dorneVia
 
         For intLps = 0 To strEMLfiles.Length - 1
             strTemp = Mid(strEMLfiles(intLps), 1, (strEMLfiles(intLps).Length - 4))
-            If ((strTemp <> "") And (Array.BinarySearch(strAMIFiles, (strTemp & ".ami")) < 0)) Then
+            If ((strTemp <> "") And (Array.IndexOf(strAMIFiles, (strTemp & ".ami")) < 0)) Then
                 'Found a *.eml file with no corresponding *.ami file.
                 Try
                     Kill(strEMLfiles(intLps))
@@ -362,6 +362,7 @@ Public Class dorneVia
         strMessageInfo(7, 1) = Trim(Str(AMI.dblTimeDeliveryAttempt))
         ' strToAddresses must be set before writing; Reset leaves it as Nothing, which throws
         ' here.
+        Array.Clear(strMessageInfo, 20 * strMessageInfo.GetLength(1), strMessageInfo.Length - 20 * strMessageInfo.GetLength(1))
         For lngCnt As Integer = 0 To (AMI.strToAddresses.GetLength(0) - 1)
             strMessageInfo(20 + lngCnt, 0) = "RCPT TO:"
             strMessageInfo(20 + lngCnt, 1) = AMI.strToAddresses(lngCnt)
@@ -416,10 +417,11 @@ Public Class dorneVia
             AMI.strFromAddress = strMessageInfo(2, 1)
             AMI.intDeliveryAttempts = Val(strMessageInfo(3, 1))
             AMI.intDaysInQueue = Val(strMessageInfo(4, 1))
-            ' CType throws on an empty value, so an .ami file without rows 5 to 7 fails here.
-            AMI.dblTimeStartQueue = CType(strMessageInfo(5, 1), Double)
-            AMI.dblTimeEndQueue = CType(strMessageInfo(6, 1), Double)
-            AMI.dblTimeDeliveryAttempt = CType(strMessageInfo(7, 1), Double)
+            ' Double.Parse reads the times with the invariant culture, as Str wrote them, and throws
+            ' on an empty value, so an .ami file without rows 5 to 7 fails here.
+            AMI.dblTimeStartQueue = Double.Parse(strMessageInfo(5, 1), System.Globalization.CultureInfo.InvariantCulture)
+            AMI.dblTimeEndQueue = Double.Parse(strMessageInfo(6, 1), System.Globalization.CultureInfo.InvariantCulture)
+            AMI.dblTimeDeliveryAttempt = Double.Parse(strMessageInfo(7, 1), System.Globalization.CultureInfo.InvariantCulture)
 
             lngCnt = 0
             ' Recipients are read from row 20 until the first row with an empty label, so a
@@ -430,9 +432,9 @@ Public Class dorneVia
                 lngCnt = lngCnt + 1
             End While
 
-            ' This leaves one extra unset element at the end, so two recipients give three
-            ' elements and none gives one.
-            ReDim Preserve AMI.strToAddresses(lngCnt)
+            ' This trims the array to the recipients read, so two recipients give two
+            ' elements and none gives an empty array.
+            ReDim Preserve AMI.strToAddresses(lngCnt - 1)
 
             'AMI  
             lngCnt = 0
