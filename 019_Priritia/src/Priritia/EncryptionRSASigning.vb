@@ -23,7 +23,7 @@ Public Class EncryptionRSASigning
 
         If VerifyPassword() Then
             objRSA = objKey
-            Sign = System.Text.Encoding.Default.GetString(objRSA.SignData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider()))
+            Sign = Convert.ToBase64String(objRSA.SignData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider()))
         End If
     End Function
 
@@ -32,7 +32,7 @@ Public Class EncryptionRSASigning
 
         If VerifyPassword() Then
             objRSA = objKey
-            Verify = objRSA.VerifyData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider(), System.Text.Encoding.Default.GetBytes(strDataSigned))
+            Verify = objRSA.VerifyData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider(), Convert.FromBase64String(strDataSigned))
         End If
     End Function
 
