@@ -63,6 +63,7 @@ Public Class EncryptionRSA
             FileClose()
 
         Catch ex As Exception
+            FileClose()
             Return False
         End Try
         Return True
@@ -74,6 +75,7 @@ Public Class EncryptionRSA
             Print(1, GetAllKeys())
             FileClose()
         Catch ex As Exception
+            FileClose()
             Return False
         End Try
         Return True
@@ -105,14 +107,20 @@ Public Class EncryptionRSA
 
     Public Function ReadPublicKey(ByVal strFilename As String) As Boolean
         FileOpen(1, strFilename, OpenMode.Input)
-        ReadPublicKey = SetPublicKey(InputString(1, FileLen(strFilename)))
-        FileClose()
+        Try
+            ReadPublicKey = SetPublicKey(InputString(1, FileLen(strFilename)))
+        Finally
+            FileClose()
+        End Try
     End Function
 
     Public Function WritePublicKey(ByVal strFilename As String) As Boolean
         FileOpen(1, strFilename, OpenMode.Output)
-        Print(1, GetPublicKey())
-        FileClose()
+        Try
+            Print(1, GetPublicKey())
+        Finally
+            FileClose()
+        End Try
         Return True
     End Function
 
