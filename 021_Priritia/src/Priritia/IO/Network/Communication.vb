@@ -51,6 +51,7 @@ Public Class Communication
                 tcpClient.Close()
                 ClientDisconnect = True
             Catch ex As Exception
+                tcpClient.Close()
                 ClientDisconnect = False
                 Exit Function
             End Try
@@ -100,7 +101,7 @@ Public Class Communication
 
                 'add this to the string of info received
                 sout = sout & Encoding.Default.GetString(byteResponse, 0, nBytes)
-                longBytesReceived = byteResponse.Length
+                longBytesReceived = longBytesReceived + nBytes
                 'put value into string
                 strResult = sout
                 GetData = True
@@ -149,7 +150,7 @@ Public Class Communication
                     'Send the string as a byte array
                     tcpClientLocal.GetStream.Write(byteRequest, 0, byteRequest.Length)
                 Else
-                    SendData = False
+                    Return False
                 End If
 
             Catch ex As Exception
