@@ -1,13 +1,14 @@
 ' Stand-in for IPHlpApi.dll (the Windows IP Helper API): GetNetworkParams, which
-' Priritia.IO.Network.Dns calls for the DNS server. It fills the FIXED_INFO structure in the 32-bit
-' layout the caller reads (DnsServerList.IpAddress at byte 272) with the first nameserver of
-' /etc/resolv.conf; the other fields stay empty.
+' Priritia.IO.Network.Dns calls for the DNS server. It fills the FIXED_INFO structure in the layout of
+' the running process, as Windows does (DnsServerList.IpAddress at byte 264 + two pointers: 272 in a
+' 32-bit process, 280 in a 64-bit one) with the first nameserver of /etc/resolv.conf; the other
+' fields stay empty.
 Imports System.Runtime.CompilerServices
 Imports System.Text
 
 Public Module IPHlpApi
     Private Const FIXED_INFO_SIZE As Integer = 584
-    Private Const DNS_SERVER_IPADDRESS As Integer = 272
+    Private ReadOnly DNS_SERVER_IPADDRESS As Integer = 264 + 2 * IntPtr.Size
     Private Const ERROR_SUCCESS As Integer = 0
     Private Const ERROR_BUFFER_OVERFLOW As Integer = 111
 

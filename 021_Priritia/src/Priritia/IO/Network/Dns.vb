@@ -153,7 +153,7 @@ Public Class Dns
             GetNetworkParams(Nothing, intArraySize)
             ReDim arrNetworkParams(intArraySize - 1)
             GetNetworkParams(arrNetworkParams(0), intArraySize)
-            strNetworkInfo = System.Text.ASCIIEncoding.ASCII.GetString(arrNetworkParams, 272, 16).TrimEnd(Chr(0))
+            strNetworkInfo = System.Text.ASCIIEncoding.ASCII.GetString(arrNetworkParams, 264 + 2 * IntPtr.Size, 16).Split(Chr(0))(0).TrimEnd(Chr(0))
             GetDefaultNS = strNetworkInfo
         Catch
         End Try
@@ -192,9 +192,15 @@ Public Class Dns
 
         udpSocket.SendTo(byteInf, 0, byteInf.Length, SocketFlags.None, New IPEndPoint(IPAddress.Parse(strServer), intPort))
 
+        Dim epServer As New IPEndPoint(IPAddress.Parse(strServer), intPort)
+        Dim epFrom As EndPoint
         Try
-            intNumBytes = udpSocket.ReceiveFrom(udpTransport, 0, 10000, SocketFlags.None, New IPEndPoint(IPAddress.Parse(strServer), intPort))
+            Do
+                epFrom = New IPEndPoint(IPAddress.Any, 0)
+                intNumBytes = udpSocket.ReceiveFrom(udpTransport, 0, 10000, SocketFlags.None, epFrom)
+            Loop Until epFrom.Equals(epServer) AndAlso intNumBytes >= 2 AndAlso ToInt(udpTransport) = ToInt(byteInf)
         Catch
+            udpSocket.Close()
             udpTransport = Nothing
             Exit Function
         End Try
@@ -213,8 +219,11 @@ Public Class Dns
         'Make a structure in byte form
         'Returns an array of the data
         ReDim byteHeader(11)
-        byteHeader(0) = &H3B
-        byteHeader(1) = &H20
+        Dim byteId(1) As Byte
+        Dim rng As New System.Security.Cryptography.RNGCryptoServiceProvider
+        rng.GetBytes(byteId)
+        byteHeader(0) = byteId(0)
+        byteHeader(1) = byteId(1)
         byteHeader(2) = &H1
         byteHeader(3) = &H0
         byteHeader(4) = &H0
@@ -330,8 +339,8 @@ Public Class Dns
         Try
             Do
                 'Let's look for a tag/label
-                If byteData(intLoc) = &HC0 Then
-                    Dim intSpot As Integer = byteData(intLoc + 1)
+                If (byteData(intLoc) And &HC0) = &HC0 Then
+                    Dim intSpot As Integer = ((byteData(intLoc) And &H3F) * 256) + byteData(intLoc + 1)
 
                     'A pointer may only refer to an earlier position in the payload
                     If intSpot >= intLoc Then
