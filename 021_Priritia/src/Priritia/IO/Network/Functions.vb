@@ -56,9 +56,9 @@ Namespace Priritia.IO.Network
     ''' address". Quotes are stripped from IP so it cannot break the argument quoting.
     ''' </summary>
     Public Function GetMac(ByVal IP As String) As String
+        Dim pro As Process = Nothing
         Try
             Dim pri As New ProcessStartInfo
-            Dim pro As New Process
             Dim sRead As String
 
             pri.FileName = "nbtstat"
@@ -92,6 +92,15 @@ Namespace Priritia.IO.Network
             Return ValueSepR(sRead.Trim, "=").Trim
 
         Catch
+        Finally
+            If pro IsNot Nothing Then
+                Try
+                    pro.StandardOutput.ReadToEnd()
+                    pro.WaitForExit()
+                Catch
+                End Try
+                pro.Dispose()
+            End If
         End Try
     End Function
 
@@ -102,9 +111,8 @@ Namespace Priritia.IO.Network
     Public Function GetMacAddress(Optional ByVal IP As String = Nothing) As String
         Try
             Dim boolUseMe As Boolean = False
-            Dim searcher As New Management.ManagementObjectSearcher("SELECT * FROM Win32_NetworkAdapterConfiguration")
-            Dim results As Management.ManagementObjectCollection = searcher.Get()
-            Dim oItem As New Management.ManagementObject
+            Using searcher As New Management.ManagementObjectSearcher("SELECT * FROM Win32_NetworkAdapterConfiguration"), results As Management.ManagementObjectCollection = searcher.Get()
+            Dim oItem As Management.ManagementObject
             For Each oItem In results
 
 
@@ -120,8 +128,6 @@ Namespace Priritia.IO.Network
                         End If
                     End If
                 End If
-                ' boolUseMe is never reset, so after a match the first adapter from there on with
-                ' a non-empty MAC is returned.
                 Select Case boolUseMe
                     Case True
 
@@ -130,10 +136,12 @@ Namespace Priritia.IO.Network
                                 Return oItem("macaddress")
                             End If
                         End If
+                        boolUseMe = False
                     Case False
                         boolUseMe = False
                 End Select
             Next
+            End Using
             If boolUseMe = False Then
                 MsgBox("No Mac Address Found")
                 Return ""
