@@ -62,17 +62,19 @@ Public Class Sockets
                 Dim hostInfo As IPHostEntry = System.Net.Dns.Resolve(strServerAddress)
 
                 Dim iep As New IPEndPoint(hostInfo.AddressList(0), intPort)
+                If socket IsNot Nothing Then socket.Close()
                 socket = New Socket(iep.Address.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
 
                 ' Set timeouts
-                socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReceiveTimeOut, intTimeOut * 1000)
-                socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.SendTimeOut, intTimeOut * 1000)
+                socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReceiveTimeOut, intTimeOut)
+                socket.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.SendTimeOut, intTimeOut)
 
                 socket.Connect(iep)
 
                 Return True
             Catch ex As Exception
                 strMessage = ex.Message
+                If socket IsNot Nothing Then socket.Close()
                 Return False
             End Try
         End If
@@ -142,7 +144,7 @@ Public Class Sockets
                         Exit While
                     End Try
                     myStr = myStr & Encoding.Default.GetString(b, 0, recd)
-                    longBytesReceived = b.Length
+                    longBytesReceived = longBytesReceived + recd
                     strResult = myStr
                 End While
                 If strResult.Length > 0 Then
