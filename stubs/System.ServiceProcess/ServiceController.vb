@@ -69,6 +69,10 @@ Namespace Global.System.ServiceProcess
             End Get
         End Property
 
+        ' Holds no handle of the service manager, so there is nothing to release.
+        Public Sub Dispose()
+        End Sub
+
         Public Sub Refresh()
             statusRead = 0
         End Sub

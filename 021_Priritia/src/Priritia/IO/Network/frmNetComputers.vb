@@ -20,6 +20,7 @@ Friend Class frmNetComputers
             strSelection = cboComputers.Text
             If strSelection.Trim = "" Then
                 MsgBox("Please select or enter a computer name", MsgBoxStyle.OKOnly Or MsgBoxStyle.Exclamation, "Select Computer")
+                sc.Dispose()
                 Exit Sub
             End If
         End If
@@ -40,6 +41,8 @@ Friend Class frmNetComputers
                 End If
                 Me.Close()
             End If
+        Finally
+            sc.Dispose()
         End Try
     End Sub
 
