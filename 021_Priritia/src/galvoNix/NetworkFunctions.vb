@@ -59,20 +59,22 @@ Public Class NetworkFunctions
             p.Arguments = "-A " & IP
             p.UseShellExecute = False
             Process1 = Process.Start(p)
-            While (pos <= -1)
-                If (template <> Nothing) Then
-                    pos = template.Trim().ToLower().IndexOf("mac address", 0)
-                    If (pos > -1) Then
-                        Exit While
+            Using Process1
+                While (pos <= -1)
+                    If (template <> Nothing) Then
+                        pos = template.Trim().ToLower().IndexOf("mac address", 0)
+                        If (pos > -1) Then
+                            Exit While
+                        End If
                     End If
-                End If
-                template = Process1.StandardOutput.ReadLine()
-                ' If the output ends without a match, template is Nothing, the Trim below throws,
-                ' and the catch leaves the result as Nothing.
-                If template Is Nothing Then Exit While
-            End While
-            Process1.WaitForExit()
-            GetMac = ValueSepR(template.Trim(), "=").Trim()
+                    template = Process1.StandardOutput.ReadLine()
+                    ' If the output ends without a match, template is Nothing, the Trim below throws,
+                    ' and the catch leaves the result as Nothing.
+                    If template Is Nothing Then Exit While
+                End While
+                Process1.WaitForExit()
+                GetMac = ValueSepR(template.Trim(), "=").Trim()
+            End Using
         Catch objError As Exception
             Debug.WriteLine(objError.Message + objError.StackTrace)
         End Try
@@ -85,37 +87,42 @@ Public Class NetworkFunctions
     Function GetMacAddress(Optional ByVal IP As String = Nothing) As String
         Try
             'Get Mac Address using Windows Management Interface (WMI)
-            Dim wmiQuery As New ManagementObjectSearcher("SELECT * FROM Win32_NetworkAdapterConfiguration")
-            Dim objMOC As ManagementObjectCollection = wmiQuery.Get()
-            Dim objmgtObject As ManagementObject = New ManagementObject
+            Using wmiQuery As New ManagementObjectSearcher("SELECT * FROM Win32_NetworkAdapterConfiguration")
+            Using objMOC As ManagementObjectCollection = wmiQuery.Get()
+            Dim objmgtObject As ManagementObject = Nothing
             Dim boolFoundCard As Boolean = False
             For Each objmgtObject In objMOC
-                If Not IsDBNull(objmgtObject("IPAddress")) Then
-                    Dim strIf As String = CStr(Join(objmgtObject("IPAddress"), "."))
-                    If strIf <> "" Then
-                        If IP <> "" Then
-                            If strIf = IP.Trim Then
+                Using objmgtObject
+                    If Not IsDBNull(objmgtObject("IPAddress")) Then
+                        Dim strIf As String = CStr(Join(objmgtObject("IPAddress"), "."))
+                        If strIf <> "" Then
+                            If IP <> "" Then
+                                If strIf = IP.Trim Then
+                                    boolFoundCard = True
+                                End If
+                            Else
                                 boolFoundCard = True
                             End If
-                        Else
-                            boolFoundCard = True
                         End If
                     End If
-                End If
-                If boolFoundCard = True Then
-                    If Not IsDBNull(objmgtObject("macaddress")) Then
-                        If objmgtObject("macaddress") <> "" Then Return CStr(objmgtObject("macaddress"))
+                    If boolFoundCard = True Then
+                        If Not IsDBNull(objmgtObject("macaddress")) Then
+                            If objmgtObject("macaddress") <> "" Then Return CStr(objmgtObject("macaddress"))
+                        End If
+                        boolFoundCard = False
+                    Else
+                        boolFoundCard = False
                     End If
-                Else
-                    boolFoundCard = False
-                End If
+                End Using
             Next
-            ' Shows a message and returns "" when nothing matched. Exceptions instead leave the
+            ' Shows a message and returns "" when no matching adapter had a MAC address. Exceptions instead leave the
             ' result as Nothing.
             If boolFoundCard = False Then
                 MsgBox("No Mac Address Found")
                 Return ""
             End If
+            End Using
+            End Using
 
         Catch objException As Exception
             Debug.WriteLine(objException.Message + objException.StackTrace)
