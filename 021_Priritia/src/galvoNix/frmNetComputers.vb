@@ -32,6 +32,7 @@ Friend Class frmNetComputers
             strSelection = cboComputers.Text
             If strSelection.Trim = "" Then
                 MsgBox("Please select or enter a computer name", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, "Select Computer")
+                objSvr.Dispose()
                 Exit Sub
             End If
         End If
@@ -49,6 +50,8 @@ Friend Class frmNetComputers
                 End If
                 Me.Close()
             End If
+        Finally
+            objSvr.Dispose()
         End Try
 
     End Sub
