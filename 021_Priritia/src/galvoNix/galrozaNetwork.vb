@@ -67,6 +67,7 @@ Public Class galrozaNetwork
             tcpClient.Close()
             Return True
         Catch ex As Exception 'CONNECTION ERROR
+            tcpClient.Close()
             Return False
         End Try
     End Function
@@ -107,7 +108,7 @@ Public Class galrozaNetwork
         ' anywhere ends the loop.
         Do Until (InStr(sbuf, vbCrLf, CompareMethod.Text) <> 0 Or longBytesReceived >= longBytesExpected) 'Wait Until Done, ensure with bytes expected and bytes read
             'Stops the loop on timeout
-            If DateAndTime.Timer > intTimeOutTime Then Exit Do
+            If GetData AndAlso DateAndTime.Timer > intTimeOutTime Then Exit Do
             Try 'Read Data from the network stream
                 ' Read blocks until data arrives or ReceiveTimeout elapses. An exception ends the
                 ' loop, and strResult keeps whatever was read before it.
@@ -147,7 +148,7 @@ Public Class galrozaNetwork
         Dim intTimeOutTime As Integer = DateAndTime.Timer + tcpClientLocal.ReceiveTimeout / 1000
         'Send Data
         If tcpClientLocal.GetStream.CanWrite Then
-            If DateAndTime.Timer > intTimeOutTime Then Exit Function
+            If tcpClientLocal.ReceiveTimeout > 0 AndAlso DateAndTime.Timer > intTimeOutTime Then Exit Function
             Dim mySendBuffer() As Byte
             If boolSendCrLF = False Then
                 mySendBuffer = Encoding.ASCII.GetBytes(strData)
@@ -160,7 +161,7 @@ Public Class galrozaNetwork
                 Return False
             End Try
         Else
-            SendData = False
+            Return False
         End If
         Return True
     End Function
