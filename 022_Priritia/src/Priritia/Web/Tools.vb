@@ -22,6 +22,7 @@ Public Class Tools
         Dim lngResult As Integer
         Browse = False
         lngResult = ShellExecute(0, "open", WebSite, vbNullString, vbNullString, conSwNormal)
+        Browse = (lngResult > 32)
     End Function
 
     'Checks if the website exists - With ability
@@ -33,7 +34,7 @@ Public Class Tools
     Public Shared Function SiteActive(ByVal strWebsite As String, ByVal boolForceConnection As Boolean) As Boolean
         Dim hInet As Int32
 
-        If Mid(strWebsite, 1, 7).ToLower <> "http://" Then
+        If Mid(strWebsite, 1, 7).ToLower <> "http://" AndAlso Mid(strWebsite, 1, 8).ToLower <> "https://" Then
             strWebsite = "http://" & strWebsite
         End If
 
