@@ -23,7 +23,7 @@ Public Class webQuery
     Public Shared Function Browse(ByRef WebSite As String) As Boolean
 
         ' The "open" verb lets the shell choose the handler registered for the address.
-        ShellExecute(0, "open", WebSite, Nothing, Nothing, conSwNormal)
+        Browse = ShellExecute(0, "open", WebSite, Nothing, Nothing, conSwNormal) > 32
 
     End Function
 
