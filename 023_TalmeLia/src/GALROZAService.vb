@@ -374,7 +374,7 @@ Public Class GALROZAService
             Select Case strTempParam
                 Case "-"
                     intParamTrol = intParamTrol + 1
-                    strTempParam = Trim(LCase(Mid(Command & " ", intParamTrol, InStr(intParamTrol, Command & " ", " ") - 1)))
+                    strTempParam = Trim(LCase(Mid(Command & " ", intParamTrol, InStr(intParamTrol, Command & " ", " ") - intParamTrol)))
                     Select Case strTempParam
                         Case "query"
                             Try
@@ -698,6 +698,7 @@ Public Class GALROZAService
                                 ' Ignore problem.
                             End Try
                         End If
+                        RMail.Dispose()
                     End If
                     System.Windows.Forms.Application.DoEvents()
                 End If
