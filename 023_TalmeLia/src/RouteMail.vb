@@ -451,7 +451,7 @@ Public Class RouteMail
                                 POPMail.TurnOffKeepAlive()
                                 'Append the message ID to the IDs file, only if we are remembering what mail we have downloaded before.
 
-                                If boolKeepMail And boolRememberMail Then
+                                If boolKeepMail And boolRememberMail AndAlso Not strMessageIDs Is Nothing AndAlso strMessageIDs.GetLength(0) >= i Then
                                     Dim intpos As Integer
                                     Dim intpos2 As Integer
                                     Dim outputs As Integer
@@ -583,8 +583,7 @@ ResetVariables:
 
         If SMTPMail.Logon(MailServerName, MailServerPort, intSMTPTimeOut, strError) = False Then
             Try : System.Diagnostics.EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Warning, 7000) : Catch : End Try
-            SendEmail = False
-            GoTo ResetVariables
+            GoTo Falsity
 
         End If
         'Found postmaster
@@ -671,8 +670,10 @@ ResetVariables:
             Else
                 ' Empty entries are skipped. The first rejected recipient stores the whole message
                 ' and stops, so no partial delivery happens.
+                Dim intRcptCount As Integer = 0
                 For intNumber = 0 To strMultiAddress.GetLength(0) - 1
                     If strMultiAddress(intNumber) <> "" Then
+                        intRcptCount += 1
                         SMTPMail.SendData("rcpt to: " & StripLineBreaks(strMultiAddress(intNumber)) & vbCrLf, "")
                         If SMTPMail.isCode("250", SMTPMail.RetrieveData(30, ""), True, strError) = False Then
                             'Handle a bad destination
@@ -692,10 +693,8 @@ ResetVariables:
                         End If
                     End If
                 Next
-                ' After a completed For loop, intNumber equals the array length, so this is true
-                ' only for a zero-length array. An array holding only empty strings passes this
-                ' check with no RCPT sent.
-                If intNumber = 0 Then
+                ' No RCPT was sent when every entry is empty.
+                If intRcptCount = 0 Then
                     mystore = New Priritia.Messaging.MessageStore
                     mystore.strClassPassword = "--GALROZA--"
                     mystore.AMI.strFromAddress = FromEmailAddress
