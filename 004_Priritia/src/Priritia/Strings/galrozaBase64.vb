@@ -74,6 +74,7 @@ Public Class galrozaBase64
             Dim h1, h2, h3, h4 As Integer
             Dim result As String
             Dim i As Integer
+            strIn = Replace(Replace(strIn, vbCr, ""), vbLf, "")
             For i = 1 To Len(strIn) Step 4
                 h1 = MimeDecode(Mid$(strIn, i, 1))
                 h2 = MimeDecode(Mid$(strIn, i + 1, 1))
