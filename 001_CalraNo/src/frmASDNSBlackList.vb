@@ -62,6 +62,7 @@ Friend Class frmASDNSBlackList
     End Sub
     Private Sub cmdChange_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdChange.Click
         Dim i As Short
+        If Len(Trim(txtNewItem.Text)) = 0 Then Exit Sub
 
         For i = 0 To lstDomains.Items.Count - 1
             If lstDomains.GetSelected(i) Then

@@ -74,8 +74,9 @@ Friend Class frmASKeywords
     End Sub
     Private Sub cmdChange_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdChange.Click
         Dim i As Short
+        If Len(Trim(txtNewItem.Text)) = 0 Then Exit Sub
         For i = 0 To lstDomains.Items.Count - 1
-            ' Only the first selected entry is replaced, with no length or duplicate check.
+            ' Only the first selected entry is replaced, with no duplicate check.
             If lstDomains.GetSelected(i) Then
                 lstDomains.Items.Item(i) = txtNewItem.Text
                 Exit For

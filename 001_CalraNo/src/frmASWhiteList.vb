@@ -52,6 +52,7 @@ Partial Friend Class frmASWhiteList
 
     Private Sub cmdChange_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdChange.Click
         Dim currentIndex As Short
+        If Len(Trim(txtNewItem.Text)) = 0 Then Exit Sub
 
         For currentIndex = 0 To lstDomains.Items.Count - 1
             If lstDomains.GetSelected(currentIndex) Then
