@@ -29,6 +29,7 @@ Friend Class SpamFile
         Return (True)
 
 ErrorHandler:
+        FileClose(1)
 
         ' Event IDs 1091, 1092 and 1093 tell which list failed to load.
         If Err.Number Then
@@ -59,6 +60,7 @@ ErrorHandler:
         Return (True)
 
 ErrorHandler:
+        FileClose(1)
 
         If Err.Number Then
             mySvc.localEventLog.WriteEntry("Read Engine Error: " & Err.Description, EventLogEntryType.Error, 1092)
@@ -88,6 +90,7 @@ ErrorHandler:
         Return (True)
 
 ErrorHandler:
+        FileClose(1)
 
         If Err.Number Then
             mySvc.localEventLog.WriteEntry("Read Engine Error: " & Err.Description, EventLogEntryType.Error, 1093)
