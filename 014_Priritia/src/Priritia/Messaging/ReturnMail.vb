@@ -72,15 +72,15 @@ Public Class ReturnMail
         Dim strDateNow As String
         Dim strTz As String
 
-        If System.TimeZone.CurrentTimeZone.IsDaylightSavingTime(Now) Then
-            ' The offset hours become the zone text. Str pads positive numbers with a space, which
-            ' Trim removes, and no "+" is added.
-            strTz = Trim$(Str(System.TimeZone.CurrentTimeZone.GetUtcOffset(Now).Hours + 1))
+        ' The offset already includes daylight saving time.
+        Dim tsOffset As TimeSpan = System.TimeZone.CurrentTimeZone.GetUtcOffset(Now)
+        If tsOffset < TimeSpan.Zero Then
+            strTz = "-" & Format(Math.Abs(tsOffset.Hours), "00")
         Else
-            strTz = Trim$(Str(System.TimeZone.CurrentTimeZone.GetUtcOffset(Now).Hours))
+            strTz = "+" & Format(tsOffset.Hours, "00")
         End If
-        ' An offset of -5 hours gives "-500", and 2 hours gives "200".
-        strTz = strTz & "00"
+        ' An offset of -5 hours gives "-0500", and 2 hours gives "+0200".
+        strTz = strTz & Format(Math.Abs(tsOffset.Minutes), "00")
         strDateNow = Mid$(Format(Now, "dddd"), 1, 3) & Format(Now, ", dd MMM yyyy HH:mm:ss ") & strTz
 
         ' An empty return path, like the "<>" sender in Send, marks this as a notice that must not
