@@ -10,6 +10,7 @@ Public Class StringsTests
         Assert.Equal("TWFu", b64.Encode("Man"))
         Assert.Equal("TWE", b64.Encode("Ma")) ' no "=" padding, as the encoder says
         Assert.Equal("Man is", b64.Decode(b64.Encode("Man is")))
+        Assert.Equal("Man is", b64.Decode("TWFu" & vbCrLf & "IGlz")) ' a body wrapped in lines
     End Sub
 
     <Fact>
@@ -32,6 +33,8 @@ Public Class StringsTests
         Assert.Equal("example.co.uk", fn.GetDomain("www.example.co.uk"))
         Assert.True(fn.isIPv4("10.0.0.1"))
         Assert.False(fn.isIPv4("mail.example.com"))
+        Assert.False(fn.ValidateEmailaddress("bob"))
+        Assert.False(fn.ValidateEmailaddress("bob@localhost"))
     End Sub
 
     <Fact>
@@ -50,8 +53,9 @@ Public Class StringsTests
         Assert.Equal("aB'c", fn.KeepAlpha("a1-B'c", True))
         Assert.Equal("ac1", fn.RemoveAlpha("aBc1"))
         Assert.Equal("ab", fn.RemoveSpaces("a b"))
-        Assert.Equal("HelloWorld", fn.RemoveHTMLTags("<b>Hello</b> <i>World</i>"))
-        Assert.Null(fn.RemoveHTMLTags("a < b"))
+        Assert.Equal("Hello World", fn.RemoveHTMLTags("<b>Hello</b> <i>World</i>"))
+        Assert.Equal("a < b", fn.RemoveHTMLTags("a < b"))
         Assert.Equal("a<b>c</b>", fn.RemoveHTMLComments("a <!-- x --> <b>c</b>"))
+        Assert.Equal("ab", fn.RemoveHTMLComments("a <!-- x --><!-- y -->b"))
     End Sub
 End Class
