@@ -82,12 +82,54 @@ Public Class ConsoleTests
             internet.chkInternet.Checked = False
             Handler(internet, "OKButton_Click", internet, EventArgs.Empty)
         End Using
+        Using alerts As New frmAlerts ' no alert address yet: the postmaster's
+            Handler(alerts, "frmNotifications_Load", alerts, EventArgs.Empty)
+            Handler(alerts, "cmdOk_Click", alerts, EventArgs.Empty)
+        End Using
         Assert.True(MainMod.FileMain.Write(appPath))
         Dim saved As New FileAccess
         saved.Read(appPath)
         Assert.Equal("postmaster@local.test", saved.Variables.PostMaster)
         Assert.Equal("1", saved.Variables.chkSystemAdmin)
         Assert.Equal("1", saved.Variables.chkInternet)
+        Assert.Equal("postmaster@local.test", saved.Variables.strAlertEmail)
+    End Sub
+
+    <Fact>
+    Public Sub SubjectChangedToBlankKeepsTheList()
+        NewAppPath()
+        Using subject As New frmASSubject
+            Handler(subject, "frmASBlockedDomains_Load", subject, EventArgs.Empty)
+            subject.lstKeywords.Items.AddRange({"one", "two", "three"})
+            subject.lstKeywords.SelectedIndex = 1
+            subject.txtNewItem.Text = ""
+            Handler(subject, "cmdChange_Click", subject, EventArgs.Empty)
+            Handler(subject, "OKButton_Click", subject, EventArgs.Empty)
+        End Using
+        Using subject As New frmASSubject
+            Handler(subject, "frmASBlockedDomains_Load", subject, EventArgs.Empty)
+            Assert.Equal(3, subject.lstKeywords.Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoKeywordRemovedFromALongListStaysRemoved()
+        Dim appPath = NewAppPath()
+        Dim stored As New FilterAutoKeywords
+        For i = 0 To 599
+            stored.variables.strKeywords(i + 20, 0) = "kw" & i
+            stored.variables.strKeywords(i + 20, 1) = "1"
+        Next
+        Assert.True(stored.Write(appPath))
+        Using keywords As New frmASAutoKeywords
+            Handler(keywords, "frmASKeywords_Load", keywords, EventArgs.Empty)
+            keywords.chklstKeywords.Items.RemoveAt(0)
+            Handler(keywords, "OKButton_Click", keywords, EventArgs.Empty)
+        End Using
+        Using keywords As New frmASAutoKeywords
+            Handler(keywords, "frmASKeywords_Load", keywords, EventArgs.Empty)
+            Assert.Equal(599, keywords.chklstKeywords.Items.Count)
+        End Using
     End Sub
 
     ' Black List, White List and Subject saved with the filter on reopen with their list and buttons usable.
@@ -240,5 +282,52 @@ Public Class ConsoleTests
         Dim key = "Software\\Priritia & Associates\\GALROZA POP3 Connector\\Interface\\"
         Assert.Equal(CStr(CInt(System.Windows.Forms.View.Details)), registry.Read(key, "LVMode", ""))
         Assert.Equal("0", registry.Read(key, "AutoSave", ""))
+        ' ... and the next start shows them again.
+        Using console As New frmManagement
+            Handler(console, "frmManagement_Load", console, EventArgs.Empty)
+            Assert.Equal(System.Windows.Forms.View.Details, console.localListView.View)
+            Assert.False(console.xmnuToolsAutoSave.Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScriptTickedBelowAFreeRowIsTheOneEnabled()
+        Dim appPath = NewAppPath()
+        ' Row 0 free, as after deleting the first of two scripts.
+        Dim scripts As New Scripting
+        scripts.variables.boolEnabled = True
+        scripts.variables.strScripts(1, 0) = Boolean.FalseString
+        scripts.variables.strScripts(1, 1) = "0"
+        scripts.variables.strScripts(1, 2) = appPath & "b.js"
+        scripts.variables.strScripts(1, 3) = "0"
+        Assert.True(scripts.Write(appPath))
+        Using screen As New frmScript
+            screen.Show()
+            screen.lstScripts.Items(0).Checked = True
+            Handler(screen, "cmdOk_Click", screen, EventArgs.Empty)
+        End Using
+        Dim saved As New Scripting
+        saved.Read(appPath)
+        Assert.Equal(Boolean.TrueString, saved.variables.strScripts(1, 0))
+        Assert.NotEqual(Boolean.TrueString, saved.variables.strScripts(0, 0))
+    End Sub
+
+    <Fact>
+    Public Sub ResetCacheFollowsRememberOnlyForASavedAccount()
+        NewAppPath()
+        ' As OpenMailboxForm opens a saved account: the boxes first, then EditMode.
+        Using account As New frmPOPSettings
+            account.chkRemember.Checked = True
+            account.MailHostChkBox.Checked = True
+            account.EditMode = True
+            Handler(account, "frmPOPSettings_Load", account, EventArgs.Empty)
+            Assert.True(account.cmdReset.Enabled)
+        End Using
+        Using account As New frmPOPSettings
+            Handler(account, "frmPOPSettings_Load", account, EventArgs.Empty)
+            account.MailHostChkBox.Checked = True
+            account.chkRemember.Checked = True
+            Assert.False(account.cmdReset.Enabled)
+        End Using
     End Sub
 End Class
