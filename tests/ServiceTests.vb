@@ -7,7 +7,7 @@ Public Class ServiceTests
     Private Shared ReadOnly table As String = IO.Path.Combine(Environment.GetEnvironmentVariable("HOSTS_RUN"), "tests.services")
 
     Shared Sub New()
-        IO.File.WriteAllText(table, "PELRINEX " & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "POP3CNT.exe") & vbLf)
+        IO.File.WriteAllText(table, "PELRINEX " & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "POP3CNT.exe") & vbLf & "BROKEN " & table & vbLf)
     End Sub
 
     Private Shared Function Taldazo(ByVal arguments As String) As String
@@ -39,6 +39,11 @@ Public Class ServiceTests
     <Fact>
     Public Sub StoppedServiceIsNeitherStoppedNorRestarted()
         Assert.Equal("Service cannot use the control request stop at this time" & vbCrLf & "Restart operation failed" & vbCrLf, Taldazo("restart PELRINEX"))
+    End Sub
+
+    <Fact>
+    Public Sub ServiceThatFailsToStartIsReported()
+        Assert.Equal("Service did not start" & vbCrLf, Taldazo("start BROKEN"))
     End Sub
 
     <Fact>
