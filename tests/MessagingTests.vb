@@ -6,6 +6,7 @@ Public Class MessagingTests
         "From: Ann Sender <ann@sender.example>" & vbCrLf &
         "To: bob@remote.example, carol@remote.example" & vbCrLf &
         "Subject: Hello" & vbCrLf & " again" & vbCrLf &
+        "X-Scanned-By: av.remote.example" & vbCrLf &
         "X-Custom: kept" & vbCrLf & vbCrLf & "Body line" & vbCrLf
 
     <Fact>
@@ -50,6 +51,30 @@ Public Class MessagingTests
     End Sub
 
     <Fact>
+    Public Sub MessageStoreCleanupKeepsPairsAndStatusCountsDaysInQueue()
+        Dim store As New MessageStore With {.strClassPassword = "--GALROZA--"}
+        Dim folder = IO.Path.Combine(Windows.Forms.Application.StartupPath, "Store")
+        If IO.Directory.Exists(folder) Then Array.ForEach(IO.Directory.GetFiles(folder), AddressOf IO.File.Delete)
+        store.AMI.strToAddresses = {"bob@local.example"}
+        Dim first As String = "", id As String = "", mail As String = ""
+        Assert.True(store.WriteMSG("Subject: 0", first))
+        For i = 1 To 11
+            id = ""
+            store.AMI.dblTimeStartQueue = Now.AddDays(-3).ToOADate
+            Assert.True(store.WriteMSG("Subject: " & i, id))
+        Next
+        store.Cleanup()
+        Assert.Equal(24, IO.Directory.GetFiles(folder).Length) ' each .eml with its .ami
+        For Each entry In {first, id}
+            Dim queued As New MessageStore With {.strClassPassword = "--GALROZA--"}
+            Assert.True(queued.ReadMSG(mail, entry))
+            Assert.True(queued.UpdateMsgStatus(entry))
+            Assert.True(queued.ReadMSG(mail, entry))
+            Assert.Equal(If(entry = first, 0, 3), queued.AMI.intDaysInQueue) ' no time in queue recorded: 0
+        Next
+    End Sub
+
+    <Fact>
     Public Sub VelteRenStoresRoutableAndNot()
         Dim store As New velteRen.velteRen
         For Each routable In {False, True}
@@ -66,6 +91,7 @@ Public Class MessagingTests
             Assert.Equal("from " & routable, store.strSettings(0))
             Assert.True(store.DeleteMSG(name, mail, routable))
             Assert.Empty(IO.Directory.GetFiles(folder))
+            Assert.False(store.ReadMSG(name, mail, routable)) ' a message no longer there
             IO.Directory.Delete(folder)
             Assert.False(store.ReadMSG(name, mail, routable)) ' reading never makes the folder
         Next
