@@ -26,9 +26,11 @@ Public Class SMTPTests
     Public Sub SendEmailDeliversToEveryRecipient()
         Dim id = Guid.NewGuid.ToString("N")
         Dim message = "From: a@example.test" & vbCrLf & "Subject: " & id & vbCrLf & vbCrLf & "line" & vbCrLf & ".dots" & vbCrLf
-        Dim strError = ""
-        Assert.True(NewSMTPMail().SendEmail("127.0.0.1", Port, True, "<a@example.test>", {"<x@example.test>", "", "<y@example.test>"},
-                                           "<postmaster@example.test>", message, 30, "client.test", Nothing, False, "", "", 3, strError), strError)
+        Dim strError = "", mail = NewSMTPMail()
+        Assert.True(mail.SendEmail("127.0.0.1", Port, True, "<a@example.test>", {"<x@example.test>", "", "<y@example.test>"},
+                                  "<postmaster@example.test>", message, 30, "client.test", Nothing, False, "", "", 3, strError), strError)
+        ' the instance that sent through another has no timer left running
+        Assert.False(CType(GetType(SMTPMail).GetProperty("tmrRealTimer", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(mail), Timers.Timer).Enabled)
         Dim stored = StoredMail(Run & "/smtp", id)
         Assert.Contains("X-Envelope-From: a@example.test" & vbCrLf & "X-Envelope-To: x@example.test, y@example.test" & vbCrLf, stored)
         ' a line starting with "." is stuffed on the way and arrives whole
@@ -60,6 +62,7 @@ Public Class SMTPTests
         Dim stored = StoredMail(Run & "/smtp", "X-Envelope-To: " & sender)
         Assert.Contains("X-Envelope-From: <>" & vbCrLf, stored)
         Assert.Contains("From: Mailer-Daemon@local.test" & vbCrLf & "To: " & sender & vbCrLf, stored)
+        Assert.Matches("Date: \w{3}, \d\d \w{3} \d{4} \d\d:\d\d:\d\d [+-]\d{4}\r\n", stored)
         Assert.Contains("Final-Recipient: rfc822;nobody@local.test" & vbCrLf & "Action: failed", stored)
         Assert.Contains("Subject: lost" & vbCrLf & vbCrLf & "text" & vbCrLf & "--GALROZA--Return--Emaillocal.test--", stored)
 
