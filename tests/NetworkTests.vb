@@ -36,7 +36,9 @@ Public Class NetworkTests
         Dim client As New TcpClient With {.SendTimeout = 15000, .ReceiveTimeout = 15000}
         Dim data = "", code = ""
         Assert.True(com.ClientConnect(client, "127.0.0.1", port))
-        Assert.True(com.GetData(client, data))
+        Dim lngReceived As Long
+        Assert.True(com.GetData(client, data, -1, lngReceived))
+        Assert.Equal(11L, lngReceived)
         Assert.True(com.isCode("+OK", data, code))
         Dim keys = com.ASCIIKey2Chr("AB c")
         Assert.Equal("65 66 32 99 ", keys)
@@ -57,7 +59,9 @@ Public Class NetworkTests
         Assert.True(sock.ClientConnect("127.0.0.1", port))
         sock.intTimeOutSeconds = 5
         Assert.Equal("127.0.0.1", sock.RemoteIPAddress.ToString)
-        Assert.True(sock.GetData(data))
+        Dim lngReceived As Long
+        Assert.True(sock.GetData(data, -1, lngReceived))
+        Assert.Equal(11L, lngReceived)
         Assert.True(sock.isCode("+OK", data, code))
         Assert.True(sock.SendData("PING", True))
         Assert.True(sock.GetData(data))
@@ -92,6 +96,9 @@ Public Class NetworkTests
         Assert.Equal("Name:mx.mail.test, IP:127.0.0.1", Ask("mx.mail.test", Dns.QueryType.Host)(0).ToString)
         Assert.Equal("Name:mail.test, NS Name:ns1.mail.test", Ask("mail.test", Dns.QueryType.NS)(0).ToString)
         Assert.Null(Ask("nothing.test", Dns.QueryType.MX))
+        ' the additional record's name points past byte 255 of the reply
+        Dim strLong = StrDup(60, "a"c) & "." & StrDup(60, "b"c) & "." & StrDup(60, "c"c) & "." & StrDup(40, "d"c) & ".test"
+        Assert.Equal("Name:m.test, IP:127.0.0.1", New Dns With {.strClassPassword = "--GALROZA--"}.GetDnsQuery(strLong, Dns.QueryType.MX).Additionals(0).ToString)
     End Sub
 
     ' GetMac runs nbtstat -A (stubs/nbtstat here) and reads its "MAC Address = ..." line.
