@@ -60,6 +60,8 @@ Public Class EncryptionTests
     Public Sub KeysWrittenToFilesServeOtherObjects()
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "rsa-" & Guid.NewGuid.ToString("N"))
         Dim owner As New Priritia.IO.EncryptionRSA With {.strClassPassword = "--GALROZA--"}
+        IO.File.WriteAllText(file & ".all", "not a key")
+        Assert.False(owner.ReadAllKeys(file & ".all")) ' and leaves the file closed for the next
         owner.GenerateRandomParameters()
         Assert.True(owner.WriteAllKeys(file & ".all"))
         Assert.True(owner.WritePublicKey(file & ".public"))
