@@ -52,15 +52,15 @@ Partial Public Class Form1
         lstUpdates.Items.Clear()
 
         Dim strCmd() As String
-        ' Fields are host, version, a ":"-separated list of program names, product and port;
+        ' Fields are folder, product, a ":"-separated list of program names, server and port;
         ' Form1_Load has already ended the program when fewer than five are present, so indexes 0
         ' to 4 exist.
         strCmd = Microsoft.VisualBasic.Command.Split(",")
-        Dim Host As String = strCmd(0)
-        Dim Version As String = strCmd(1)
-        Dim nsDependZZZ As String = strCmd(2)
-        Dim DesiredProduct As String = strCmd(3)
-        Dim intPort As String = strCmd(4)
+        Dim strAppLocation As String = strCmd(0)
+        Dim strProductID As String = strCmd(1)
+        Dim closeApplication As String = strCmd(2)
+        Dim strServer As String = strCmd(3)
+        Dim strPort As String = strCmd(4)
 
 
         Dim objUpdate As galrozaUpdate
@@ -73,7 +73,7 @@ Partial Public Class Form1
         ' 4500.
         ' The lookup runs on its own thread while this one keeps the window drawn.
         Dim bFound As Boolean
-        Dim thrStart As New Threading.Thread(Sub() bFound = objUpdate.GetUpdates(DesiredProduct, CInt(Val(intPort)), Version, Host, astrUpdates))
+        Dim thrStart As New Threading.Thread(Sub() bFound = objUpdate.GetUpdates(strServer, CInt(Val(strPort)), strProductID, strAppLocation, astrUpdates))
         thrStart.Start()
         Do While thrStart.IsAlive
             Application.DoEvents()
@@ -180,14 +180,14 @@ Partial Public Class Form1
 
             Dim strCmd() As String
             strCmd = Microsoft.VisualBasic.Command.Split(",")
-            Dim Host As String = strCmd(0)
-            Dim Version As String = strCmd(1)
+            Dim strAppLocation As String = strCmd(0)
+            Dim strProductID As String = strCmd(1)
             Dim closeApplication As String = strCmd(2)
-            Dim DesiredProduct As String = strCmd(3)
-            Dim intPort As String = strCmd(4)
+            Dim strServer As String = strCmd(3)
+            Dim strPort As String = strCmd(4)
 
             Dim strTermList() As String = closeApplication.Split(":")   ' Tokenize by ":" which exists now
-            Dim InstalledVersion As String = Host
+            Dim strInstallLocation As String = strAppLocation
             Dim aUpdates() As String
             Dim ctr As Integer
 
@@ -278,7 +278,7 @@ Partial Public Class Form1
 
                 Dim objUpdate As galrozaUpdate
                 objUpdate = New galrozaUpdate()
-                Dim thrUpdate As New Threading.Thread(Sub() bIsUpdateSuccessfull = objUpdate.DoUpdates(DesiredProduct, CInt(Val(intPort)), Version, InstalledVersion, aUpdates, Nothing))
+                Dim thrUpdate As New Threading.Thread(Sub() bIsUpdateSuccessfull = objUpdate.DoUpdates(strServer, CInt(Val(strPort)), strProductID, strInstallLocation, aUpdates, Nothing))
                 thrUpdate.Start()
                 Do While thrUpdate.IsAlive
                     Application.DoEvents()
@@ -321,11 +321,11 @@ Partial Public Class Form1
 
         Dim strCmd() As String
         strCmd = Microsoft.VisualBasic.Command.Split(",")
-        Dim Host As String = strCmd(0)
-        Dim Version As String = strCmd(1)
+        Dim strAppLocation As String = strCmd(0)
+        Dim strProductID As String = strCmd(1)
         Dim closeApplication As String = strCmd(2)
-        Dim DesiredProduct As String = strCmd(3)
-        Dim intPort As String = strCmd(4)
+        Dim strServer As String = strCmd(3)
+        Dim strPort As String = strCmd(4)
         Dim strTermList() As String = closeApplication.Split(":")   ' Tokenize by ":" which exists now
 
         Dim ctr As Integer
