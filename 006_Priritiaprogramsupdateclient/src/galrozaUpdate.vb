@@ -69,8 +69,8 @@ Public Class galrozaUpdate
 
                 ' Command the Update Server to give us data on this update.
                 Dim strUpdateVersion As String
-                Dim version As Integer
-                Dim minor As Integer
+                Dim intPos As Integer
+                Dim intDots As Integer
 
                 Try
                     strUpdateVersion = FileVersionInfo.GetVersionInfo((strAppLocation & Trim(strUpdateList(c))).Replace("\", System.IO.Path.DirectorySeparatorChar)).FileVersion ' Mono reads a version by its own separator only
@@ -78,15 +78,15 @@ Public Class galrozaUpdate
                     strUpdateVersion = "0.0.0.0"
                 End Try
 
-                version = 0
-                minor = 0
-                For version = 1 To Len(strUpdateVersion)
-                    If (Mid(strUpdateVersion, version, 1) = ".") Then
-                        minor = 1 + minor
+                intPos = 0
+                intDots = 0
+                For intPos = 1 To Len(strUpdateVersion)
+                    If (Mid(strUpdateVersion, intPos, 1) = ".") Then
+                        intDots = 1 + intDots
                     End If
-                Next version
+                Next intPos
 
-                If (minor <> 3) Then
+                If (intDots <> 3) Then
                     strUpdateVersion = "0.0.0.0"
                 End If
 
