@@ -208,20 +208,20 @@ Public Class galrozaUpdate
                         If objCom.isCode("+OK", strData, strData2) Then
                             ' Read the Binary File
                             Dim coder As New XceedBinaryEncodingLib.XceedBinaryEncoding
-                            Dim RetVal2() As Byte
+                            Dim bytFile() As Byte
                             Dim i2 As Integer
                             coder.License("<XCEED_LICENSE_KEY>")
                             coder.EncodingFormat = New XceedBinaryEncodingLib.XceedBase64EncodingFormatClass
                             'This section reads the File from the connected computer and Process it.
                             i2 = 0
-                            ReDim RetVal2(0)
+                            ReDim bytFile(0)
                             strData = Mid(strData, InStr(strData, vbCrLf) + 2)
                             strData = strData.Replace(vbCrLf & "." & vbCrLf, "")
 
                             If Not System.IO.Directory.Exists(strAppLocation) Then System.IO.Directory.CreateDirectory(strAppLocation)
-                            ReDim RetVal2(i2)
-                            RetVal2 = coder.FromString(strData)
-                            coder.WriteFile(RetVal2, XceedBinaryEncodingLib.EXBFileProcessing.exbFlush, True, strAppLocation & strUpdateList(i), False)
+                            ReDim bytFile(i2)
+                            bytFile = coder.FromString(strData)
+                            coder.WriteFile(bytFile, XceedBinaryEncodingLib.EXBFileProcessing.exbFlush, True, strAppLocation & strUpdateList(i), False)
                         Else
                             Call objCom.ClientDisconnect(objTcpClient)
                             Return False
