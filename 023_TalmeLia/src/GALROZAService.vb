@@ -620,8 +620,8 @@ Public Class GALROZAService
 
         Do Until Trim(MainMod.FileMain.POPaccounts(intCount).AccountName) = ""
             With MainMod.FileMain
-                Dim RouteParam1 As Integer = 0
-                Dim RouteParam2 As Integer = 0
+                Dim intEmailsSent As Integer = 0
+                Dim intEmailsTotal As Integer = 0
                 If MainMod.FileMain.Variables.strLogMode >= "2" Then
                     If .POPaccounts(intCount).boolDisabled = False Then
                         Try
@@ -642,10 +642,10 @@ Public Class GALROZAService
                 If .POPaccounts(intCount).boolDisabled = False Then
                     Dim RMail As New RouteMail
                     If Not RMail.Route(.POPaccounts(intCount).AccountName, .POPaccounts(intCount).Username, .POPaccounts(intCount).Password, .POPaccounts(intCount).MailServer, .POPaccounts(intCount).strPrefix, MainMod.FileMain.SMTPRouting.boolAuthentication, MainMod.FileMain.SMTPRouting.strUsername, MainMod.FileMain.SMTPRouting.strPassword, MainMod.FileMain.SMTPRouting.strServername, MainMod.FileMain.SMTPRouting.strPort, .POPaccounts(intCount).LocalUserEmail, _
-                    MainMod.FileMain.SMTPRouting.strLocalDomain, .POPaccounts(intCount).strRemoteUserDomains, .POPaccounts(intCount).boolSharedPop, .POPaccounts(intCount).KeepMailonHost, .POPaccounts(intCount).boolRememberMessages, Me, RouteParam1, RouteParam2, MainMod.FileMain.Variables.boolThrottleEnabled, Val(MainMod.FileMain.Variables.strThrottleCount)) Then
-                        longMailRouted = longMailRouted + RouteParam1
-                        longMailAttempted = longMailAttempted + RouteParam2
-                        longMailFailed = longMailFailed + (RouteParam2 - RouteParam1)
+                    MainMod.FileMain.SMTPRouting.strLocalDomain, .POPaccounts(intCount).strRemoteUserDomains, .POPaccounts(intCount).boolSharedPop, .POPaccounts(intCount).KeepMailonHost, .POPaccounts(intCount).boolRememberMessages, Me, intEmailsSent, intEmailsTotal, MainMod.FileMain.Variables.boolThrottleEnabled, Val(MainMod.FileMain.Variables.strThrottleCount)) Then
+                        longMailRouted = longMailRouted + intEmailsSent
+                        longMailAttempted = longMailAttempted + intEmailsTotal
+                        longMailFailed = longMailFailed + (intEmailsTotal - intEmailsSent)
                         .POPaccounts(intCount).intFailures += 1
                         If (.POPaccounts(intCount).intFailures Mod 5 = 0) And (MainMod.FileMain.Variables.boolAlertMailbox) Then
                             Dim objMail As New Priritia.Messaging.SMTPMail
@@ -687,13 +687,13 @@ Public Class GALROZAService
                         End Try
                         RMail.Dispose()
                     Else
-                        longMailRouted = longMailRouted + RouteParam1
-                        longMailAttempted = longMailAttempted + RouteParam2
-                        longMailFailed = longMailFailed + (RouteParam2 - RouteParam1)
+                        longMailRouted = longMailRouted + intEmailsSent
+                        longMailAttempted = longMailAttempted + intEmailsTotal
+                        longMailFailed = longMailFailed + (intEmailsTotal - intEmailsSent)
                         .POPaccounts(intCount).intFailures = 0
                         If MainMod.FileMain.Variables.strLogMode >= "2" Then
                             Try
-                                localEventLog.WriteEntry("Mail retrieval and delivery was completed for " & .POPaccounts(intCount).AccountName & "(" & .POPaccounts(intCount).MailServer & ")" + Chr(10) & Trim(Str(RouteParam1)) & " of " & Trim(Str(RouteParam2)) & " routed.", EventLogEntryType.Information, 1000)
+                                localEventLog.WriteEntry("Mail retrieval and delivery was completed for " & .POPaccounts(intCount).AccountName & "(" & .POPaccounts(intCount).MailServer & ")" + Chr(10) & Trim(Str(intEmailsSent)) & " of " & Trim(Str(intEmailsTotal)) & " routed.", EventLogEntryType.Information, 1000)
                             Catch ex As Exception
                                 ' Ignore problem.
                             End Try
