@@ -521,7 +521,7 @@ Public Class GALROZAService
         Dim strTmp As String
         Dim strStatus As String
         Dim XVar As PELRINEXLicense
-        Dim strTools As New Priritia.Web.Tools
+        Dim objWeb As New Priritia.Web.Tools
 
         If MainMod.FileMain.Read(MainMod.AppPath, "", -1, False) = False Then
             Try
@@ -717,7 +717,7 @@ Public Class GALROZAService
             End Try
         End Try
         intCount = 0
-        strTools = Nothing
+        objWeb = Nothing
         XVar = Nothing
     End Function
 
