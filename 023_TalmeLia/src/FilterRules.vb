@@ -1049,7 +1049,7 @@ Public Class FilterRules
             End If
         End If
 
-        Dim strBar1 As String = strMsg
+        Dim strMsgBeforeSymbols As String = strMsg
         If FileTrans.variables.boolRemoveSymbols = True And Not isTranslationalFound Then
             strMsg = iFilter.RemoveSymbols(strMsg)
             If FileTrans.variables.intList = 0 Or FileTrans.variables.intList = 2 Then
@@ -1106,7 +1106,7 @@ Public Class FilterRules
                 isTranslationalFound = True
             End If
         End If
-        strMsg = strBar1
+        strMsg = strMsgBeforeSymbols
         If FileTrans.variables.boolTransSymbols = True And Not isTranslationalFound Then
             strMsg = iFilter.TranslateSymbols(strMsg)
             If FileTrans.variables.intList = 0 Or FileTrans.variables.intList = 2 Then
@@ -1130,7 +1130,7 @@ Public Class FilterRules
         iFilter = Nothing
         decTrans = Nothing
         intWeight = 0
-        strBar1 = Nothing
+        strMsgBeforeSymbols = Nothing
         intEncStart = 0
         strEncStart1 = Nothing
         strEncEnd = Nothing
