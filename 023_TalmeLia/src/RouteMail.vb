@@ -454,7 +454,7 @@ Public Class RouteMail
                                 If boolKeepMail And boolRememberMail AndAlso Not strMessageIDs Is Nothing AndAlso strMessageIDs.GetLength(0) >= i Then
                                     Dim intpos As Integer
                                     Dim intpos2 As Integer
-                                    Dim outputs As Integer
+                                    Dim intFreeSlot As Integer
                                     Try
                                         intpos = Array.IndexOf(dataUIDL.strMessageIDs, Nothing)
                                         intpos2 = Array.IndexOf(dataUIDL.strMessageIDs, "")
@@ -466,15 +466,15 @@ Public Class RouteMail
                                     If intpos2 = -1 Then intpos2 = 9999999
                                     ' Picks the first free slot, whether it is Nothing or empty.
                                     ' 9999999 stands for "not found", so when the history has no
-                                    ' free slot, outputs is past the end and the oldest ID is
+                                    ' free slot, intFreeSlot is past the end and the oldest ID is
                                     ' dropped below.
                                     If intpos > intpos2 Then
-                                        outputs = intpos2
+                                        intFreeSlot = intpos2
                                     Else
-                                        outputs = intpos
+                                        intFreeSlot = intpos
                                     End If
-                                    If outputs <= dataUIDL.strMessageIDs.GetLength(0) - 1 Then
-                                        dataUIDL.strMessageIDs(outputs) = strMessageIDs(i - 1)
+                                    If intFreeSlot <= dataUIDL.strMessageIDs.GetLength(0) - 1 Then
+                                        dataUIDL.strMessageIDs(intFreeSlot) = strMessageIDs(i - 1)
                                     Else
                                         Dim strMinus() As String
                                         strMinus = dataUIDL.strMessageIDs
