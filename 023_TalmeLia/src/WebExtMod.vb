@@ -23,7 +23,7 @@ Module WebExtMod
         On Error GoTo CHKFAIL
         Dim strTemp As String
         Dim strAryTemp(5) As String
-        Dim vbl1 As Int16, vbl2 As Object
+        Dim shtPart As Int16, vntPos As Object
         Dim clsWeb As New Priritia.Web.Tools
         ' The date is stored only after a non-blank file is read, so a failed download or an empty
         ' file is tried again on the next call.
@@ -40,12 +40,12 @@ Module WebExtMod
             If Trim(strAryTemp(5)) <> "" Then
                 ' Splits the text on dots into slots 0, 1 and so on. For example, "3.2.1" gives
                 ' "3", "2" and "1".
-                For vbl2 = 1 To Len(strAryTemp(5))
-                    strTemp = Mid(strAryTemp(5), vbl2, 1)
+                For vntPos = 1 To Len(strAryTemp(5))
+                    strTemp = Mid(strAryTemp(5), vntPos, 1)
                     If strTemp <> "." Then
-                        strAryTemp(vbl1) = strAryTemp(vbl1) & strTemp
+                        strAryTemp(shtPart) = strAryTemp(shtPart) & strTemp
                     Else
-                        vbl1 += 1
+                        shtPart += 1
                     End If
                 Next
                 ' And binds before Or, so this reads as a newer major, or a same-or-higher major
