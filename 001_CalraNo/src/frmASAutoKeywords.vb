@@ -47,36 +47,36 @@ Partial Friend Class frmASAutoKeywords
         cmdSelectNone.Enabled = False
         cmdSelectAll.Enabled = False
 
-        Dim x As FilterAutoKeywords
-        x = New FilterAutoKeywords
-        x.Read(AppPath)
+        Dim objAutoKeywords As FilterAutoKeywords
+        objAutoKeywords = New FilterAutoKeywords
+        objAutoKeywords.Read(AppPath)
 
         Dim i As Int32 'general counter
         Dim l As Int32 'list control item
         'get items in file
-        For i = 20 To x.variables.strKeywords.GetLength(0) - 1
-            If Trim(x.variables.strKeywords(i, 0)) = "" Then Exit For
-            l = chklstKeywords.Items.Add(x.variables.strKeywords(i, 0))
-            If x.variables.strKeywords(i, 1) = "1" Then
+        For i = 20 To objAutoKeywords.variables.strKeywords.GetLength(0) - 1
+            If Trim(objAutoKeywords.variables.strKeywords(i, 0)) = "" Then Exit For
+            l = chklstKeywords.Items.Add(objAutoKeywords.variables.strKeywords(i, 0))
+            If objAutoKeywords.variables.strKeywords(i, 1) = "1" Then
                 chklstKeywords.SetItemChecked(l, True)
             Else
                 chklstKeywords.SetItemChecked(l, False)
             End If
         Next
 
-        If x.variables.boolEnabled = True Then
+        If objAutoKeywords.variables.boolEnabled = True Then
             chkKeywordEnabled.CheckState = System.Windows.Forms.CheckState.Checked
         Else
             chkKeywordEnabled.CheckState = System.Windows.Forms.CheckState.Unchecked
         End If
 
-        If x.variables.boolAutoUpdate = True Then
+        If objAutoKeywords.variables.boolAutoUpdate = True Then
             chkAutoUpdate.CheckState = System.Windows.Forms.CheckState.Checked
         Else
             chkAutoUpdate.CheckState = System.Windows.Forms.CheckState.Unchecked
         End If
 
-        Select Case x.variables.intResponse
+        Select Case objAutoKeywords.variables.intResponse
             Case 0
                 OptionFail0.Checked = True
             Case 1
@@ -96,31 +96,31 @@ Partial Friend Class frmASAutoKeywords
     End Sub
 
     Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
-        Dim x As FilterAutoKeywords
-        x = New FilterAutoKeywords
-        x.Read(AppPath)
+        Dim objAutoKeywords As FilterAutoKeywords
+        objAutoKeywords = New FilterAutoKeywords
+        objAutoKeywords.Read(AppPath)
 
-        x.variables.boolEnabled = chkKeywordEnabled.Checked
-        x.variables.boolAutoUpdate = chkAutoUpdate.Checked
+        objAutoKeywords.variables.boolEnabled = chkKeywordEnabled.Checked
+        objAutoKeywords.variables.boolAutoUpdate = chkAutoUpdate.Checked
 
-        If OptionFail0.Checked Then x.variables.intResponse = 0
-        If OptionFail1.Checked Then x.variables.intResponse = 1
-        If OptionFail2.Checked Then x.variables.intResponse = 2
-        If OptionFail3.Checked Then x.variables.intResponse = 3
-        If OptionFail4.Checked Then x.variables.intResponse = 4
+        If OptionFail0.Checked Then objAutoKeywords.variables.intResponse = 0
+        If OptionFail1.Checked Then objAutoKeywords.variables.intResponse = 1
+        If OptionFail2.Checked Then objAutoKeywords.variables.intResponse = 2
+        If OptionFail3.Checked Then objAutoKeywords.variables.intResponse = 3
+        If OptionFail4.Checked Then objAutoKeywords.variables.intResponse = 4
 
-        Array.Clear(x.variables.strKeywords, 20 * x.variables.strKeywords.GetLength(1), x.variables.strKeywords.Length - 20 * x.variables.strKeywords.GetLength(1))
+        Array.Clear(objAutoKeywords.variables.strKeywords, 20 * objAutoKeywords.variables.strKeywords.GetLength(1), objAutoKeywords.variables.strKeywords.Length - 20 * objAutoKeywords.variables.strKeywords.GetLength(1))
 
         Dim i As Int32
         For i = 0 To chklstKeywords.Items.Count - 1
-            x.variables.strKeywords(i + 20, 0) = chklstKeywords.Items(i)
-            x.variables.strKeywords(i + 20, 1) = "0"
+            objAutoKeywords.variables.strKeywords(i + 20, 0) = chklstKeywords.Items(i)
+            objAutoKeywords.variables.strKeywords(i + 20, 1) = "0"
         Next
         For i = 0 To chklstKeywords.CheckedIndices.Count - 1
-            x.variables.strKeywords(chklstKeywords.CheckedIndices(i) + 20, 1) = "1"
+            objAutoKeywords.variables.strKeywords(chklstKeywords.CheckedIndices(i) + 20, 1) = "1"
         Next
 
-        x.Write(AppPath)
+        objAutoKeywords.Write(AppPath)
 
         Me.Close()
     End Sub
@@ -128,32 +128,32 @@ Partial Friend Class frmASAutoKeywords
     Private Sub cmdDownload_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDownload.Click
         'download and merge with existing files, if any
         'load existing
-        Dim x As FilterAutoKeywords
-        x = New FilterAutoKeywords
-        x.Read(AppPath)
+        Dim objAutoKeywords As FilterAutoKeywords
+        objAutoKeywords = New FilterAutoKeywords
+        objAutoKeywords.Read(AppPath)
 
-        Array.Clear(x.variables.strKeywords, 20 * x.variables.strKeywords.GetLength(1), x.variables.strKeywords.Length - 20 * x.variables.strKeywords.GetLength(1))
+        Array.Clear(objAutoKeywords.variables.strKeywords, 20 * objAutoKeywords.variables.strKeywords.GetLength(1), objAutoKeywords.variables.strKeywords.Length - 20 * objAutoKeywords.variables.strKeywords.GetLength(1))
 
         Dim i As Int32
         For i = 0 To chklstKeywords.Items.Count - 1
-            x.variables.strKeywords(i + 20, 0) = chklstKeywords.Items(i)
-            x.variables.strKeywords(i + 20, 1) = If(chklstKeywords.GetItemChecked(i), "1", "0")
+            objAutoKeywords.variables.strKeywords(i + 20, 0) = chklstKeywords.Items(i)
+            objAutoKeywords.variables.strKeywords(i + 20, 1) = If(chklstKeywords.GetItemChecked(i), "1", "0")
         Next
 
         'download new
-        Dim y As FilterAutoKeywords
-        y = New FilterAutoKeywords
-        If y.Download(AppPath, "autoDownload.dat", "http://updates.vendor.example/software/connector/autoKeywords.dat") Then
+        Dim objDownloaded As FilterAutoKeywords
+        objDownloaded = New FilterAutoKeywords
+        If objDownloaded.Download(AppPath, "autoDownload.dat", "http://updates.vendor.example/software/connector/autoKeywords.dat") Then
             'merge into existing, new overwrites existing
-            If x.Merge(y) Then
+            If objAutoKeywords.Merge(objDownloaded) Then
                 chklstKeywords.Items.Clear()
 
                 Dim l As Int32 'list control item
                 'get items in file
-                For i = 20 To x.variables.strKeywords.GetLength(0) - 1
-                    If Trim(x.variables.strKeywords(i, 0)) = "" Then Exit For
-                    l = chklstKeywords.Items.Add(x.variables.strKeywords(i, 0))
-                    If x.variables.strKeywords(i, 1) = "1" Then
+                For i = 20 To objAutoKeywords.variables.strKeywords.GetLength(0) - 1
+                    If Trim(objAutoKeywords.variables.strKeywords(i, 0)) = "" Then Exit For
+                    l = chklstKeywords.Items.Add(objAutoKeywords.variables.strKeywords(i, 0))
+                    If objAutoKeywords.variables.strKeywords(i, 1) = "1" Then
                         chklstKeywords.SetItemChecked(l, True)
                     Else
                         chklstKeywords.SetItemChecked(l, False)
