@@ -406,11 +406,11 @@ Partial Friend Class frmManagement
     Private Sub xmnuHelpLegal_Click(ByVal sender As Object, ByVal e As Xceed.SmartUI.SmartItemClickEventArgs) Handles xmnuHelpLegal.Click
         ' The legal dialog is only offered when boolActivated is True.
         If boolActivated = True Then
-            Dim frmAbout As New Priritia.Activation.Client.Tools
-            frmAbout.strPassword = "--GALROZA--"
+            Dim tActivation As New Priritia.Activation.Client.Tools
+            tActivation.strPassword = "--GALROZA--"
 
             ' intActPort(0): only the first port in the array is passed.
-            frmAbout.ShowLegalSoftwareDlg(FileMain.Licensing.LicenseKey, strProductID, strActServer, intActPort(0), strSupport, strActID)
+            tActivation.ShowLegalSoftwareDlg(FileMain.Licensing.LicenseKey, strProductID, strActServer, intActPort(0), strSupport, strActID)
         Else
             MsgBox("This software needs activated in order to use this function", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, Me.Text)
         End If
