@@ -26,7 +26,7 @@ Partial Friend Class frmManagement
                 Dim lngTmp As Integer
                 ' The path is joined with the system's separator: Mono takes the program's folder
                 ' (where it finds the engine's libraries) up to the last "/" only.
-                lngTmp = Shell(IO.Path.Combine(Application.StartupPath, "POP3CNT.EXE") & " -query", AppWinStyle.NormalFocus)
+                lngTmp = Shell(IO.Path.Combine(Application.StartupPath, EngineEXEName) & " -query", AppWinStyle.NormalFocus)
                 If lngTmp <> 0 Then MsgBox("Mail has been queried, do not query mail again until the previous query has finished.  Check the application event log.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "Query Mail")
                 Exit Sub
             End If
