@@ -313,16 +313,16 @@ Partial Friend Class frmManagement
     End Sub
 	
 	Private Sub frmManagement_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Closed
-        Dim retval As String
+        Dim strError As String
 		
         If boolChangesMade = True Then
             If MsgBox("Do you want to save you changes?", MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation, "Save") = MsgBoxResult.Yes Then
                 'save chnages
-                retval = ""
+                strError = ""
                 ' On a failed write, End stops the process immediately, so the view settings below
                 ' are not saved.
-                If FileMain.Write(AppPath, retval, -1) = False Then
-                    MsgBox("Unable to access data files, the error is below:" & vbCrLf & vbCrLf & retval, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "File Access")
+                If FileMain.Write(AppPath, strError, -1) = False Then
+                    MsgBox("Unable to access data files, the error is below:" & vbCrLf & vbCrLf & strError, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "File Access")
                     End
                 End If
             End If
