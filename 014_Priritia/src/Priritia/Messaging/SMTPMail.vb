@@ -377,8 +377,8 @@ Public Class SMTPMail
 
         If VerifyPassword() = True Then
 
-            Dim strData As New SMTPMail
-            strData.strClassPassword = "--GALROZA--"
+            Dim oSMTP As New SMTPMail
+            oSMTP.strClassPassword = "--GALROZA--"
             Dim oBase64 As New galrozaBase64
             oBase64.strClassPassword = "--GALROZA--"
 
@@ -395,9 +395,9 @@ Public Class SMTPMail
                 Exit Function
             End If
 
-            If strData.Logon(MailServerName, MailServerPort, intSMTPTimeOut, strError) = False Then
+            If oSMTP.Logon(MailServerName, MailServerPort, intSMTPTimeOut, strError) = False Then
                 If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Warning, 9006)
-                strData.Logoff(False)
+                oSMTP.Logoff(False)
                 Exit Function
             Else
                 If Trim(FromEmailAddress) = "" Then
@@ -410,58 +410,58 @@ Public Class SMTPMail
                     'EHLO <sender_domain>
 
                     If strHostname Is Nothing Then
-                        strData.SendData("EHLO " & MailServerName & vbCrLf)
+                        oSMTP.SendData("EHLO " & MailServerName & vbCrLf)
                     Else
-                        strData.SendData("EHLO " & strHostname & vbCrLf)
+                        oSMTP.SendData("EHLO " & strHostname & vbCrLf)
                     End If
 
-                    If strData.isCode("250", strData.RetrieveData(, ), True, strError) = False Then
+                    If oSMTP.isCode("250", oSMTP.RetrieveData(, ), True, strError) = False Then
                         If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Error, 7211)
-                        strData.Logoff(False, strError)
+                        oSMTP.Logoff(False, strError)
                         Exit Function
                     End If
 
-                    strData.SendData("AUTH LOGIN " & vbCrLf)
-                    If strData.isCode("334", strData.RetrieveData(, ), True, strError) = False Then
+                    oSMTP.SendData("AUTH LOGIN " & vbCrLf)
+                    If oSMTP.isCode("334", oSMTP.RetrieveData(, ), True, strError) = False Then
                         If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Error, 7217)
-                        strData.Logoff(False, strError)
+                        oSMTP.Logoff(False, strError)
                         Exit Function
                     End If
 
-                    strData.SendData(oBase64.Encode(strUsername) & vbCrLf)
-                    If strData.isCode("334", strData.RetrieveData(, ), True, strError) = False Then
+                    oSMTP.SendData(oBase64.Encode(strUsername) & vbCrLf)
+                    If oSMTP.isCode("334", oSMTP.RetrieveData(, ), True, strError) = False Then
                         If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Error, 7217)
-                        strData.Logoff(False, strError)
+                        oSMTP.Logoff(False, strError)
                         Exit Function
                     End If
 
-                    strData.SendData(oBase64.Encode(strPassword) & vbCrLf)
-                    If strData.isCode("235", strData.RetrieveData(, ), True, strError) = False Then
+                    oSMTP.SendData(oBase64.Encode(strPassword) & vbCrLf)
+                    If oSMTP.isCode("235", oSMTP.RetrieveData(, ), True, strError) = False Then
                         If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Error, 7217)
-                        strData.Logoff(False, strError)
+                        oSMTP.Logoff(False, strError)
                         Exit Function
                     End If
                 Else
 
                     'inform receiving server who we are
                     If strHostname Is Nothing Then
-                        strData.SendData("HELO " & MailServerName & vbCrLf)
+                        oSMTP.SendData("HELO " & MailServerName & vbCrLf)
                     Else
-                        strData.SendData("HELO " & strHostname & vbCrLf)
+                        oSMTP.SendData("HELO " & strHostname & vbCrLf)
                     End If
-                    If strData.isCode("250", strData.RetrieveData(, ), True, strError) = False Then
+                    If oSMTP.isCode("250", oSMTP.RetrieveData(, ), True, strError) = False Then
                         If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Error, 7211)
-                        strData.Logoff(False, strError)
+                        oSMTP.Logoff(False, strError)
                         Exit Function
                     End If
                 End If
             End If
 
-            strData.SendData(strMailFrom)
-            If strData.isCode("250", strData.RetrieveData(, ), True, strError) = False Then
+            oSMTP.SendData(strMailFrom)
+            If oSMTP.isCode("250", oSMTP.RetrieveData(, ), True, strError) = False Then
                 If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, "Failed to deliver a message to the SMTP server.  " & vbCrLf & vbCrLf & _
                     "If this error continues to occur with this message please contact customer support.", EventLogEntryType.Warning, 7211)
-                strData.Logoff(False, strError)
+                oSMTP.Logoff(False, strError)
                 Exit Function
             End If
 
@@ -469,11 +469,11 @@ Public Class SMTPMail
             'Just one address to send message to.
             If boolMultiSend = False Then
 
-                strData.SendData("rcpt to:  " & strMultiAddress(0) & vbCrLf)
-                If strData.isCode("250", strData.RetrieveData(, ), True, strError) = False Then
+                oSMTP.SendData("rcpt to:  " & strMultiAddress(0) & vbCrLf)
+                If oSMTP.isCode("250", oSMTP.RetrieveData(, ), True, strError) = False Then
                     If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, "Failed to deliver a message to the SMTP server.  " & vbCrLf & vbCrLf & _
                         "If this error continues to occur with this message please contact customer support.  ", EventLogEntryType.Warning, 7211)
-                    strData.Logoff(False, strError)
+                    oSMTP.Logoff(False, strError)
                     Exit Function
                 End If
 
@@ -485,11 +485,11 @@ Public Class SMTPMail
                     If Len(Trim(strMultiAddress(IntCount))) <> 0 Then
                         intRcptCount += 1
                         'Send the recepient... this is everybody... Includes "To" and "CC"
-                        strData.SendData("rcpt to: " & strMultiAddress(IntCount) & vbCrLf)
-                        If strData.isCode("250", strData.RetrieveData(, ), True, strError) = False Then
+                        oSMTP.SendData("rcpt to: " & strMultiAddress(IntCount) & vbCrLf)
+                        If oSMTP.isCode("250", oSMTP.RetrieveData(, ), True, strError) = False Then
                             If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, "Failed to deliver a message to the SMTP server.  " & vbCrLf & vbCrLf & _
                                 "If this error continues to occur with this message please contact customer support.", EventLogEntryType.Warning, 7211)
-                            strData.Logoff(False, strError)
+                            oSMTP.Logoff(False, strError)
                             Exit Function
                         End If
                     End If
@@ -498,36 +498,36 @@ Public Class SMTPMail
                 If intRcptCount = 0 Then
                     If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, "Could not find an address to send this message.  " & _
                         "If this error continues to occur with this message please contact customer support.", EventLogEntryType.Error, 7200)
-                    strData.Logoff(False, strError)
+                    oSMTP.Logoff(False, strError)
                     Exit Function
                 End If
             End If
 
-            strData.SendData("data" & vbCrLf)
-            If strData.isCode("354", strData.RetrieveData(, ), True, strError) = False Then
+            oSMTP.SendData("data" & vbCrLf)
+            If oSMTP.isCode("354", oSMTP.RetrieveData(, ), True, strError) = False Then
                 If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Error, 7211)
-                strData.Logoff(False, strError)
+                oSMTP.Logoff(False, strError)
                 Exit Function
             End If
 
             If InStr(1, Right(strMessage, 20), vbCrLf & "." & vbCrLf) = 0 Then
-                strData.SendData(StuffDots(strMessage) & vbCrLf & vbCrLf & "." & vbCrLf)
+                oSMTP.SendData(StuffDots(strMessage) & vbCrLf & vbCrLf & "." & vbCrLf)
             Else
                 Dim intEnd As Integer = InStrRev(strMessage, vbCrLf & "." & vbCrLf)
-                strData.SendData(StuffDots(Left(strMessage, intEnd - 1)) & Mid(strMessage, intEnd) & vbCrLf)
+                oSMTP.SendData(StuffDots(Left(strMessage, intEnd - 1)) & Mid(strMessage, intEnd) & vbCrLf)
             End If
 
-            If strData.isCode("250", strData.RetrieveData(, ), True, strError) = False Then
+            If oSMTP.isCode("250", oSMTP.RetrieveData(, ), True, strError) = False Then
                 If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, "Failed to deliver a message to the SMTP server.  " & vbCrLf & vbCrLf & _
                     "If this error continues to occur with this message please contact customer support.", EventLogEntryType.Error, 7201)
-                strData.Logoff(False, strError)
+                oSMTP.Logoff(False, strError)
                 Exit Function
             End If
 
             'Attempt to logoff.  Knowing that failure to logoff (for whatever reason) is not a serious issue.  We will still
             'return true for the sending... the connection may timeout or whatever, but it's not your problem now... the message 
             'wave been relayed to the recipients
-            If strData.Logoff(True, strError) = False Then
+            If oSMTP.Logoff(True, strError) = False Then
                 If Service Is Nothing = False Then EventLog.WriteEntry(Service.EventLog.Source, strError, EventLogEntryType.Error, 7211)
                 Return False
             Else
