@@ -551,7 +551,7 @@ Namespace Priritia.Messaging
                 strMessageLines = (strMessage.Split(ControlChars.Lf))
                 Dim bolEnd As Boolean
                 Dim i As Integer
-                Dim objFoo As Strings.Functions
+                Dim objFunctions As Strings.Functions
                 If strMessageLines Is Nothing Then
                     Return Nothing
                 Else
@@ -592,13 +592,13 @@ Namespace Priritia.Messaging
                             Dim strLine() As String
                             strLine = Nothing
                             strLine = strDisassemble(i).Trim.Split(":")
-                            objFoo = New Strings.Functions
+                            objFunctions = New Strings.Functions
                             ' Rewrites "Name:value" as "Name: value" so that the later ": " checks
                             ' and RemoveEntryName find the name. It is skipped when the character
                             ' after the first colon is a space, or when KeepNum returns something
                             ' for it. The rewritten line has a space there, so later passes leave
                             ' it unchanged.
-                            If strLine.Length > 1 And objFoo.KeepNum(Mid(strDisassemble(i).Trim, Len(strLine(0)) + 2, 1)) = "" And Not (Mid$(strDisassemble(i).Trim, Len(strLine(0)) + 2, 1) = " ") Then
+                            If strLine.Length > 1 And objFunctions.KeepNum(Mid(strDisassemble(i).Trim, Len(strLine(0)) + 2, 1)) = "" And Not (Mid$(strDisassemble(i).Trim, Len(strLine(0)) + 2, 1) = " ") Then
                                 strDisassemble(i) = strLine(0) + ": " + Mid$(strDisassemble(i).Trim, (Len(strLine(0)) + 2))
                             End If
                             ' A line ending in ":" is never treated as a continuation, even when
@@ -1041,8 +1041,8 @@ Namespace Priritia.Messaging
             'The kind of thing this function is to do is to take a string like this "name@valid.com, unvalid, name2@valid.com"
             'and parse the name out of the comma seperated list
             If VerifyPassword() Then
-                Dim objFoo As Functions
-                objFoo = New Functions
+                Dim objFunctions As Functions
+                objFunctions = New Functions
                 Dim strSplit() As String
                 If Not strHeaderItem Is Nothing Then
                     If strHeaderItem.Length Then
@@ -1053,7 +1053,7 @@ Namespace Priritia.Messaging
                                 For x = 0 To strSplit.Length - 1
                                     If Not strSplit(x) Is Nothing Then
                                         strSplit(x) = strSplit(x).Trim
-                                        If objFoo.ValidateEmailaddress(strSplit(x), True) Then
+                                        If objFunctions.ValidateEmailaddress(strSplit(x), True) Then
                                             If strRemoteUsers Is Nothing Then
                                                 ReDim strRemoteUsers(0)
                                             Else
@@ -1065,7 +1065,7 @@ Namespace Priritia.Messaging
                                     End If
                                 Next
                             End If
-                            strRemoteUsers = objFoo.RemoveDuplicates(strRemoteUsers)
+                            strRemoteUsers = objFunctions.RemoveDuplicates(strRemoteUsers)
                         End If
                     End If
                 End If
