@@ -31,20 +31,20 @@ Partial Friend Class frmAbout
             Dim VersionInfo As FileVersionInfo
             Dim lvItem As ListViewItem
             Dim strDLL As String
-            Dim strVersionIer As Integer
+            Dim intModule As Integer
             Dim strModules() As String
             ' Only the startup folder itself is searched; the list sorts ascending, so rows appear
             ' by file name.
             strModules = Directory.GetFiles(Application.StartupPath)
-            For strVersionIer = 0 To strModules.GetLength(0) - 1
-                strDLL = strModules(strVersionIer)
+            For intModule = 0 To strModules.GetLength(0) - 1
+                strDLL = strModules(intModule)
                 If UCase(Path.GetExtension(strDLL)) <> ".DLL" Then Continue For
                 VersionInfo = FileVersionInfo.GetVersionInfo(strDLL)
                 ' Strips the folder and backslash, e.g. "C:\App\x.dll" keeps characters from
                 ' position 8, leaving "x.dll".
                 lvItem = lvVersions.Items.Add(Mid(strDLL, Len(Application.StartupPath & "\") + 1))
                 lvItem.SubItems.Add(VersionInfo.FileVersion)
-            Next strVersionIer
+            Next intModule
         Else
             lvVersions.Items.Add("Unavailable")
         End If
