@@ -60,9 +60,9 @@ Public Class XMLDesigner
 
 
     Public Function AddTagEnd(ByVal strTag As String)
-        Dim strOpenTag As String
-        strOpenTag = "</" & strTag & ">"
-        Me.strXML = Me.strXML & strOpenTag & vbCrLf
+        Dim strCloseTag As String
+        strCloseTag = "</" & strTag & ">"
+        Me.strXML = Me.strXML & strCloseTag & vbCrLf
     End Function
 
     Public Function WriteXML(ByVal strFileName As String) As Boolean
@@ -78,7 +78,7 @@ Public Class XMLDesigner
 
             WriteXML = True
 
-        Catch fileNotFoundException As Exception
+        Catch ex As Exception
             WriteXML = False
         End Try
     End Function

@@ -38,32 +38,32 @@ Public Class XMLReporting
     ''' Call CreateAverage and CreatePercent first; the text is kept only for WriteXMLReport.
     ''' </summary>
     Public Function CreateXML(ByVal report() As Report)
-        Dim x As New XMLDesigner
+        Dim objDesigner As New XMLDesigner
 
-        x.CreateHeader()
-        x.AddTagStart("alvoVoReport")
+        objDesigner.CreateHeader()
+        objDesigner.AddTagStart("alvoVoReport")
 
         For i = 0 To report.Length - 1
-            x.AddTagStart("report")
-            x.AddTagCompleteCData("strName", report(i).strName)
-            x.AddTagCompleteCData("longNumerator", report(i).longNumNumerator)
-            x.AddTagCompleteCData("longDenominator", report(i).longNumDenominator)
+            objDesigner.AddTagStart("report")
+            objDesigner.AddTagCompleteCData("strName", report(i).strName)
+            objDesigner.AddTagCompleteCData("longNumerator", report(i).longNumNumerator)
+            objDesigner.AddTagCompleteCData("longDenominator", report(i).longNumDenominator)
 
-            x.AddTagCompleteCData("strAverage", report(i).strAverage)
-            x.AddTagCompleteCData("strPercent", report(i).strPercent)
-            x.AddTagEnd("report")
+            objDesigner.AddTagCompleteCData("strAverage", report(i).strAverage)
+            objDesigner.AddTagCompleteCData("strPercent", report(i).strPercent)
+            objDesigner.AddTagEnd("report")
         Next
 
-        x.AddTagEnd("alvoVoReport")
+        objDesigner.AddTagEnd("alvoVoReport")
 
-        Me.strXML = x.strXML
+        Me.strXML = objDesigner.strXML
 
     End Function
 
     Public Function WriteXMLReport(ByVal strFileName As String)
-        Dim x As New XMLDesigner
-        x.strXML = Me.strXML
-        Return x.WriteXML(strFileName)
+        Dim objDesigner As New XMLDesigner
+        objDesigner.strXML = Me.strXML
+        Return objDesigner.WriteXML(strFileName)
 
     End Function
 
