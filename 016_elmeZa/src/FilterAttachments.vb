@@ -38,7 +38,7 @@ Public Class FilterAttachments
     ''' </summary>
     Public Function Merge(ByRef FilterImport As FilterAttachments) As Boolean
         Dim intFirstAvailable As Integer = -1, intDelta As Integer
-        Dim boolTransfer As Boolean = False, intRow As Integer, intColumn As Integer
+        Dim boolFound As Boolean = False, intRow As Integer, intLocalRow As Integer
         For intRow = 20 To variables.strKeywords.GetLength(0) - 1
             If variables.strKeywords(intRow, 0) = "" Then
                 intFirstAvailable = intRow
@@ -46,16 +46,16 @@ Public Class FilterAttachments
             End If
         Next
         For intRow = 20 To FilterImport.variables.strKeywords.GetLength(0) - 1
-            boolTransfer = False
+            boolFound = False
             ' Empty local rows take part in the comparison, so an empty import name is skipped
             ' whenever a free row exists.
-            For intColumn = 20 To variables.strKeywords.GetLength(0) - 1
-                If variables.strKeywords(intColumn, 0) = FilterImport.variables.strKeywords(intRow, 0) Then
-                    boolTransfer = True
+            For intLocalRow = 20 To variables.strKeywords.GetLength(0) - 1
+                If variables.strKeywords(intLocalRow, 0) = FilterImport.variables.strKeywords(intRow, 0) Then
+                    boolFound = True
                     Exit For
                 End If
             Next
-            If Not boolTransfer Then
+            If Not boolFound Then
                 variables.strKeywords(intFirstAvailable, 0) = FilterImport.variables.strKeywords(intRow, 0)
                 variables.strKeywords(intFirstAvailable, 1) = "0"
                 variables.strKeywords(intFirstAvailable, 2) = FilterImport.variables.strKeywords(intRow, 2)
