@@ -542,16 +542,16 @@ DirectErr:
             Dim strTemp As String
             Dim POP As New POPMail
             Dim intTempCount As Integer
-            Dim intFileCount As Integer
+            Dim intError As Integer
             Dim intMessageCounter As Integer
             Dim intLastMessageCount As Integer
             POP.strClassPassword = "--GALROZA--"
             intLastMessageCount = 0
-            intFileCount = 0
+            intError = 0
             'No user-defined timeout
             If Val(intTimeout) <= 0 Then intTimeout = "30"
             If boolLogon = True Then
-                If POP.Logon(strServer, 110, Val(intTimeout), strError, intFileCount) = False Then Exit Function
+                If POP.Logon(strServer, 110, Val(intTimeout), strError, intError) = False Then Exit Function
             Else
                 Reset()
             End If
@@ -613,7 +613,7 @@ DirectErr:
 
         If VerifyPassword() Then
             Dim intSizeOfMessage As Integer
-            Dim intTempCount As Integer
+            Dim intError As Integer
             Dim intMessageCount As Integer
             Dim strTemp As String
             Dim hasTimeout As Boolean
@@ -625,12 +625,12 @@ DirectErr:
 
             POP.strClassPassword = "--GALROZA--"
 
-            intTempCount = 0
+            intError = 0
             'No user-defined timeout
             If Val(intTimeout) <= 0 Then intTimeout = "30"
 
             If boolLogon = True Then
-                If POP.Logon(strServer, 110, Val(intTimeout), strError, intTempCount) = False Then Exit Function
+                If POP.Logon(strServer, 110, Val(intTimeout), strError, intError) = False Then Exit Function
                 'Authenticate
                 If POP.Authenticate(strUsername, strPassword, strError) = False Then
                     POP.Logoff()
