@@ -99,11 +99,11 @@ Public Class UpgradeFS
 
         Private Function LoadOldMainFile(ByVal File As FileAccess, ByVal strPath As String) As Boolean
 
-            Dim strTempStr As String, strTempStr2 As String, strSharePopSetting As String
+            Dim strWeekday As String, strChkInterval As String, strSharePopSetting As String
             Dim intLoop As Object, tmpbyte As Short, arrayLoop As Short
             Dim Keystr As String
             Dim objSecurity As New UpgradeFS.UpgradeV01.OldSecurity
-            Dim strOKAY As String
+            Dim strKeepMailSetting As String
             Security.strEncryptionPassPhrase = "<PASSPHRASE>"
 
             arrayLoop = 0
@@ -160,14 +160,14 @@ Public Class UpgradeFS
                         File.POPaccounts(arrayLoop).LocalUserEmail = objSecurity.DecryptString(File.POPaccounts(arrayLoop).LocalUserEmail, Keystr)
                         FileGet(1, File.POPaccounts(arrayLoop).strRemoteUserDomainHolder, intLoop + 601)
                         File.POPaccounts(arrayLoop).strRemoteUserDomainHolder = objSecurity.DecryptString(File.POPaccounts(arrayLoop).strRemoteUserDomainHolder, Keystr)
-                        FileGet(1, strOKAY, intLoop + 701)
-                        strOKAY = objSecurity.DecryptString(strOKAY, Keystr)
+                        FileGet(1, strKeepMailSetting, intLoop + 701)
+                        strKeepMailSetting = objSecurity.DecryptString(strKeepMailSetting, Keystr)
 
-                        If Trim(strOKAY) = "" Then
-                            strOKAY = "0"
+                        If Trim(strKeepMailSetting) = "" Then
+                            strKeepMailSetting = "0"
                         End If
 
-                        File.POPaccounts(arrayLoop).KeepMailonHost = Not Val(strOKAY) = 0
+                        File.POPaccounts(arrayLoop).KeepMailonHost = Not Val(strKeepMailSetting) = 0
                         arrayLoop = CShort(arrayLoop + 1)
 
                     End If
@@ -207,14 +207,14 @@ Public Class UpgradeFS
                 File.SMTPRouting.strPort = objSecurity.DecryptString(File.SMTPRouting.strPort, Keystr)
                 FileGet(1, File.SMTPRouting.strLocalDomain, 1004)
                 File.SMTPRouting.strLocalDomain = objSecurity.DecryptString(File.SMTPRouting.strLocalDomain, Keystr)
-                FileGet(1, strTempStr2, 1005)
-                strTempStr2 = objSecurity.DecryptString(strTempStr2, Keystr)
+                FileGet(1, strChkInterval, 1005)
+                strChkInterval = objSecurity.DecryptString(strChkInterval, Keystr)
 
-                If Trim(strTempStr2) = "" Then
-                    strTempStr2 = "10"
+                If Trim(strChkInterval) = "" Then
+                    strChkInterval = "10"
                 End If
 
-                File.Schedule.ChkInterval = CInt(Int(Val(strTempStr2)))
+                File.Schedule.ChkInterval = CInt(Int(Val(strChkInterval)))
                 FileGet(1, File.Variables.chkSystemAdmin, 1006)
                 File.Variables.chkSystemAdmin = objSecurity.DecryptString(File.Variables.chkSystemAdmin, Keystr)
 
@@ -236,9 +236,9 @@ Public Class UpgradeFS
                 End If
 
                 For intLoop = 0 To 7 'read the weekdays
-                    FileGet(1, strTempStr, 1011 + intLoop)
-                    strTempStr = objSecurity.DecryptString(strTempStr, Keystr)
-                    If Trim(strTempStr) = "" Or Trim(strTempStr) = "0" Then
+                    FileGet(1, strWeekday, 1011 + intLoop)
+                    strWeekday = objSecurity.DecryptString(strWeekday, Keystr)
+                    If Trim(strWeekday) = "" Or Trim(strWeekday) = "0" Then
                         File.Schedule.boolWeekdays(intLoop) = False
                     Else
                         File.Schedule.boolWeekdays(intLoop) = True
