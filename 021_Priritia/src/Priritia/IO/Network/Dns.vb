@@ -312,17 +312,17 @@ Public Class Dns
         strName = getName(intLoc)
 
         Select Case ToInt(byteData, intLoc)
-            Case 15
+            Case QueryType.MX
                 ' MX Answer
                 intLoc = intLoc + 2
                 getAnswer = getMXAnswer(intLoc, strName)
 
-            Case 2
+            Case QueryType.NS
                 ' NS Answer
                 intLoc = intLoc + 2
                 getAnswer = getNSAnswer(intLoc, strName)
 
-            Case 1
+            Case QueryType.Host
                 ' Host Info Answer
                 intLoc = intLoc + 2
                 getAnswer = getHostAnswer(intLoc, strName)
