@@ -32,18 +32,18 @@ Public Class Tools
     'saying they don't exist when really the user needs to connect
     'to the internet first.
     Public Shared Function SiteActive(ByVal strWebsite As String, ByVal boolForceConnection As Boolean) As Boolean
-        Dim hInet As Int32
+        Dim intResult As Int32
 
         If Mid(strWebsite, 1, 7).ToLower <> "http://" AndAlso Mid(strWebsite, 1, 8).ToLower <> "https://" Then
             strWebsite = "http://" & strWebsite
         End If
 
         If boolForceConnection = False Then
-            hInet = _
+            intResult = _
                 InternetCheckConnection(strWebsite, FLAG_ICC_DONOTFORCE_CONNECTION, 0&)
             ' InternetCheckConnection returns a nonzero BOOL on success and zero on failure. The
             ' value is not a handle.
-            If hInet = 0& Then
+            If intResult = 0& Then
                 SiteActive = False
             Else
                 SiteActive = True
@@ -51,9 +51,9 @@ Public Class Tools
         Else
             ' The force flag lets wininet try to establish a connection, which may dial, before
             ' checking the site.
-            hInet = _
+            intResult = _
                 InternetCheckConnection(strWebsite, FLAG_ICC_FORCE_CONNECTION, 0&)
-            If hInet = 0& Then
+            If intResult = 0& Then
                 SiteActive = False
             Else
                 SiteActive = True
