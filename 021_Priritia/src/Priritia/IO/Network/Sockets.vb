@@ -121,10 +121,10 @@ Public Class Sockets
 
                 ' Timer counts seconds, so the deadline is now plus the timeout in seconds, for
                 ' example 30000 ms gives 30.
-                Dim timeNow As Integer = Timer + intTimeOut / 1000
+                Dim intDeadline As Integer = Timer + intTimeOut / 1000
                 Dim testBool As Boolean = False
                 While InStr(myStr, vbCrLf, Microsoft.VisualBasic.CompareMethod.Text) = 0 And longBytesReceived < longBytesExpected
-                    If Timer > timeNow Then
+                    If Timer > intDeadline Then
                         GetData = False
                         Exit While
                     End If
@@ -138,7 +138,7 @@ Public Class Sockets
                         End If
                         ' The deadline restarts after each chunk, so the timeout limits idle time,
                         ' not total time.
-                        timeNow = Timer + intTimeOut / 1000
+                        intDeadline = Timer + intTimeOut / 1000
                     Catch
                         GetData = False
                         Exit While
@@ -243,12 +243,12 @@ Public Class Sockets
     ''' </summary>
     Public Function ASCIIKey2Chr(ByVal strChr As String) As String
         If VerifyPassword() = True Then
-            Dim strDummy As String
+            Dim strReturn As String
             Dim i As Integer
             For i = 1 To Len(strChr)
-                strDummy = strDummy + Trim(Str(Asc(Mid(strChr, i, 1)))) & " "
+                strReturn = strReturn + Trim(Str(Asc(Mid(strChr, i, 1)))) & " "
             Next
-            ASCIIKey2Chr = strDummy
+            ASCIIKey2Chr = strReturn
         End If
     End Function
 
@@ -258,21 +258,21 @@ Public Class Sockets
     ''' </summary>
     Public Function ChrKey2ASCII(ByVal strASCII As String) As String
         If VerifyPassword() = True Then
-            Dim strDummy As String = ""
+            Dim strChar As String = ""
             Dim strChr As String = ""
             Dim strTempASCII As Char
             Dim strTempChr As String = ""
             Dim i As Integer
 
             For i = 1 To Len(strASCII)
-                strDummy = Mid(strASCII, i, 1)
-                If strDummy = " " Then
+                strChar = Mid(strASCII, i, 1)
+                If strChar = " " Then
                     strTempASCII = Chr(Val(strTempChr))
                     strTempChr = strTempASCII.ToString
                     strChr = strChr + strTempChr
                     strTempChr = ""
                 Else
-                    strTempChr = strTempChr + strDummy
+                    strTempChr = strTempChr + strChar
                 End If
             Next
             If strTempChr <> "" Then
