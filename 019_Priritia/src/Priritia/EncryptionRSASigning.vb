@@ -19,20 +19,14 @@ Public Class EncryptionRSASigning
     End Function
 
     Public Function Sign(ByVal strData As String) As String
-        Dim objRSA As RSACryptoServiceProvider
-
         If VerifyPassword() Then
-            objRSA = objKey
-            Sign = Convert.ToBase64String(objRSA.SignData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider()))
+            Sign = Convert.ToBase64String(objKey.SignData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider()))
         End If
     End Function
 
     Public Function Verify(ByVal strData As String, ByVal strDataSigned As String) As Boolean
-        Dim objRSA As RSACryptoServiceProvider
-
         If VerifyPassword() Then
-            objRSA = objKey
-            Verify = objRSA.VerifyData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider(), Convert.FromBase64String(strDataSigned))
+            Verify = objKey.VerifyData(System.Text.Encoding.Default.GetBytes(strData), New SHA1CryptoServiceProvider(), Convert.FromBase64String(strDataSigned))
         End If
     End Function
 
