@@ -66,7 +66,7 @@ Public Class ReturnMail
         Dim strBoundary As String = "GALROZA--Return--Email" & strLocalDomain
         Dim strBoundaryStart As String = "--" & strBoundary
         Dim strBoundaryEnd As String = "--" & strBoundary & "--"
-        Dim strExDir As String = "Mailer-Daemon@" & strLocalDomain
+        Dim strMailerDaemon As String = "Mailer-Daemon@" & strLocalDomain
         Dim strExHost As String = strLocalServername & "." & strLocalDomain
 
         Dim strDateNow As String
@@ -90,7 +90,7 @@ Public Class ReturnMail
         ' address is used.
         strReturnMsg = strReturnMsg & "Received: from " & Mid$(strDest, InStr(strDest, "@", CompareMethod.Text) + 1) & " by " & strExHost & ";" & strDateNow & " with Priritia and Associates GALROZA POP3 Connector(" & Application.ProductVersion & ")" & vbCrLf
 
-        strReturnMsg = strReturnMsg & "From: " & strExDir & vbCrLf
+        strReturnMsg = strReturnMsg & "From: " & strMailerDaemon & vbCrLf
         strReturnMsg = strReturnMsg & "To: " & strSource & vbCrLf
         strReturnMsg = strReturnMsg & "Date: " & strDateNow & vbCrLf
         strReturnMsg = strReturnMsg & "MIME-Version: 1.0" & vbCrLf
