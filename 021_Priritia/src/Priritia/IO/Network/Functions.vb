@@ -69,13 +69,13 @@ Namespace Priritia.IO.Network
             pro = Process.Start(pri)
 
 
-            Dim v As Integer = -1
+            Dim intPos As Integer = -1
             ' The loop ends on the MAC line or at end of output. If no line matches, sRead is
             ' Nothing here, the Trim below throws, and the function returns Nothing.
-            While v <= -1
+            While intPos <= -1
                 If Not sRead = Nothing Then
-                    v = sRead.Trim.ToLower.IndexOf("mac address", 0)
-                    If v > -1 Then
+                    intPos = sRead.Trim.ToLower.IndexOf("mac address", 0)
+                    If intPos > -1 Then
                         Exit While 'Line Exists. exit loop
                     End If
                 End If
@@ -117,10 +117,10 @@ Namespace Priritia.IO.Network
 
 
                 If Not IsDBNull(oItem("IPAddress")) Then
-                    Dim str As String = Join(oItem("IPAddress"), ".")
-                    If str <> "" Then
+                    Dim strIPAddress As String = Join(oItem("IPAddress"), ".")
+                    If strIPAddress <> "" Then
                         If IP <> "" Then
-                            If str = IP.Trim Then
+                            If strIPAddress = IP.Trim Then
                                 boolUseMe = True
                             End If
                         Else

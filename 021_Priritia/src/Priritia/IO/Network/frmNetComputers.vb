@@ -27,11 +27,11 @@ Friend Class frmNetComputers
         sc.MachineName = strSelection
 
         Try
-            Dim i As ServiceControllerStatus
+            Dim svcStatus As ServiceControllerStatus
 
             ' Reading Status queries strService on the chosen machine. It throws when the service
             ' or machine cannot be reached, which leads to the prompt below.
-            i = sc.Status
+            svcStatus = sc.Status
             Me.Close()
         Catch ex As Exception
             ' Answering No keeps the dialog open.
