@@ -287,7 +287,7 @@ Public Class SMTPMail
 
             Dim strDomain As String = Mid(strTo, (InStr(strTo, "@", CompareMethod.Text) + 1)).Trim
 
-            Dim intCnvt As Integer
+            Dim intAnswer As Integer
             dns = New Dns
             dns.strClassPassword = "--GALROZA--"
             answers = dns.GetDnsQuery(strDomain, Dns.QueryType.MX).Answers
@@ -302,10 +302,10 @@ Public Class SMTPMail
                 Exit Function
             End If
 
-            For intCnvt = 0 To answers.Length - 1
+            For intAnswer = 0 To answers.Length - 1
                 Dim oSMTP As New SMTPMail
                 oSMTP.strClassPassword = "--GALROZA--"
-                Dim strData() As Object = answers(intCnvt).ToString.Split(New Char() {","c})
+                Dim strData() As Object = answers(intAnswer).ToString.Split(New Char() {","c})
                 If oSMTP.Logon(strData(1), 25, 60, strError) Then
                     'Response was 'ok', send domain name.
                     Dim strHelo As String = "HELO " & strHostname & vbCrLf
