@@ -167,12 +167,12 @@ Namespace Global.System.ServiceProcess
             If table = "" Then table = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "services")
             Dim folder As String = Path.GetDirectoryName(Path.GetFullPath(table))
             For Each line As String In ReadFile(table).Split(ControlChars.Lf)
-                Dim f() As String = line.Split(New Char() {" "c, ControlChars.Tab, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries)
-                If f.Length > 1 AndAlso String.Compare(f(0), strName, True) = 0 Then
-                    Dim exe As String = Path.Combine(folder, f(1))
+                Dim fields() As String = line.Split(New Char() {" "c, ControlChars.Tab, ControlChars.Cr}, StringSplitOptions.RemoveEmptyEntries)
+                If fields.Length > 1 AndAlso String.Compare(fields(0), strName, True) = 0 Then
+                    Dim exe As String = Path.Combine(folder, fields(1))
                     Dim home As String = Path.GetDirectoryName(exe)
-                    If f.Length > 2 Then home = Path.Combine(folder, f(2))
-                    Return New String() {f(0), exe, home, Path.Combine(folder, f(0) & ".lock"), Path.Combine(folder, f(0) & ".state")}
+                    If fields.Length > 2 Then home = Path.Combine(folder, fields(2))
+                    Return New String() {fields(0), exe, home, Path.Combine(folder, fields(0) & ".lock"), Path.Combine(folder, fields(0) & ".state")}
                 End If
             Next
             Throw New InvalidOperationException("Service " & strName & " was not found on computer '" & strMachine & "'.")
