@@ -118,7 +118,7 @@ Friend Class frmASAttachments
 		
 		Dim myASKeywords As New elmeZa.FilterAttachments
 		myASKeywords.Read(MainMod.AppPath)
-		Array.Clear(myASKeywords.variables.strKeywords, 20 * myASKeywords.variables.strKeywords.GetLength(1), myASKeywords.variables.strKeywords.Length - 20 * myASKeywords.variables.strKeywords.GetLength(1))
+		Array.Clear(myASKeywords.variables.strKeywords, 0, myASKeywords.variables.strKeywords.Length)
 		
 		For I = 0 To chklstAttachments.Items.Count - 1
 			myASKeywords.variables.strKeywords(I + 20, 0) = chklstAttachments.Items.Item(I)

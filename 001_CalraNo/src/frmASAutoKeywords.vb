@@ -109,7 +109,7 @@ Partial Friend Class frmASAutoKeywords
         If OptionFail3.Checked Then objAutoKeywords.variables.intResponse = 3
         If OptionFail4.Checked Then objAutoKeywords.variables.intResponse = 4
 
-        Array.Clear(objAutoKeywords.variables.strKeywords, 20 * objAutoKeywords.variables.strKeywords.GetLength(1), objAutoKeywords.variables.strKeywords.Length - 20 * objAutoKeywords.variables.strKeywords.GetLength(1))
+        Array.Clear(objAutoKeywords.variables.strKeywords, 0, objAutoKeywords.variables.strKeywords.Length)
 
         Dim i As Int32
         For i = 0 To chklstKeywords.Items.Count - 1
@@ -132,7 +132,7 @@ Partial Friend Class frmASAutoKeywords
         objAutoKeywords = New FilterAutoKeywords
         objAutoKeywords.Read(AppPath)
 
-        Array.Clear(objAutoKeywords.variables.strKeywords, 20 * objAutoKeywords.variables.strKeywords.GetLength(1), objAutoKeywords.variables.strKeywords.Length - 20 * objAutoKeywords.variables.strKeywords.GetLength(1))
+        Array.Clear(objAutoKeywords.variables.strKeywords, 0, objAutoKeywords.variables.strKeywords.Length)
 
         Dim i As Int32
         For i = 0 To chklstKeywords.Items.Count - 1
