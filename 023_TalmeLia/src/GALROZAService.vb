@@ -685,7 +685,6 @@ Public Class GALROZAService
                         Catch ex As Exception
                             ' Ignore problem.
                         End Try
-                        RMail.Dispose()
                     Else
                         longMailRouted = longMailRouted + intEmailsSent
                         longMailAttempted = longMailAttempted + intEmailsTotal
@@ -698,8 +697,8 @@ Public Class GALROZAService
                                 ' Ignore problem.
                             End Try
                         End If
-                        RMail.Dispose()
                     End If
+                    RMail.Dispose()
                     System.Windows.Forms.Application.DoEvents()
                 End If
             End With

@@ -153,7 +153,7 @@ Public Class Dns
             GetNetworkParams(Nothing, intArraySize)
             ReDim arrNetworkParams(intArraySize - 1)
             GetNetworkParams(arrNetworkParams(0), intArraySize)
-            strNetworkInfo = System.Text.ASCIIEncoding.ASCII.GetString(arrNetworkParams, 264 + 2 * IntPtr.Size, 16).Split(Chr(0))(0).TrimEnd(Chr(0))
+            strNetworkInfo = System.Text.ASCIIEncoding.ASCII.GetString(arrNetworkParams, 264 + 2 * IntPtr.Size, 16).Split(Chr(0))(0)
             GetDefaultNS = strNetworkInfo
         Catch
         End Try
