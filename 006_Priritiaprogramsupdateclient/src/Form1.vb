@@ -31,8 +31,8 @@ Partial Public Class Form1
 
     Private Sub cmdStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStart.Click
 
-        ' The lookup is queued on the UI thread so the click handler returns at once.
-        Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf doStart))
+        ' The lookup runs here; doStart keeps the window drawn while it waits on the server.
+        doStart()
 
     End Sub
 
@@ -163,7 +163,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub cmdUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdUpdate.Click
-        Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf DoUpdate))
+        DoUpdate()
     End Sub
     Private Sub DoUpdate()
 
