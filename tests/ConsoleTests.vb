@@ -157,11 +157,17 @@ Public Class ConsoleTests
             Handler(throttle, "frmLogMode_Load", throttle, EventArgs.Empty)
             Assert.Equal("100000", throttle.txtAmount.Text) ' no count saved yet: the slider maximum
             throttle.chkEnabled.Checked = True
-            throttle.txtAmount.Text = "25"
+            throttle.txtAmount.Text = "25 a query"
             Handler(throttle, "OKButton_Click", throttle, EventArgs.Empty)
         End Using
         Assert.True(MainMod.FileMain.Variables.boolThrottleEnabled)
         Assert.Equal("25", MainMod.FileMain.Variables.strThrottleCount)
+        ' a count saved with text after its number opens as that number
+        MainMod.FileMain.Variables.strThrottleCount = "40 a query"
+        Using throttle As New frmThrottle
+            Handler(throttle, "frmLogMode_Load", throttle, EventArgs.Empty)
+            Assert.Equal("40", throttle.txtAmount.Text)
+        End Using
     End Sub
 
     <Fact>

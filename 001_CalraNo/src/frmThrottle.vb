@@ -23,7 +23,7 @@ Friend Class frmThrottle
 			' Str puts a space before positive numbers, which Trim removes.
 			txtAmount.Text = Trim(Str(TrackBar.Value))
 		Else
-			TrackBar.Value = CLng(FileMain.Variables.strThrottleCount)
+			TrackBar.Value = Fix(Val(FileMain.Variables.strThrottleCount))
 			txtAmount.Text = Trim(Str(TrackBar.Value))
 		End If
 		
@@ -44,7 +44,7 @@ Friend Class frmThrottle
 		
 		
 		FileMain.Variables.boolThrottleEnabled = chkEnabled.Checked
-		FileMain.Variables.strThrottleCount = txtAmount.Text
+		FileMain.Variables.strThrottleCount = Trim(Str(TrackBar.Value))
 		boolChangesMade = True
 		
 		Me.Close()
