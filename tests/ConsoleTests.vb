@@ -306,9 +306,15 @@ Public Class ConsoleTests
         scripts.variables.strScripts(1, 1) = "0"
         scripts.variables.strScripts(1, 2) = appPath & "b.js"
         scripts.variables.strScripts(1, 3) = "0"
+        ' a run mode the screen doesn't offer shows as undefined
+        scripts.variables.strScripts(2, 0) = Boolean.FalseString
+        scripts.variables.strScripts(2, 1) = "0"
+        scripts.variables.strScripts(2, 2) = appPath & "c.js"
+        scripts.variables.strScripts(2, 3) = "2"
         Assert.True(scripts.Write(appPath))
         Using screen As New frmScript
             screen.Show()
+            Assert.Equal("undefined", screen.lstScripts.Items(1).SubItems(1).Text)
             screen.lstScripts.Items(0).Checked = True
             Handler(screen, "cmdOk_Click", screen, EventArgs.Empty)
         End Using

@@ -59,9 +59,9 @@ Public Class frmScript
                         Case "0"
                             .SubItems.Add(cboRunAs.Items(0))
                         Case "1"
-                            .SubItems.Add(cboRunAs.Items(1))
+                            .SubItems.Add(If(cboRunAs.Items.Count > 1, cboRunAs.Items(1), "undefined"))
                         Case "2"
-                            .SubItems.Add(cboRunAs.Items(2))
+                            .SubItems.Add(If(cboRunAs.Items.Count > 2, cboRunAs.Items(2), "undefined"))
                         Case Else
                             .SubItems.Add("undefined")
                     End Select
