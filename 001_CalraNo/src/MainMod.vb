@@ -15,7 +15,7 @@ Module MainMod
     Public boolRulesEnabled As Boolean 'True or false if rules are enabled for main message flow
 
     'Set up web location to look for updates, the last / is required
-    Public Const strWebLocationInternet As String = "http://www.vendor.example/software/connector/help/" 'leave / at end
+    Public Const strWebLocationInternet As String = "https://www.vendor.example/software/connector/help/" 'leave / at end
     Public Const strWebUpdateLocationInternet As String = "http://www.vendor.example/software/connector/download/" 'leave / at end
 
     'Set up the filename for the pelrinex help and online help
