@@ -59,7 +59,9 @@ Public Class POP3Tests
         Assert.True(pop.DeleteMsg(1, strError))
         Assert.True(pop.Logoff(True, strError), strError)
 
-        pop = LoggedOn(user)
+        ' the same instance logs on again
+        Assert.True(pop.Logon("127.0.0.1", 110, 30, strError), strError)
+        Assert.True(pop.Authenticate(user, "secret", strError), strError)
         Assert.True(pop.MsgCount(count, strError))
         Assert.Equal(1, count)
         pop.Logoff()
@@ -83,7 +85,8 @@ Public Class POP3Tests
         pop.Logoff()
     End Sub
 
-    ' DownloadMessages, logging on itself: every message, taken off the server only with remove on.
+    ' DownloadMessages, logging on itself or on a connection already made: every message, taken off
+    ' the server only with remove on.
     <Fact>
     Public Sub DownloadMessagesRemovesOnlyWhenAsked()
         Dim user = NewMailbox("Subject: one" & vbLf & vbLf & "a" & vbLf, "Subject: two" & vbLf & vbLf & "b" & vbLf)
@@ -91,6 +94,11 @@ Public Class POP3Tests
         Dim messages() As String = Nothing, strError = "", count As Integer
         Assert.True(pop.DownloadMessages("127.0.0.1", user, "secret", 30, messages, False, strError, True), strError)
         Assert.Equal(2, messages.Length)
+        messages = Nothing
+        Assert.True(pop.Logon("127.0.0.1", 110, 30, strError), strError)
+        Assert.True(pop.DownloadMessages("127.0.0.1", user, "secret", 30, messages, False, strError), strError)
+        Assert.Equal(2, messages.Length)
+        pop.Logoff()
         messages = Nothing
         Assert.True(pop.DownloadMessages("127.0.0.1", user, "secret", 30, messages, True, strError, True), strError)
         Assert.Contains("Subject: two", messages(1))
@@ -109,5 +117,28 @@ Public Class POP3Tests
         Assert.False(pop.Authenticate(user, "wrong", strError))
         Assert.Contains("-ERR", strError)
         pop.Logoff(False)
+    End Sub
+
+    ' A server that closes without a greeting: no "+OK", so no log on.
+    <Fact>
+    Public Sub NoAnswerIsNoSuccess()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        listener.BeginAcceptTcpClient(Sub(accepted) listener.EndAcceptTcpClient(accepted).Close(), Nothing)
+        Dim pop As New POPMail With {.strClassPassword = "--GALROZA--"}
+        Assert.False(pop.Logon("127.0.0.1", CType(listener.LocalEndpoint, Net.IPEndPoint).Port, 5))
+        listener.Stop()
+    End Sub
+
+    ' The To line is found as a line, not inside Reply-To or Delivered-To: its place and its local recipients.
+    <Fact>
+    Public Sub ToFieldIsReadFromTheToLine()
+        Dim pop As New POPMail With {.strClassPassword = "--GALROZA--"}
+        Dim users(3) As String, header = "Reply-To: ann@local.test" & vbCrLf & "To: kim@local.test, lee@other.test" & vbCrLf & "Subject: hi" & vbCrLf
+        Assert.True(pop.getDirectHeaderTOField(header, users, "local.test"))
+        Assert.Equal("kim@local.test", users(0))
+        Dim locations(25) As Integer
+        Assert.True(pop.enumerateHeaderFields(header, locations, 0, 0))
+        Assert.Equal(header.IndexOf(vbLf & "To:") + 2, locations(1))
     End Sub
 End Class

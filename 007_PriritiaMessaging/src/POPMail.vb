@@ -167,6 +167,7 @@ Partial Public Class POPMail
             End If
             'Really close the connection
             TcpClient.Close()
+            TcpClient = New System.Net.Sockets.TcpClient
             tmrRealTimer.Stop()
         End If
     End Function
@@ -175,7 +176,7 @@ Partial Public Class POPMail
     Public Function enumerateHeaderFields(ByRef strEmailHeader As String, ByRef intHeaderFieldLocation() As Integer, ByRef intCurrentLB As Integer, ByRef intCurrentUB As Integer) As Boolean
         If VerifyPassword() Then
             intHeaderFieldLocation(0) = InStr(1, strEmailHeader, "Date:", CompareMethod.Text)
-            intHeaderFieldLocation(1) = InStr(1, strEmailHeader, "To:", CompareMethod.Text)
+            intHeaderFieldLocation(1) = InStr(1, vbLf & strEmailHeader, vbLf & "To:", CompareMethod.Text)
             intHeaderFieldLocation(2) = InStr(1, strEmailHeader, "From:", CompareMethod.Text)
             intHeaderFieldLocation(3) = InStr(1, strEmailHeader, "Return-Path:", CompareMethod.Text)
             intHeaderFieldLocation(4) = InStr(1, strEmailHeader, "Content-Type:", CompareMethod.Text)
@@ -326,7 +327,7 @@ Partial Public Class POPMail
             Dim intStart As Integer
             Dim EndDelimFound As Boolean = False
             Dim strToLine As String
-            intStart = InStr(1, strHeader.ToUpper, "To:".ToUpper, CompareMethod.Text)
+            intStart = InStr(1, vbLf & strHeader.ToUpper, vbLf & "To:".ToUpper, CompareMethod.Text)
             Dim c As Integer
             Dim i As Integer
             Dim j As Integer
@@ -439,7 +440,7 @@ EndTo:
 #Region "Error Handling"
     Public Function isCode(ByVal strCode As String, ByVal strResponse As String, ByVal boolSendError As Boolean, Optional ByRef strError As String = "") As Boolean
         If VerifyPassword() Then
-            If Left$(strCode, 3) <> Left$(strResponse, 3) AndAlso Left$(strResponse, 4) = "-ERR" Then 'ERROR
+            If Left$(strCode, 3) <> Left$(strResponse, 3) Then 'ERROR
                 If boolSendError = True Then
                     strError = "This error was returned from the POP Server: " & strResponse
                     isCode = False
@@ -553,6 +554,7 @@ DirectErr:
             If boolLogon = True Then
                 If POP.Logon(strServer, 110, Val(intTimeout), strError, intError) = False Then Exit Function
             Else
+                POP = Me
                 Reset()
             End If
             'Authenticate
