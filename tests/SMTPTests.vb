@@ -96,10 +96,12 @@ Public Class SMTPTests
             Dim strError = ""
             Assert.True(NewSMTPMail().SendviaDNS("<a@example.test>", "r@mail.test", "Subject: " & id & vbCrLf & vbCrLf & "hi" & vbCrLf, Nothing, strError), strError)
             Assert.Contains("X-Envelope-To: r@mail.test" & vbCrLf, StoredMail(Run & "/mx", id))
-            ' a bounce sent that way (ReturnMail.SendDNS) is the delivery-status notice
+            ' a bounce sent that way (ReturnMail.SendDNS) is the delivery-status notice, to the sender
             Dim bounce As New ReturnMail With {.strClassPassword = "--GALROZA--"}
-            Assert.True(bounce.SendDNS("a@example.test", "r@mail.test", "mx", "local.test", "Subject: lost " & id & vbCrLf, strError), strError)
-            Assert.Contains("Final-Recipient: rfc822;r@mail.test" & vbCrLf & "Action: failed", StoredMail(Run & "/mx", "lost " & id))
+            Assert.True(bounce.SendDNS("s@mail.test", "r@example.test", "mx", "local.test", "Subject: lost " & id & vbCrLf, strError), strError)
+            Dim notice = StoredMail(Run & "/mx", "lost " & id)
+            Assert.Contains("X-Envelope-To: s@mail.test" & vbCrLf, notice)
+            Assert.Contains("Final-Recipient: rfc822;r@example.test" & vbCrLf & "Action: failed", notice)
 
             Assert.False(NewSMTPMail().SendviaDNS("<a@example.test>", "refused@mail.test", "Subject: no" & vbCrLf, Nothing, strError))
             Assert.Contains("550", strError)

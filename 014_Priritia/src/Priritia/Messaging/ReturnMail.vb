@@ -34,7 +34,7 @@ Public Class ReturnMail
 
             Dim strMsg As String = ConstructReturnMessage(strFrom, strTo, strLocalServername, strLocalDomain, strEmailMessage)
 
-            SendDNS = objRM.SendviaDNS(strFrom, strTo, strMsg, Nothing, strError)
+            SendDNS = objRM.SendviaDNS("<>", strFrom, strMsg, Nothing, strError)
         End If
     End Function
 
