@@ -49,6 +49,10 @@ Public Class NetworkTests
         Assert.False(com.isCode("-ERR", data, code))
         Assert.Equal("+OK ", code)
         Assert.True(com.ClientDisconnect(client))
+        ' a port nobody listens on: the error comes back in the message
+        Dim message = ""
+        Assert.False(com.ClientConnect(New TcpClient, "127.0.0.1", 9, message))
+        Assert.NotEqual("", message)
     End Sub
 
     <Fact>
@@ -68,7 +72,9 @@ Public Class NetworkTests
         Assert.Equal("+OK PING" & vbCrLf, data)
         Assert.True(sock.ClientDisconnect())
         ' a port nobody listens on
-        Assert.False(New Sockets With {.strClassPassword = "--GALROZA--"}.ClientConnect("127.0.0.1", 9))
+        Dim message = ""
+        Assert.False(New Sockets With {.strClassPassword = "--GALROZA--"}.ClientConnect("127.0.0.1", 9, message))
+        Assert.NotEqual("", message)
     End Sub
 
     ' Text to decimal codes, each followed by a space, and back, in both classes.

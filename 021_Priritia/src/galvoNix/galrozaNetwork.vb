@@ -41,7 +41,7 @@ Public Class galrozaNetwork
     ''' True = OK, 
     ''' False = Connection Error, strMessage = Error Message</returns>
     ''' <remarks></remarks>
-    Function ClientConnect(ByRef tcpClient As TcpClient, ByVal strServerAddress As String, ByVal intPort As Integer, Optional ByVal strMessage As String = "") As Boolean
+    Function ClientConnect(ByRef tcpClient As TcpClient, ByVal strServerAddress As String, ByVal intPort As Integer, Optional ByRef strMessage As String = "") As Boolean
         If VerifyPassword() = False Then Exit Function
         Try
             tcpClient.Connect(strServerAddress, intPort)

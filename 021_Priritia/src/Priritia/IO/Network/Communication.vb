@@ -21,7 +21,7 @@ Public Class Communication
         End If
     End Function
 
-    Public Function ClientConnect(ByRef tcpClient As TcpClient, ByVal strServerAddress As String, ByVal intPort As Integer, Optional ByVal strMessage As String = "") As Boolean
+    Public Function ClientConnect(ByRef tcpClient As TcpClient, ByVal strServerAddress As String, ByVal intPort As Integer, Optional ByRef strMessage As String = "") As Boolean
         'Connect to a specified server
         'This is called to connect to a specified server
         'In this program ClientConnect("www.google.com",80)

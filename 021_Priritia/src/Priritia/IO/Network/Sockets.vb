@@ -56,7 +56,7 @@ Public Class Sockets
     ''' Connects to the first address the name resolves to. It returns False on any resolve or
     ''' connect failure.
     ''' </summary>
-    Public Function ClientConnect(ByVal strServerAddress As String, ByVal intPort As Integer, Optional ByVal strMessage As String = "") As Boolean
+    Public Function ClientConnect(ByVal strServerAddress As String, ByVal intPort As Integer, Optional ByRef strMessage As String = "") As Boolean
         If VerifyPassword() = True Then
             Try
                 Dim hostInfo As IPHostEntry = System.Net.Dns.Resolve(strServerAddress)
