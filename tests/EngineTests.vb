@@ -155,14 +155,18 @@ Public Class EngineTests
     End Sub
 
     ' Keywords (admin notice: to the spam address), auto keywords ("~"), translational (a keyword
-    ' hidden in HTML; delete), subject ("[SPAM]"); and the statistics report of the query.
+    ' hidden in HTML, or in a base64 part; delete), subject ("[SPAM]"); and the statistics report of
+    ' the query.
     <Fact>
     Public Sub ContentFiltersRespondAndAreCounted()
         Dim user = Account(Message("ann@sender.test", "one", "cheap pills"),
                            Message("bob@sender.test", "two", "free money"),
                            Message("cy@sender.test", "three", "p<b>ills</b>"),
                            Message("dee@sender.test", "win a prize"),
-                           Message("eve@sender.test", "five"))
+                           Message("eve@sender.test", "five"),
+                           Message("fay@sender.test", "six", "--part-boundary" & vbLf & "Content-Transfer-Encoding: base64" & vbLf & vbLf &
+                                   Convert.ToBase64String(Text.Encoding.ASCII.GetBytes("cheap pills")) & vbLf & "--part-boundary--",
+                                   "To: someone@remote.test" & vbLf & "Content-Type: multipart/mixed; boundary=""part-boundary""" & vbLf))
         Filter.variables.boolEnabled = True
         Dim keywords As New elmeZa.FilterKeywords
         keywords.variables.boolEnabled = True
@@ -192,8 +196,8 @@ Public Class EngineTests
         Assert.Contains("Subject: five", Mail(3))
         Dim stats As New Xml.XmlDocument
         stats.Load(Folder & "stats.xml")
-        Assert.Equal("4", stats.SelectSingleNode("//report[strName='Total Email Filtered']/longNumerator").InnerText)
-        Assert.Equal("5", stats.SelectSingleNode("//report[strName='Total Email Filtered']/longDenominator").InnerText)
+        Assert.Equal("5", stats.SelectSingleNode("//report[strName='Total Email Filtered']/longNumerator").InnerText)
+        Assert.Equal("6", stats.SelectSingleNode("//report[strName='Total Email Filtered']/longDenominator").InnerText)
     End Sub
 
     ' User scripts set as a filter, in their order: a disabled one (it would delete all), one that

@@ -963,6 +963,7 @@ Public Class FilterRules
         Dim iFilter As New Priritia.Strings.Functions
         Dim idx As Integer = 0, intWeight As Integer = -1
         ' Find Keywords
+        Dim strOriginal As String = strMsg
         strMsg = strMsg.ToUpper
 
         Dim strEncStart As String = strMsg, intEncStart As Integer
@@ -997,7 +998,7 @@ Public Class FilterRules
                         ' Grab the beginning to the encoding
                         strBeginning = Mid(strMsg, 1, intEncStart1 + strEncStart1.Length + 1)
                         ' Grab the data from the encoding
-                        strData = Mid(strMsg, intEncStart1 + strEncStart1.Length + 1)
+                        strData = Mid(strOriginal, intEncStart1 + strEncStart1.Length + 1)
                         ' Grab just the data until the end of the encoding
                         strData = Mid(strData, 1, InStr("--" & strData & "--", strBoundary, CompareMethod.Text) - 5).Trim
 
@@ -1005,9 +1006,9 @@ Public Class FilterRules
                         base64.License("<XCEED-LICENSE-KEY>")
                         base64.EncodingFormat = New XceedBinaryEncodingLib.XceedBase64EncodingFormat
                         Dim values As Object
-                        strData = base64.Encode(strData, True)
+                        values = base64.FromString(strData)
 
-                        MsgBox(System.Text.Encoding.Unicode.GetString(values))
+                        strData = System.Text.Encoding.Default.GetString(values).ToUpper
 
                         ' Rebuild string back together
                         strMsg = strBeginning & strData
