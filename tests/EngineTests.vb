@@ -200,6 +200,35 @@ Public Class EngineTests
         Assert.Equal("6", stats.SelectSingleNode("//report[strName='Total Email Filtered']/longDenominator").InnerText)
     End Sub
 
+    ' Attachments and subject answering "~ and the filter account", in a shared account: the filter
+    ' account takes the first recipient's place, the others keep their "~".
+    <Fact>
+    Public Sub MarkAndNotifyKeepsTheMarkedRecipients()
+        Dim toTwo = "To: kim@one.test" & vbLf & "Cc: lee@one.test" & vbLf
+        Dim user = Account(Message("bob@sender.test", "attached", "Content-Type: application/octet-stream; name=""run.exe""", toTwo),
+                           Message("dee@sender.test", "win a prize", , toTwo))
+        With Settings.POPaccounts(0)
+            .boolSharedPop = True
+            .strRemoteUserDomainHolder = "one.test"
+        End With
+        Filter.variables.boolEnabled = True
+        Dim attachments As New elmeZa.FilterAttachments
+        attachments.variables.boolEnabled = True
+        attachments.variables.intResponse = 3
+        attachments.variables.strKeywords(20, 0) = "Programs"
+        attachments.variables.strKeywords(20, 1) = "1"
+        attachments.variables.strKeywords(20, 2) = ".exe"
+        attachments.Write(Folder)
+        Dim subject As New elmeZa.FilterSubject
+        subject.variables.boolEnabled = True
+        subject.variables.intResponse = 3
+        subject.variables.strDomains(20) = "prize"
+        subject.Write(Folder)
+        Query()
+        Assert.Equal(2, Mail.Length)
+        Assert.All(Mail, Sub(m) Assert.Contains("X-Envelope-To: spam@local.test, ~lee@local.test" & vbCrLf, m))
+    End Sub
+
     ' User scripts set as a filter, in their order: a disabled one (it would delete all), one that
     ' fails (logged; the mail goes on), one that flags a word in the subject ("[SPAM]").
     <Fact>

@@ -195,8 +195,6 @@ Public Class FilterRules
                             strRemoteUsers(idx) = "~" + strRemoteUsers(idx)
                         End If
                     Next
-                    'Clear the array of remote users
-                    Array.Clear(strRemoteUsers, 0, strRemoteUsers.Length)
                     'Put user in the array
                     strRemoteUsers(0) = strASAddresslocal
                     'send notice
@@ -551,8 +549,6 @@ Public Class FilterRules
                             strRemoteUsers(idx) = "~" + strRemoteUsers(idx)
                         End If
                     Next
-                    'Clear out all remote rcpt
-                    Array.Clear(strRemoteUsers, 0, strRemoteUsers.Length)
                     'Place User information into remote users
                     strRemoteUsers(0) = strASAddresslocal
                     strReason = "Subject Line: " + strReason
