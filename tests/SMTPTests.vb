@@ -88,6 +88,16 @@ Public Class SMTPTests
         Return server
     End Function
 
+    ' The same instance logs on again after logging off.
+    <Fact>
+    Public Sub LogsOnAgainAfterLoggingOff()
+        Dim smtp = NewSMTPMail(), strError = ""
+        For i = 1 To 2
+            Assert.True(smtp.Logon("127.0.0.1", Environment.GetEnvironmentVariable("SMTP_PORT"), 30, strError), strError)
+            Assert.True(smtp.Logoff(True, strError), strError)
+        Next
+    End Sub
+
     <Fact>
     Public Sub SendviaDNSSendsToTheMailExchangerOfTheDomain()
         Dim id = Guid.NewGuid.ToString("N")
@@ -100,7 +110,7 @@ Public Class SMTPTests
             Dim bounce As New ReturnMail With {.strClassPassword = "--GALROZA--"}
             Assert.True(bounce.SendDNS("s@mail.test", "r@example.test", "mx", "local.test", "Subject: lost " & id & vbCrLf, strError), strError)
             Dim notice = StoredMail(Run & "/mx", "lost " & id)
-            Assert.Contains("X-Envelope-To: s@mail.test" & vbCrLf, notice)
+            Assert.Contains("X-Envelope-From: <>" & vbCrLf & "X-Envelope-To: s@mail.test" & vbCrLf, notice)
             Assert.Contains("Final-Recipient: rfc822;r@example.test" & vbCrLf & "Action: failed", notice)
 
             Assert.False(NewSMTPMail().SendviaDNS("<a@example.test>", "refused@mail.test", "Subject: no" & vbCrLf, Nothing, strError))

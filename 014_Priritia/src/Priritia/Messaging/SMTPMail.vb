@@ -229,6 +229,7 @@ Public Class SMTPMail
                 Logoff = True
             End If
             tcpClient.Close()
+            tcpClient = New TcpClient
             tmrRealTimer.Stop()
         End If
     End Function
